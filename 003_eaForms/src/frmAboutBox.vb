@@ -21,7 +21,7 @@ Friend NotInheritable Class frmAboutBox
             If eaFormsTopLevelSharedData.myLicence.trialKeyProvided Then
                 mylicClass = "T"
             End If
-            Select Case eaFormsTopLevelSharedData.myLicence.OperatingMode
+            Select Case eaFormsTopLevelSharedData.myLicence.LicenceOperatingMode
                 Case RalnoRo.LicenceFunctions.eaFormsOperatingMode.run_with_designer
                     lblVersion.Text = "eaForms " & CInt(eaFormsTopLevelSharedData.myLicence.ClassOfLicense) & " " & My.Application.Info.Version.Major.ToString & "." & _
                 My.Application.Info.Version.Minor.ToString & "." & My.Application.Info.Version.Build.ToString & "." & My.Application.Info.Version.Revision.ToString & mylicClass

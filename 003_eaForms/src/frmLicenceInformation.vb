@@ -89,7 +89,7 @@ Friend Class frmLicenceInformation
 #Region "Licencing"
 
     Private Sub btValidateKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btValidateKey.Click
-        Dim oldLicenceLevel As eaFormsOperatingMode = eaFormsTopLevelSharedData.myLicence.OperatingMode
+        Dim oldLicenceLevel As eaFormsOperatingMode = eaFormsTopLevelSharedData.myLicence.LicenceOperatingMode
 
         If TBKey.Text <> "" Then 'User has entered a key
             clearFields()
@@ -429,7 +429,7 @@ FailedPassword:
             End Select
             LbllicencedTo.Text = eaFormsTopLevelSharedData.myLicence.LicenseUserData
             lblCryptoKey.Text = eaFormsTopLevelSharedData.myLicence.getCryptoKey
-            eaFormsTopLevelSharedData.RTFormStore.OperatingMode = eaFormsTopLevelSharedData.myLicence.OperatingMode
+            eaFormsTopLevelSharedData.RTFormStore.OperatingMode = eaFormsTopLevelSharedData.myLicence.getOperatingMode
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("Licence tab change exception ", ex.ToString)
         End Try

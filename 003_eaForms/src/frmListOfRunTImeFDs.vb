@@ -196,7 +196,7 @@ Friend Class frmListOfRunTImeFDs
 
             open.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             ' Partial mode only offers .eafd files.
-            If eaFormsTopLevelSharedData.myLicence.OperatingMode = eaFormsOperatingMode.eaFormsPartialMode Then
+            If eaFormsTopLevelSharedData.myLicence.LicenceOperatingMode = eaFormsOperatingMode.eaFormsPartialMode Then
                 open.Filter = "efd Files (*.eafd)|*.eafd||"
                 open.DefaultExt = ".eafd"
             Else
@@ -204,7 +204,7 @@ Friend Class frmListOfRunTImeFDs
                 open.DefaultExt = ".xml"
             End If
             open.FilterIndex = 1
-            If eaFormsTopLevelSharedData.myLicence.OperatingMode = eaFormsOperatingMode.eaFormsFullMode Then
+            If eaFormsTopLevelSharedData.myLicence.LicenceOperatingMode = eaFormsOperatingMode.eaFormsFullMode Then
                 open.FilterIndex = 1
             End If
             open.RestoreDirectory = True

@@ -26,6 +26,15 @@ Partial Public Class VELVIVANLogForm
         Info = 0
         App = 1
         Critical = 2
+        ' The names the other parts use, as aliases of the three levels above.
+        Informational = Info
+        debugInfo = Info
+        eaDebug = Info
+        Low = Info
+        Normal = App
+        WARNING = App
+        High = Critical
+        none = Critical
     End Enum
 
     ''' <summary>
@@ -205,6 +214,30 @@ Partial Public Class VELVIVANLogForm
             Debug.Write(ex.ToString)
         End Try
     End Sub
+    Public Shared Property LogFileOn() As Boolean
+        Get
+            Return MyLogFileOn
+        End Get
+        Set(ByVal value As Boolean)
+            setLogFileOn(value)
+        End Set
+    End Property
+    Public Shared Property TracingOn() As Boolean
+        Get
+            Return myTracingOn
+        End Get
+        Set(ByVal value As Boolean)
+            setTraceOn(value)
+        End Set
+    End Property
+    Public Shared Property TraceLevel() As VELVIVANLogLevel
+        Get
+            Return myTraceLevel
+        End Get
+        Set(ByVal value As VELVIVANLogLevel)
+            setTraceLevel(value)
+        End Set
+    End Property
     Public Shared Function getTracingOn() As Boolean
         Try
             Return My.Settings.TracingOn
