@@ -7,6 +7,7 @@ Imports EA
 
 Module eaFormsTopLevelSharedData
     Friend Const cFPPassword As String = "PASSWORD_PLACEHOLDER"
+    Friend Const eaFormsProductName As String = "eaForms"
 
     Friend lastElement As EA.Element = Nothing
     Friend lastPackage As EA.Package = Nothing

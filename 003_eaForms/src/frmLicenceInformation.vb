@@ -194,7 +194,7 @@ Friend Class frmLicenceInformation
         End Try
     End Sub
 
-    Private Sub EnableDesignerMode()
+    Friend Shared Sub EnableDesignerMode()
         Try
             If eaFormsTopLevelSharedData.myFBController Is Nothing Then
                 eaFormsTopLevelSharedData.myFBController = eaFormsManager.FB_Controller.getFBController(eaFormsTopLevelSharedDataFunctions.getCurrentEARepository, eaFormsTopLevelSharedData.myLicence, eaFormsTopLevelSharedData.mySharedSettings, eaFormsTopLevelSharedData.RTFormStore)

@@ -24,20 +24,20 @@ Public Class frmSystemCheck
     ''' <summary>
     ''' Labels listed by eaFormsMenu.
     ''' </summary>
-    Private Const mHelp As String = "Help"
-    Private Const mAbout As String = "About eaForms"
-    Private Const mLicense As String = "Licence information"
-    Private Const _meaForms As String = "-&eaForms"
-    Private Const mSettings As String = "Settings"
-    Private Const mEditElement As String = "Edit Element Properties"
+    Friend Const mHelp As String = "Help"
+    Friend Const mAbout As String = "About eaForms"
+    Friend Const mLicense As String = "Licence information"
+    Friend Const _meaForms As String = "-&eaForms"
+    Friend Const mSettings As String = "Settings"
+    Friend Const mEditElement As String = "Edit Element Properties"
     Private Const _meaFormsDesign As String = "-&Advanced Mode Design Menus"
-    Private Const mSpacer As String = "_________________"
+    Friend Const mSpacer As String = "_________________"
     Private Const mEditControl As String = "Edit form control"
     Private Const mEditForm As String = "Edit form definition"
-    Private Const mLicenceAgreement As String = "View licence agreement"
+    Friend Const mLicenceAgreement As String = "View licence agreement"
 
-    Private Const mUserFormDefinitions As String = "List Form Definitions"
-    Private Const mFormDefinitions As String = "Manage Form Definitions"
+    Friend Const mUserFormDefinitions As String = "List Form Definitions"
+    Friend Const mFormDefinitions As String = "Manage Form Definitions"
 
 
     ''' <summary>
