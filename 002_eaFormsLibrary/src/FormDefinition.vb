@@ -188,7 +188,7 @@ Friend Class FormDefinition
     ''' Returns True once the dialog has been shown and closed, whether the user saved or
     ''' cancelled. Returns False only when an exception was logged.
     ''' </summary>
-    Public Function editFD(ByVal pRepository As EA.Repository, Optional ByVal Formnames As ArrayList = Nothing) As Boolean
+    Public Function editFD(ByVal pRepository As EA.Repository, Optional ByVal Formnames As IEnumerable = Nothing) As Boolean
         Try
             Dim myafrmFormDefinition As New afrmFormDefinition(pRepository, Me, Formnames)
             myafrmFormDefinition.ShowDialog()

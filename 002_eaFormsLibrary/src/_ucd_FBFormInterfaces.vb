@@ -18,4 +18,16 @@ Friend Enum EAFFormType As Integer
     Connector
     Attribute
     Method
+    Construction
+    diagram
+    ' other names the parts use for the element and connector form types
+    etElement = Element
+    bcElementEditor = Element
+    feaffElement = Element
+    EAElement = Element
+    etConnector = Connector
+    bcConnectorEditor = Connector
+    feaffConnector = Connector
+    EAConnector = Connector
+    eaFormConnector = Connector
 End Enum

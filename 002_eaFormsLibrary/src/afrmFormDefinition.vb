@@ -15,7 +15,7 @@ Imports FDCD
 Friend Class afrmFormDefinition
     Dim myFD As FormDefinition
     Dim myRepository As EA.Repository
-    Dim FormNames As ArrayList = Nothing
+    Dim FormNames As IEnumerable = Nothing
     Dim _FS As FS_FormStore = Nothing
 
     Dim currentMDG As String = ""
@@ -143,7 +143,7 @@ Friend Class afrmFormDefinition
 
     End Sub
 
-    Public Sub New(ByRef pRepository As EA.Repository, ByRef pFD As FormDefinition, pFormNames As ArrayList)
+    Public Sub New(ByRef pRepository As EA.Repository, ByRef pFD As FormDefinition, pFormNames As IEnumerable)
         MyBase.New()
 
         'Required for Windows Form Designer support

@@ -31,7 +31,7 @@ Partial Friend Class frmEditControlDefinition
     Public Sub New(ByRef pRepository As Repository, _
                      ByRef pControl As ControlDefinition, _
                     ByRef pForm As FormDefinition, _
-                    ByVal pFormNames As ArrayList)
+                    ByVal pFormNames As IEnumerable)
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -27,7 +27,7 @@ Partial Friend Class frmEditControlDefinition
     Dim _FormControls As ArrayList
     Dim _FD As FormDefinition
     Dim _Repository As EA.Repository
-    Dim _FormNames As ArrayList
+    Dim _FormNames As IEnumerable
 
     Private Const icbDisplayItem As String = "Select item from list below"
     Private Const icbTaggedValueName As String = "Select tagged value from below or add new name "
