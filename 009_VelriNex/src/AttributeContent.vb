@@ -146,7 +146,7 @@ Module AttributeContent
     End Function
 
     ' ============================================================================================================================ SET ATTRIBUTE DEFAULTS
-    Friend Function setAttributeValue(pRepository As EA.Repository, pAtt As EA.Attribute, pField As String, pValue As String, isRTF As Boolean) As Boolean
+    Friend Function setAttributeValue(pRepository As EA.Repository, pAtt As EA.Attribute, pField As String, pValue As String, Optional isRTF As Boolean = False) As Boolean
         ' Returns False only when an exception is thrown. Each case calls Update straight away, so
         ' every field write is saved on its own and nothing earlier is undone if a later call
         ' fails.

@@ -10,7 +10,7 @@ Public Module ElementContent
     Const cGTScenario As String = "Scenario"
 
     Friend Function setElementValue(ByRef pRepository As EA.Repository, ByRef pElement As EA.Element, _
-                                    ByVal pField As String, ByVal pValue As String, ByVal isRTF As Boolean) As Boolean
+                                    ByVal pField As String, ByVal pValue As String, Optional ByVal isRTF As Boolean = False) As Boolean
         Try
             ' A locked element accepts only the element.Locked field, so it can still be unlocked;
             ' every other field is logged and refused with False.

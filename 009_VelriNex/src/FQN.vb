@@ -23,7 +23,7 @@ Public Module FQN
             End If
 
         Catch ex As Exception
-            reportException("VelriNex Repository  - getFQN exception", ex.ToString)
+            VELVIVANLogForm.reportException("VelriNex Repository  - getFQN exception", ex.ToString)
         End Try
         getFQN = myFQN
     End Function
@@ -38,7 +38,7 @@ Public Module FQN
             ' For example, "Model/Req" and element "Login" give "Model/Req/Login".
             outString = outString + "/" + pElement.Name
         Catch ex As Exception
-            reportException("VelriNex Repository -getFQNFromPackageRelatedElement exception", ex.ToString)
+            VELVIVANLogForm.reportException("VelriNex Repository -getFQNFromPackageRelatedElement exception", ex.ToString)
         End Try
         Return outString
     End Function

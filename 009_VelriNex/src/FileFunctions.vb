@@ -30,7 +30,7 @@ Public Module FileFunctions
             ' setting's current value is returned as it stands.
             My.Settings.Save()
         Catch ex As Exception
-            reportException("Installed path - registery check failed " + ex.ToString, "")
+            VELVIVANLogForm.reportException("Installed path - registery check failed " + ex.ToString, "")
         End Try
         Return My.Settings.InstallPath
     End Function
@@ -76,7 +76,7 @@ Public Module FileFunctions
             Return myFileName
 
         Catch ex As Exception
-            reportException("VelriNex File Functions -  Exception with Get a filename", ex.ToString)
+            VELVIVANLogForm.reportException("VelriNex File Functions -  Exception with Get a filename", ex.ToString)
         End Try
         ' Only reached on an exception; an empty string then signals failure.
         Return ""
@@ -122,7 +122,7 @@ Public Module FileFunctions
             End If
 
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
 
         Return myFileName

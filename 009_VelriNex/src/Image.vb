@@ -22,7 +22,7 @@ Public Module Image
             End If
 
         Catch ex As Exception
-            reportException("VelriNex Repository - getImageID exception", ex.ToString)
+            VELVIVANLogForm.reportException("VelriNex Repository - getImageID exception", ex.ToString)
         End Try
         Return 0
     End Function

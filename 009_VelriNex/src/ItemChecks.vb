@@ -55,7 +55,7 @@ Public Module ItemChecks
             Next
             If myCount > 0 Then Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks -checkObjectExistsForGUIDInModel exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks -checkObjectExistsForGUIDInModel exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -75,7 +75,7 @@ Public Module ItemChecks
             Next
             If myCount > 0 Then Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks -checkObjectExistsForIDInModel exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks -checkObjectExistsForIDInModel exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -118,7 +118,7 @@ Public Module ItemChecks
                 If dObject.ElementID = pElement.ElementID Then Return True
             Next
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
         Return False
     End Function
@@ -132,7 +132,7 @@ Public Module ItemChecks
             Dim myDiag As EA.Diagram = pRepository.GetDiagramByID(pID)
             Return True
         Catch ex As Exception
-            reportException("CommonFunctions - Valid Diagram in Model exception - diagram not in model", ex.ToString)
+            VELVIVANLogForm.reportException("CommonFunctions - Valid Diagram in Model exception - diagram not in model", ex.ToString)
         End Try
         Return False
     End Function
@@ -146,7 +146,7 @@ Public Module ItemChecks
             pRepository.ActivateDiagram(pDID)
             Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - ifDiagramInModelActivate exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - ifDiagramInModelActivate exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -180,7 +180,7 @@ Public Module ItemChecks
             Next
             If myCount > 0 Then Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - checkObjectExistsForGUIDInModel exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - checkObjectExistsForGUIDInModel exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -196,7 +196,7 @@ Public Module ItemChecks
             ' Type text.
             If myElement.Type = pElementType Then Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - Valid Element in Model error " & ex.Message, ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - Valid Element in Model error " & ex.Message, ex.ToString)
         End Try
         Return False
     End Function
@@ -212,7 +212,7 @@ Public Module ItemChecks
 
             Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - Valid Element in Model error " & ex.Message, ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - Valid Element in Model error " & ex.Message, ex.ToString)
         End Try
         Return False
     End Function
@@ -226,7 +226,7 @@ Public Module ItemChecks
             ' does.
             Return checkObjectExistsForIDInModel(pRepository, pID)
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
         Return False
     End Function
@@ -238,7 +238,7 @@ Public Module ItemChecks
             ' This accepts any GUID that has a row in t_object.
             If isValidObjectGUIDForThisModel(pRepository, pGUID) Then Return True
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - isValidElementGUIDForThisModel exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - isValidElementGUIDForThisModel exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -255,7 +255,7 @@ Public Module ItemChecks
                 Return True
             End If
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - isValidConnectorGUIDForThisModel exception", ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - isValidConnectorGUIDForThisModel exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -286,7 +286,7 @@ Public Module ItemChecks
                     Return False
             End Select
         Catch ex As Exception
-            reportException("VELVIVAN Item Checks - Valid subElement in Model exception " & ex.Message, ex.ToString)
+            VELVIVANLogForm.reportException("VELVIVAN Item Checks - Valid subElement in Model exception " & ex.Message, ex.ToString)
         End Try
         Return False
     End Function

@@ -352,7 +352,7 @@ Public Module TypeConversions
     ''' Returns Nothing whenever a conversion throws or the target type is unknown, so callers tell
     ''' failure apart by Nothing.
     ''' </summary>
-    Public Function ConvertItemToCorrectFormatForEA(ByVal pRepository As EA.Repository, ByVal pObject As Object, ByVal TypeOfEATarget As EATypes, ByVal NotesFlag As Boolean) As Object
+    Public Function ConvertItemToCorrectFormatForEA(ByVal pRepository As EA.Repository, ByVal pObject As Object, ByVal TypeOfEATarget As EATypes, Optional ByVal NotesFlag As Boolean = False) As Object
         ConvertItemToCorrectFormatForEA = Nothing
         Try
             Dim ConversionIsSuccessful As Boolean = False

@@ -12,7 +12,7 @@ Module ValidityChecks
         Try
             If validElementTypes.Contains(pType) Then Return True
         Catch ex As Exception
-            reportException("CF_ModelInformation - isValidElementType exception", ex.ToString)
+            VELVIVANLogForm.reportException("CF_ModelInformation - isValidElementType exception", ex.ToString)
         End Try
         ' Reached when the value is not in the list or the lookup threw.
         Return False
@@ -24,7 +24,7 @@ Module ValidityChecks
         Try
             If SupportedElementFormTypes.Contains(pType) Then Return True
         Catch ex As Exception
-            reportException("CF_ModelInformation - isValidSupportedElementType exception", ex.ToString)
+            VELVIVANLogForm.reportException("CF_ModelInformation - isValidSupportedElementType exception", ex.ToString)
         End Try
         Return False
     End Function
@@ -34,7 +34,7 @@ Module ValidityChecks
         Try
             If validVisibilityValues.Contains(pValue) Then Return True
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
         Return False
     End Function
@@ -44,7 +44,7 @@ Module ValidityChecks
         Try
             If validPriorityValues.Contains(pValue) Then Return True
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
         Return False
     End Function
