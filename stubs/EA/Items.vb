@@ -379,6 +379,16 @@ Public Class Attribute
     Public Property Pos As Integer
     Public Property ParentID As Integer
     Public Property ClassifierID As Integer
+    Public Property SubsettedProperty As String = ""
+    ' The add-in also reads and writes the classifier under this name.
+    Public Property ClassifiedID As Integer
+        Get
+            Return ClassifierID
+        End Get
+        Set(ByVal value As Integer)
+            ClassifierID = value
+        End Set
+    End Property
     Public ReadOnly Property AttributeID As Integer
         Get
             Return Id
