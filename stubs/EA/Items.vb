@@ -74,11 +74,8 @@ End Class
 Public Class Package
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
-    Public Property [Alias] As String = ""
     Public Property StereotypeEx As String = ""
     Public Property ParentID As Integer
-    Public Property TreePos As Integer
     Public Property IsVersionControlled As Boolean
     Public ReadOnly Property PackageID As Integer
         Get
@@ -101,6 +98,10 @@ Public Class Package
             Return R.Find(Of Element)(Function(e) e.Guid = Guid AndAlso Guid <> "")
         End Get
     End Property
+    ' The code assigns a Package where it holds an Element; as in EA, that cast fails when it runs.
+    Public Shared Narrowing Operator CType(ByVal p As Package) As Element
+        Throw New InvalidCastException
+    End Operator
     Public ReadOnly Property Packages As Collection
         Get
             Return C(GetType(Package), "ParentID")
@@ -144,7 +145,6 @@ Public Class Element
     Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public Property TreePos As Integer
-    Public Property ClassifierID As Integer
     Public ReadOnly Property ElementID As Integer
         Get
             Return Id
@@ -378,15 +378,11 @@ Public Class Attribute
     Public Property IsStatic As Boolean
     Public Property Pos As Integer
     Public Property ParentID As Integer
-    Public Property ClassifierID As Integer
+    Public Property ClassifiedID As Integer
+    Public Property SubsettedProperty As String = ""
     Public ReadOnly Property AttributeID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public ReadOnly Property AttributeGUID As String
-        Get
-            Return Guid
         End Get
     End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
@@ -406,16 +402,11 @@ Public Class Method
     Public Property Name As String = ""
     Public Property Notes As String = ""
     Public Property Stereotype As String = ""
-    Public Property ReturnType As String = ""
+    Public Property Type As String = ""
     Public Property ParentID As Integer
     Public ReadOnly Property MethodID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public ReadOnly Property MethodGUID As String
-        Get
-            Return Guid
         End Get
     End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
@@ -423,9 +414,6 @@ Public Class Method
             Return ObjectType.otMethod
         End Get
     End Property
-    Friend Overrides Sub SetUp(ByVal pName As String, ByVal pType As String)
-        Name = pName : ReturnType = pType
-    End Sub
 End Class
 
 ''' <summary>A tagged value of an element; AddNew(name, value).</summary>
@@ -435,16 +423,6 @@ Public Class TaggedValue
     Public Property Value As String = ""
     Public Property Notes As String = ""
     Public Property ElementID As Integer
-    Public ReadOnly Property PropertyID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
-    Public ReadOnly Property PropertyGUID As String
-        Get
-            Return Guid
-        End Get
-    End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
         Get
             Return ObjectType.otTaggedValue
@@ -465,11 +443,6 @@ Public Class ConnectorTag
             ElementID = value
         End Set
     End Property
-    Public ReadOnly Property TagID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
 End Class
 
 Public Class AttributeTag
@@ -482,11 +455,6 @@ Public Class AttributeTag
             ElementID = value
         End Set
     End Property
-    Public ReadOnly Property TagID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
 End Class
 
 Public Class Constraint
@@ -494,7 +462,6 @@ Public Class Constraint
     Public Property Name As String = ""
     Public Property Notes As String = ""
     Public Property Type As String = ""
-    Public Property Status As String = ""
     Public Property ParentID As Integer
     Public Overrides ReadOnly Property ObjectType As ObjectType
         Get
@@ -506,9 +473,7 @@ End Class
 Public Class Diagram
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
     Public Property Type As String = ""
-    Public Property Stereotype As String = ""
     Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public ReadOnly Property DiagramID As Integer
@@ -543,11 +508,6 @@ Public Class DiagramObject
     Public Property top As Integer
     Public Property bottom As Integer
     Public Property Sequence As Integer
-    Public ReadOnly Property InstanceID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
         Get
             Return ObjectType.otDiagramObject
@@ -571,7 +531,6 @@ End Class
 Public Class Author
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
 End Class
 
 Public Class PropertyType

@@ -7,6 +7,7 @@
 ' is given, through SQLite, over tables made from the model.
 Imports System.Globalization
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports System.Xml.Linq
 Imports Mono.Data.Sqlite
@@ -111,7 +112,7 @@ Public Class Repository
         Dim p As Package = TryCast(x, Package)
         If p IsNot Nothing AndAlso p.ParentID <> 0 Then
             Dim e As Element = If(p.Element, New Element With {.R = Me, .Guid = p.Guid, .Type = "Package"})
-            e.Name = p.Name : e.Notes = p.Notes : e.Stereotype = p.StereotypeEx : e.PackageID = p.ParentID
+            e.Name = p.Name : e.Stereotype = p.StereotypeEx : e.PackageID = p.ParentID
             Commit(e)
         End If
     End Sub
@@ -253,7 +254,7 @@ Public Class Repository
                 guids.Add(row.FirstOrDefault(Function(c) c.Key.ToLower = "ea_guid").Value)
             Next
         End If
-        Return New Collection(Me, GetType(Element), Function(e) guids.Contains(e.Guid), Nothing)
+        Return New Collection(Me, GetType(Element), Function(e) guids.Contains(e.ElementGUID), Nothing)
     End Function
 
     Public Function GetReferenceList(ByVal ListName As String) As Reference
@@ -294,7 +295,7 @@ Public Class Repository
         "t_package=Package:ID=Package_ID,GUID=ea_guid,ParentID=Parent_ID|" &
         "t_connector=Connector:ID=Connector_ID,GUID=ea_guid,Type=Connector_Type,ClientID=Start_Object_ID,SupplierID=End_Object_ID|" &
         "t_attribute=Attribute:GUID=ea_guid,ParentID=Object_ID|" &
-        "t_operation=Method:ID=OperationID,GUID=ea_guid,ParentID=Object_ID,ReturnType=Type|" &
+        "t_operation=Method:ID=OperationID,GUID=ea_guid,ParentID=Object_ID|" &
         "t_objectproperties=TaggedValue:ID=PropertyID,GUID=ea_guid,ElementID=Object_ID,Name=Property|" &
         "t_attributetag=AttributeTag:ID=PropertyID,GUID=ea_guid,Name=Property|" &
         "t_connectortag=ConnectorTag:ID=PropertyID,GUID=ea_guid,Name=Property|" &
@@ -308,8 +309,13 @@ Public Class Repository
     ''' <summary>Runs the SQL over the model; the answer is the rows as XML, &lt;EADATA&gt;&lt;Dataset_0&gt;&lt;Data&gt;&lt;Row&gt;&lt;column&gt;value&lt;/column&gt;….</summary>
     Public Function SQLQuery(ByVal SQL As String) As String
         Dim data As New XElement("Data")
+        ' A column is named as the SQL spells it, e.g. PROPERTY for "select T_CONNECTORTAG.PROPERTY …".
+        Dim spelt As Func(Of String, String) = Function(n)
+                                                   Dim m As Match = Regex.Match(SQL, "\b" & Regex.Escape(n) & "\b", RegexOptions.IgnoreCase)
+                                                   Return If(m.Success, m.Value, n)
+                                               End Function
         For Each row In Run(SQL, Nothing)
-            data.Add(New XElement("Row", row.Select(Function(c) New XElement(XmlConvert.EncodeLocalName(c.Key), c.Value))))
+            data.Add(New XElement("Row", row.Select(Function(c) New XElement(XmlConvert.EncodeLocalName(spelt(c.Key)), c.Value))))
         Next
         Return "<?xml version=""1.0""?>" & New XElement("EADATA", New XElement("Dataset_0", data)).ToString(SaveOptions.DisableFormatting)
     End Function
