@@ -200,7 +200,7 @@ Friend Class FS_FormStore
                     End Try
 
                     content = file.ReadToEnd()
-                    Dim header As String = Left(content, 5)
+                    Dim header As String = Strings.Left(content, 5)
                     If header = "<?xml" And OperatingMode = RalnoRo.LicenceFunctions.operatingmode.eaFormLITE Then
                         MsgBox("Form Definition file not valid for eaForms Lite", MsgBoxStyle.Critical Or vbSystemModal Or vbQuestion)
                         Return False
@@ -451,14 +451,14 @@ Friend Class FS_FormStore
             ' get language and remove heading
             Dim language As String = VBScript
             Dim scriptWithOutHeading = pScript
-            If Left(pScript, 7) = JScript Then
+            If Strings.Left(pScript, 7) = JScript Then
                 language = JScript
                 Dim i As Integer = InStr(scriptWithOutHeading, Environment.NewLine)
-                scriptWithOutHeading = Right(scriptWithOutHeading, Len(scriptWithOutHeading) - i)
-            ElseIf Left(pScript, 8) = VBScript Then
+                scriptWithOutHeading = Strings.Right(scriptWithOutHeading, Len(scriptWithOutHeading) - i)
+            ElseIf Strings.Left(pScript, 8) = VBScript Then
                 language = VBScript
                 Dim i As Integer = InStr(scriptWithOutHeading, Environment.NewLine)
-                scriptWithOutHeading = Right(scriptWithOutHeading, Len(scriptWithOutHeading) - i)
+                scriptWithOutHeading = Strings.Right(scriptWithOutHeading, Len(scriptWithOutHeading) - i)
             End If
             Dim sReturn As String = language & vbCrLf
             If language = VBScript Then
@@ -1051,7 +1051,7 @@ Friend Class FS_FormStore
                                                 Else
                                                     Dim stream As New MemoryStream(bytesFromBase64, 0, bytesFromBase64.Length)
                                                     stream.Write(bytesFromBase64, 0, bytesFromBase64.Length)
-                                                    myFD.BackImage = Image.FromStream(stream, True)
+                                                    myFD.BackImage = System.Drawing.Image.FromStream(stream, True)
                                                 End If
                                             End If
                                         Catch ex As Exception
@@ -1074,11 +1074,11 @@ Friend Class FS_FormStore
                                     ElseIf fa = cPreLoadScript Then ' stored as based64 string now - was in correct format
                                         Try
                                             If attrib.nodeValue <> "" Then
-                                                If Left(attrib.nodeValue, lcdtBin) = cdtBin Then
-                                                    Dim pls As String = Right(attrib.nodeValue, Len(attrib.nodeValue) - lcdtBin)
+                                                If Strings.Left(attrib.nodeValue, lcdtBin) = cdtBin Then
+                                                    Dim pls As String = Strings.Right(attrib.nodeValue, Len(attrib.nodeValue) - lcdtBin)
                                                     Dim plsArray As Byte() = Convert.FromBase64String(pls)
                                                     myFD.PreLoadScript = System.Text.Encoding.UTF8.GetString(plsArray)
-                                                ElseIf Left(attrib.nodeValue, lcdtText) = cdtText Then
+                                                ElseIf Strings.Left(attrib.nodeValue, lcdtText) = cdtText Then
                                                     myFD.PreLoadScript = ""
                                                 Else
                                                     Dim plsArray As Byte() = Convert.FromBase64String(attrib.nodeValue)
@@ -1149,7 +1149,7 @@ Friend Class FS_FormStore
                                                             Else
                                                                 Dim stream As New MemoryStream(bytesFromBase64, 0, bytesFromBase64.Length)
                                                                 stream.Write(bytesFromBase64, 0, bytesFromBase64.Length)
-                                                                cd.BackImage = Image.FromStream(stream, True)
+                                                                cd.BackImage = System.Drawing.Image.FromStream(stream, True)
                                                             End If
                                                         End If
                                                     Catch ex As Exception
@@ -1179,9 +1179,9 @@ Friend Class FS_FormStore
                                                     End Try
 
                                                 ElseIf ca = cControlDefaultValue Then
-                                                    If Left(cAttribute.nodeValue, lcdtBin) = cdtBin Then
+                                                    If Strings.Left(cAttribute.nodeValue, lcdtBin) = cdtBin Then
 
-                                                        Dim s As String = Right(cAttribute.nodeValue, Len(cAttribute.nodeValue) - lcdtBin)
+                                                        Dim s As String = Strings.Right(cAttribute.nodeValue, Len(cAttribute.nodeValue) - lcdtBin)
                                                         Try
                                                             Dim plsArray As Byte() = Convert.FromBase64String(s)
                                                             cd.DefaultValue = System.Text.Encoding.UTF8.GetString(plsArray)
@@ -1189,9 +1189,9 @@ Friend Class FS_FormStore
                                                             reportException("Failed to convert script on save :" & cd.Name & " on form " & myFD.Name & " Message: " & ex.ToString)
 
                                                         End Try
-                                                    ElseIf Left(cAttribute.nodeValue, lcdtText) = cdtText Then
+                                                    ElseIf Strings.Left(cAttribute.nodeValue, lcdtText) = cdtText Then
                                                         ' eg string must exist
-                                                        cd.DefaultValue = Right(cAttribute.nodeValue, Len(cAttribute.nodeValue) - lcdtText)
+                                                        cd.DefaultValue = Strings.Right(cAttribute.nodeValue, Len(cAttribute.nodeValue) - lcdtText)
                                                     Else
                                                         ' case where not set / changed but the control is a navigation radio script - these can be assumed to be a string script (a convert is possible of course!)
                                                         If cd.Value = "Save and run script" Or cd.Value = "Run script and conditionally Save" Or cd.Value = "Run script" Or cd.Value = "Conditional next form" Then
@@ -1360,8 +1360,8 @@ Friend Class FS_FormStore
 
 #Region "identifying image file type"
     Public Shared Function GetImageFormat(bytes As Byte()) As ImageFormat
-        Dim bmp As Byte() = Text.Encoding.ASCII.GetBytes("BM")     ' BMP
-        Dim gif As Byte() = Text.Encoding.ASCII.GetBytes("GIF")    ' GIF
+        Dim bmp As Byte() = System.Text.Encoding.ASCII.GetBytes("BM")     ' BMP
+        Dim gif As Byte() = System.Text.Encoding.ASCII.GetBytes("GIF")    ' GIF
         Dim png As Byte() = New Byte() {137, 80, 78, 71}              ' PNG
 
         Dim tiff As Byte() = New Byte() {73, 73, 42}                  ' TIFF

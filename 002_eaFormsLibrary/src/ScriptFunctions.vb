@@ -16,14 +16,14 @@ Friend Module ScriptFunctions
             Try
                 ' A script may start with the tag "JScript" or "VBScript", which is stripped
                 ' before the code is added. Untagged scripts run as VBScript.
-                If Left(pScript, 7) = "JScript" Then
+                If Strings.Left(pScript, 7) = "JScript" Then
                     myScriptControl.Language = "JScript"
-                    pScript = Right(pScript, Len(pScript) - 7)
+                    pScript = Strings.Right(pScript, Len(pScript) - 7)
                     pScript.Trim()
                 Else
-                    If Left(pScript, 8) = "VBScript" Then
+                    If Strings.Left(pScript, 8) = "VBScript" Then
                         myScriptControl.Language = "VBScript"
-                        pScript = Right(pScript, Len(pScript) - 8)
+                        pScript = Strings.Right(pScript, Len(pScript) - 8)
                         pScript.Trim()
                     End If
                     myScriptControl.Language = "VBScript"

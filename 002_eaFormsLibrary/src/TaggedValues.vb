@@ -1,7 +1,6 @@
 Imports VelriNex
 Imports VelriNex.TypeConversions
 Imports PririLia.VELVIVANLogForm
-Imports ea = EA
 
 Module TaggedValues
 	''' <summary>
@@ -62,7 +61,7 @@ Module TaggedValues
 				' Every PROPERTY element in the result is read directly, without first splitting
 				' the result into rows.
 				For Each myPropertyString In findTextBetween(mySQLResult, "<PROPERTY>", "</PROPERTY>")
-					If not Left(myPropertyString, len(ceaForms)) = ceaForms then
+					If not Strings.Left(myPropertyString, len(ceaForms)) = ceaForms then
 						if not mylist.contains(myPropertyString) then
 							mylist.add(myPropertyString)
 						end if
@@ -126,7 +125,7 @@ Module TaggedValues
 				For Each myPropertyString In findTextBetween(mySQLResult, "<Row>", "</Row>")
 					Dim myPropertyFound As String
 					myPropertyFound = findFirstTextBetween(myPropertyString, "<Property>", "</Property>")
-					If not Left(myPropertyFound, len(ceaForms)) = ceaForms then
+					If not Strings.Left(myPropertyFound, len(ceaForms)) = ceaForms then
 						myList.Add(myPropertyFound)
 					end if
 				Next
@@ -188,7 +187,7 @@ Module TaggedValues
 				For Each myPropertyString In findTextBetween(mySQLResult, "<Row>", "</Row>")
 					Dim myPropertyFound As String
 					myPropertyFound = findFirstTextBetween(myPropertyString, "<Property>", "</Property>")
-					If not Left(myPropertyFound, len(ceaForms)) = ceaForms then
+					If not Strings.Left(myPropertyFound, len(ceaForms)) = ceaForms then
 						myList.Add(myPropertyFound)
 					end if
 				Next

@@ -1,7 +1,6 @@
 Imports VelriNex
 Imports VelriNex.TypeConversions
 Imports PririLia.VELVIVANLogForm
-Imports ea = EA
 Module TypeLists
 	''' <summary>
 	''' For a profile, returns the stereotyped element names already loaded in MDGInformation.

@@ -810,7 +810,7 @@ Friend Class afrmFormDefinition
                 ' per control in list order. The row and the control must move together, or later
                 ' index-based moves hit the wrong control. With no row selected,
                 ' SelectedItems.Item(0) throws and the exception is only logged.
-                Dim ctrlDef As ControlDefinition = CType(myFD.Controls(index), FDCD.ControlDefinition)
+                Dim ctrlDef As ControlDefinition = CType(myFD.Controls(index), ControlDefinition)
                 myFD.Controls.RemoveAt(index)
                 myFD.Controls.Insert(index - 1, ctrlDef)
             End If
@@ -829,7 +829,7 @@ Friend Class afrmFormDefinition
 
                 ' Same pairing as in btlvUp_Click: the row index is used directly as the index
                 ' into myFD.Controls.
-                Dim ctrlDef As ControlDefinition = CType(myFD.Controls(index), FDCD.ControlDefinition)
+                Dim ctrlDef As ControlDefinition = CType(myFD.Controls(index), ControlDefinition)
                 myFD.Controls.RemoveAt(index)
                 myFD.Controls.Insert(index + 1, ctrlDef)
             End If

@@ -161,7 +161,7 @@ Partial Friend Class frmEditControlDefinition
 
             cbCheckBoxTaggedValue.Items.Clear()
 
-            SetTaggedValues(cbCheckBoxTaggedValue, _Repository, _FD.EAFormType, _FD.ElementType, _FD.MDG, _FD.MDGStereotype)
+            SettingSupportFunctions.SetTaggedValues(cbCheckBoxTaggedValue, _Repository, _FD.EAFormType, _FD.ElementType, _FD.MDG, _FD.MDGStereotype)
             ' "element.Locked" is added after the tagged values and is stored raw, without the
             ' tagged-value formatting. The update must match it the same way.
             cbCheckBoxTaggedValue.Items.Add("element.Locked")
@@ -415,7 +415,7 @@ Partial Friend Class frmEditControlDefinition
                 If cbComboBoxDisplayItem.Text = "Specify a tagged value" Then
                     ' Tag names are fetched only when a tagged value is chosen. Picking anything
                     ' else puts the prompt back in the tag name field.
-                    SetTaggedValues(cbComboBoxTaggedValueName, _Repository, _FD.EAFormType, _FD.ElementType, _FD.MDG, _FD.MDGStereotype)
+                    SettingSupportFunctions.SetTaggedValues(cbComboBoxTaggedValueName, _Repository, _FD.EAFormType, _FD.ElementType, _FD.MDG, _FD.MDGStereotype)
                     ' With no MDG, or only the core elements, the list selector asks the user to
                     ' leave the values to the MDG.
                     If _FD.MDG = "" Or _FD.MDG = "EA Core Elements" Then cbComboBoxListSelector.Text = "Leave - to use values set by MDG"
@@ -433,7 +433,7 @@ Partial Friend Class frmEditControlDefinition
     End Sub
 
     Private Sub cbTaggedValueName_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbComboBoxTaggedValueName.SelectedIndexChanged
-        Dim mdgInfo As FDCD.StereotypedMDGInformation
+        Dim mdgInfo As StereotypedMDGInformation
         Dim tp As TagItem
 
         Try

@@ -138,7 +138,7 @@ Partial Friend Class frmEditControlDefinition
                 ' an image throws, and that is reported below.
                 If VelriNex.FileFunctions.VELVIVAN_CheckFileExists(Dialogue.FileName) Then
 
-                    _Control.BackImage = Image.FromFile(Dialogue.FileName)
+                    _Control.BackImage = System.Drawing.Image.FromFile(Dialogue.FileName)
                     _Control.BackImage.Tag = Dialogue.FileName
 
 
@@ -180,7 +180,7 @@ Partial Friend Class frmEditControlDefinition
             Dim Result As DialogResult = Dialogue.ShowDialog
             If Result = System.Windows.Forms.DialogResult.OK Then
                 If VelriNex.FileFunctions.VELVIVAN_CheckFileExists(Dialogue.FileName) Then
-                    _Control.BackImage = Image.FromFile(Dialogue.FileName)
+                    _Control.BackImage = System.Drawing.Image.FromFile(Dialogue.FileName)
                     Me.tbBackImageFile.Text = Dialogue.FileName
                     _Control.BackImage.Tag = Dialogue.FileName
                 End If
@@ -292,7 +292,7 @@ Partial Friend Class frmEditControlDefinition
                                         ' end.
                                         Dim stream As New System.IO.MemoryStream(b, 0, b.Length)
                                         stream.Write(b, 0, b.Length)
-                                        ImageInfo.Image = Image.FromStream(stream, True)
+                                        ImageInfo.Image = System.Drawing.Image.FromStream(stream, True)
                                     Else
                                         ImageFound = False
                                     End If
