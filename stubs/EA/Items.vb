@@ -6,13 +6,8 @@ Public Enum ObjectType
     otNone
     otElement
     otPackage
-    otConnector
-    otDiagram
     otAttribute
     otMethod
-    otTaggedValue
-    otConstraint
-    otDiagramObject
 End Enum
 
 Public Interface IDualRepository
@@ -110,11 +105,6 @@ Public Class Package
     Public ReadOnly Property Elements As Collection
         Get
             Return New Collection(R, GetType(Element), Function(e) e.PackageID = Id AndAlso e.ParentID = 0 AndAlso e.Type <> "Package", Sub(e) e.PackageID = Id)
-        End Get
-    End Property
-    Public ReadOnly Property Diagrams As Collection
-        Get
-            Return New Collection(R, GetType(Diagram), Function(d) d.PackageID = Id AndAlso d.ParentID = 0, Sub(d) d.PackageID = Id)
         End Get
     End Property
 End Class
@@ -341,11 +331,6 @@ Public Class Connector
             Return Type
         End Get
     End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otConnector
-        End Get
-    End Property
     Public ReadOnly Property TaggedValues As Collection
         Get
             Return C(GetType(ConnectorTag), "ConnectorID")
@@ -423,11 +408,6 @@ Public Class TaggedValue
     Public Property Value As String = ""
     Public Property Notes As String = ""
     Public Property ElementID As Integer
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otTaggedValue
-        End Get
-    End Property
     Friend Overrides Sub SetUp(ByVal pName As String, ByVal pValue As String)
         Name = pName : Value = pValue
     End Sub
@@ -463,17 +443,11 @@ Public Class Constraint
     Public Property Notes As String = ""
     Public Property Type As String = ""
     Public Property ParentID As Integer
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otConstraint
-        End Get
-    End Property
 End Class
 
 Public Class Diagram
     Inherits Item
     Public Property Name As String = ""
-    Public Property Type As String = ""
     Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public ReadOnly Property DiagramID As Integer
@@ -484,11 +458,6 @@ Public Class Diagram
     Public ReadOnly Property DiagramGUID As String
         Get
             Return Guid
-        End Get
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otDiagram
         End Get
     End Property
     Public ReadOnly Property DiagramObjects As Collection
@@ -508,11 +477,6 @@ Public Class DiagramObject
     Public Property top As Integer
     Public Property bottom As Integer
     Public Property Sequence As Integer
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otDiagramObject
-        End Get
-    End Property
     Friend Overrides Sub SetUp(ByVal pPosition As String, ByVal pType As String)
         For Each part As String In pPosition.Split(";"c)
             Dim kv() As String = part.Split("="c)
