@@ -313,7 +313,7 @@ Public Class Connector
     Public Property Notes As String = ""
     Public Property Type As String = ""
     Public Property Stereotype As String = ""
-    Public Property Direction As String = "Source -> Destination"
+    Public Property Direction As String = ""
     Public Property ClientID As Integer
     Public Property SupplierID As Integer
     Public ReadOnly Property ConnectorID As Integer
@@ -345,13 +345,13 @@ Public Class Attribute
     Public Property Notes As String = ""
     Public Property Type As String = ""
     Public Property Stereotype As String = ""
-    Public Property Visibility As String = "Private"
+    Public Property Visibility As String = ""
     Public Property [Default] As String = ""
     Public Property Container As String = ""
     Public Property Containment As String = ""
     Public Property Length As String = ""
-    Public Property LowerBound As String = "1"
-    Public Property UpperBound As String = "1"
+    Public Property LowerBound As String = ""
+    Public Property UpperBound As String = ""
     Public Property Precision As String = ""
     Public Property Scale As String = ""
     Public Property AllowDuplicates As Boolean
