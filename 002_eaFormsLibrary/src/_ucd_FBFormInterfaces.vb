@@ -4,6 +4,7 @@ Friend Interface I_FBForm
     Sub UpdateCD(ByVal pFD As FormDefinition)
     Property Size() As Size
     Property ClientSize() As Size
+    ReadOnly Property statusbar() As FB_StatusStrip
 End Interface
 
 Friend Interface I_CSD
