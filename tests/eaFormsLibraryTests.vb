@@ -53,7 +53,7 @@ Public Class eaFormsLibraryTests
     Private Function Dismissing(work As Action) As String
         Dim titles As String = "", t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
                                    titles &= f.Text & ";" : f.Close()
                                Next
                            End Sub
