@@ -36,7 +36,7 @@ Friend Class FG_Button
     ''' <summary>
     ''' Hides Control.Name. Only references typed as FG_Button see this value.
     ''' </summary>
-    Public Shadows Property Name As String
+    Public Shadows Property Name As String Implements I_FG_Control.Name
 
     ''' <summary>
     ''' Size passed to every note dialog.
@@ -243,7 +243,7 @@ Friend Class FG_Button
     ''' <summary>
     ''' There is nothing to write back, so this always reports success.
     ''' </summary>
-    Public Function UpdateElement() As Boolean
+    Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
         Return True
     End Function
 

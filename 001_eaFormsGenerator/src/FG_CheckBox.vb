@@ -23,7 +23,7 @@ Friend Class FG_CheckBox
 
     Public Property myCD As ControlDefinition
 
-    Public Shadows Property Name As String
+    Public Shadows Property Name As String Implements I_FG_Control.Name
 
 
     Private myPanel As FG_Panel = Nothing

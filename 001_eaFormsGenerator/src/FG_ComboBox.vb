@@ -31,7 +31,7 @@ Friend Class FG_ComboBox
 
     Public Property myAutosize As Boolean = False
 
-    Public Shadows Property Name As String
+    Public Shadows Property Name As String Implements I_FG_Control.Name
 
     Friend Sub dispose() Implements I_FG_Control.dispose
         MyBase.Dispose()

@@ -22,6 +22,7 @@ Public Class FG_Panel
         CloseAndIgnore = 2
         CloseUpdateAndLaunchEA = 3
         RequiresMandatoryInputs = 4
+        NoAction = 5
     End Enum
 
     ''' <summary>

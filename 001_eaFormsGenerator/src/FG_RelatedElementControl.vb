@@ -18,8 +18,8 @@ Friend Class FG_RelatedElementControl
 
     Private myPanel As FG_Panel = Nothing
 
-    Public Property ControlGUID As String = "" Implements I_FG_Control.ControlGUID
-    Public Property manFlag As Boolean = False Implements I_FG_Control.manFlag
+    Public Property ControlGUID As String = ""
+    Public Property manFlag As Boolean = False
     Public Property myCD As ControlDefinition = Nothing
     Public Property Name() As String Implements I_FG_Control.Name
 
@@ -173,8 +173,8 @@ Friend Class FG_RelatedElementControl
             initialFlag = True
 
             Me.lbREC.Text = "select target elements from list"
-            If FG_GUIDElementIDHelper.GUIDElementDictionary.ContainsKey(ControlGUID) Then
-                myPEID = FG_GUIDElementIDHelper.GUIDElementDictionary(ControlGUID)
+            If eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.ContainsKey(ControlGUID) Then
+                myPEID = eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary(ControlGUID)
                 If myPEID > 1 Then
 
                     myPackageElement = FG_Panel.FG_PanelRepository.GetElementByID(myPEID)
@@ -298,7 +298,7 @@ Friend Class FG_RelatedElementControl
     ''' only if it was initially unconnected, and an unchecked item is disconnected only if it was
     ''' initially connected. Items in neither list are not changed.
     ''' </summary>
-    Public Function UpdateElement() As Boolean
+    Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
 
         'this should not be used as the control is instantaneous
         Try
@@ -497,12 +497,12 @@ Friend Class FG_RelatedElementControl
                 CurrentTargetRERootPackageElement = FG_Panel.FG_PanelRepository.GetPackageByGuid(myPackageElement.ElementGUID)
 
 
-                If FG_GUIDElementIDHelper.GUIDElementDictionary.ContainsKey(ControlGUID) Then
-                    FG_GUIDElementIDHelper.GUIDElementDictionary.Remove(ControlGUID)
+                If eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.ContainsKey(ControlGUID) Then
+                    eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.Remove(ControlGUID)
                 End If
                 ' The old entry is removed first because Dictionary.Add throws on an existing key.
-                FG_GUIDElementIDHelper.GUIDElementDictionary.Add(ControlGUID, myPackageElement.ElementID)
-                My.Settings.Save()
+                eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.Add(ControlGUID, myPackageElement.ElementID)
+                eaFormsPanel.My.Settings.Save()
 
                 InitCLBChecks()
 

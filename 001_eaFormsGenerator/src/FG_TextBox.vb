@@ -15,7 +15,7 @@ Class FG_TextBox
     Implements I_FG_Control
 
     Public ManFlag As Boolean = False
-    Public Property myCD As ControlDefinition Implements I_FG_Control.Definition
+    Public Property myCD As ControlDefinition
     Public Property Name As String = "myNAME" Implements I_FG_Control.Name
     Friend Sub dispose() Implements I_FG_Control.dispose
         MyBase.Dispose()
