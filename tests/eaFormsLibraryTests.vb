@@ -132,16 +132,26 @@ Public Class eaFormsLibraryTests
     <Fact>
     Public Sub JScriptPreLoadScriptSeesRepositoryAndElement()
         Dim el = NewElement(model, "S1")
+        PririLia.VELVIVANLogForm.TracingOn = True
+        PririLia.VELVIVANLogForm.TraceLevel = PririLia.VELVIVANLogForm.VELVIVANLogLevel.Info
         Assert.True(ScriptFunctions.RunPreloadScript(r, el, "JScript" & vbCrLf &
             "function main() { Element.Alias = Repository.Models.Count + ':' + Element.Name; return Element.Alias; }"))
+        PririLia.VELVIVANLogForm.TracingOn = False
         Assert.Equal("1:Login", el.Alias)
+        ' main's result is logged
+        Dim log = Application.OpenForms.OfType(Of PririLia.VELVIVANLogForm)().Single()
+        Assert.EndsWith("my script control result = 1:Login", log.LBTrace.Items.Cast(Of String)().Last())
     End Sub
 
     <Fact>
     Public Sub VBScriptFailsWithTheControlsError()
         Dim ok As Boolean = True
+        PririLia.VELVIVANLogForm.TracingOn = True
         Assert.Equal("Script error;", Dismissing(Sub() ok = ScriptFunctions.RunPreloadScript(r, NewElement(model, ""),
             "VBScript" & vbCrLf & "Function main() : main = 1 : End Function")))
+        PririLia.VELVIVANLogForm.TracingOn = False
         Assert.False(ok)
+        Dim log = Application.OpenForms.OfType(Of PririLia.VELVIVANLogForm)().Single()
+        Assert.Contains("Description:No interpreter for 'VBScript'", log.LBTrace.Items.Cast(Of String)().Last())
     End Sub
 End Class
