@@ -38,7 +38,7 @@ Public Class eaFormsLibraryTests
     End Function
 
     Private Function Describe(fs As FS_FormStore) As String()
-        Return fs.FDs.Cast(Of FormDefinition).Select(Function(f) String.Join("|", f.Name, f.EAFormType, f.ElementType, f.isActive,
+        Return fs.FDs.Cast(Of FormDefinition).Select(Function(f) String.Join("|", f.Name, f.EAFormType, f.ElementType, f.isActive, f.Font,
             String.Join(",", f.Stereotypes.Cast(Of String)), f.PreLoadScript, String.Join(";", f.Controls.Cast(Of ControlDefinition).Select(
             Function(c) String.Join(",", c.ControlType, c.Name, c.Value, c.DefaultValue, c.x, c.y, c.width, c.height))))).ToArray()
     End Function
