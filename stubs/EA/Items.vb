@@ -6,13 +6,8 @@ Public Enum ObjectType
     otNone
     otElement
     otPackage
-    otConnector
-    otDiagram
     otAttribute
     otMethod
-    otTaggedValue
-    otConstraint
-    otDiagramObject
 End Enum
 
 Public Interface IDualRepository
@@ -74,11 +69,8 @@ End Class
 Public Class Package
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
-    Public Property [Alias] As String = ""
     Public Property StereotypeEx As String = ""
     Public Property ParentID As Integer
-    Public Property TreePos As Integer
     Public Property IsVersionControlled As Boolean
     Public ReadOnly Property PackageID As Integer
         Get
@@ -101,6 +93,10 @@ Public Class Package
             Return R.Find(Of Element)(Function(e) e.Guid = Guid AndAlso Guid <> "")
         End Get
     End Property
+    ' The code assigns a Package where it holds an Element; as in EA, that cast fails when it runs.
+    Public Shared Narrowing Operator CType(ByVal p As Package) As Element
+        Throw New InvalidCastException
+    End Operator
     Public ReadOnly Property Packages As Collection
         Get
             Return C(GetType(Package), "ParentID")
@@ -109,11 +105,6 @@ Public Class Package
     Public ReadOnly Property Elements As Collection
         Get
             Return New Collection(R, GetType(Element), Function(e) e.PackageID = Id AndAlso e.ParentID = 0 AndAlso e.Type <> "Package", Sub(e) e.PackageID = Id)
-        End Get
-    End Property
-    Public ReadOnly Property Diagrams As Collection
-        Get
-            Return New Collection(R, GetType(Diagram), Function(d) d.PackageID = Id AndAlso d.ParentID = 0, Sub(d) d.PackageID = Id)
         End Get
     End Property
 End Class
@@ -144,7 +135,6 @@ Public Class Element
     Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public Property TreePos As Integer
-    Public Property ClassifierID As Integer
     Public ReadOnly Property ElementID As Integer
         Get
             Return Id
@@ -323,7 +313,7 @@ Public Class Connector
     Public Property Notes As String = ""
     Public Property Type As String = ""
     Public Property Stereotype As String = ""
-    Public Property Direction As String = "Source -> Destination"
+    Public Property Direction As String = ""
     Public Property ClientID As Integer
     Public Property SupplierID As Integer
     Public ReadOnly Property ConnectorID As Integer
@@ -341,11 +331,6 @@ Public Class Connector
             Return Type
         End Get
     End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otConnector
-        End Get
-    End Property
     Public ReadOnly Property TaggedValues As Collection
         Get
             Return C(GetType(ConnectorTag), "ConnectorID")
@@ -360,13 +345,13 @@ Public Class Attribute
     Public Property Notes As String = ""
     Public Property Type As String = ""
     Public Property Stereotype As String = ""
-    Public Property Visibility As String = "Private"
+    Public Property Visibility As String = ""
     Public Property [Default] As String = ""
     Public Property Container As String = ""
     Public Property Containment As String = ""
     Public Property Length As String = ""
-    Public Property LowerBound As String = "1"
-    Public Property UpperBound As String = "1"
+    Public Property LowerBound As String = ""
+    Public Property UpperBound As String = ""
     Public Property Precision As String = ""
     Public Property Scale As String = ""
     Public Property AllowDuplicates As Boolean
@@ -378,15 +363,11 @@ Public Class Attribute
     Public Property IsStatic As Boolean
     Public Property Pos As Integer
     Public Property ParentID As Integer
-    Public Property ClassifierID As Integer
+    Public Property ClassifiedID As Integer
+    Public Property SubsettedProperty As String = ""
     Public ReadOnly Property AttributeID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public ReadOnly Property AttributeGUID As String
-        Get
-            Return Guid
         End Get
     End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
@@ -406,16 +387,11 @@ Public Class Method
     Public Property Name As String = ""
     Public Property Notes As String = ""
     Public Property Stereotype As String = ""
-    Public Property ReturnType As String = ""
+    Public Property Type As String = ""
     Public Property ParentID As Integer
     Public ReadOnly Property MethodID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public ReadOnly Property MethodGUID As String
-        Get
-            Return Guid
         End Get
     End Property
     Public Overrides ReadOnly Property ObjectType As ObjectType
@@ -423,9 +399,6 @@ Public Class Method
             Return ObjectType.otMethod
         End Get
     End Property
-    Friend Overrides Sub SetUp(ByVal pName As String, ByVal pType As String)
-        Name = pName : ReturnType = pType
-    End Sub
 End Class
 
 ''' <summary>A tagged value of an element; AddNew(name, value).</summary>
@@ -435,21 +408,6 @@ Public Class TaggedValue
     Public Property Value As String = ""
     Public Property Notes As String = ""
     Public Property ElementID As Integer
-    Public ReadOnly Property PropertyID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
-    Public ReadOnly Property PropertyGUID As String
-        Get
-            Return Guid
-        End Get
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otTaggedValue
-        End Get
-    End Property
     Friend Overrides Sub SetUp(ByVal pName As String, ByVal pValue As String)
         Name = pName : Value = pValue
     End Sub
@@ -465,11 +423,6 @@ Public Class ConnectorTag
             ElementID = value
         End Set
     End Property
-    Public ReadOnly Property TagID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
 End Class
 
 Public Class AttributeTag
@@ -482,11 +435,6 @@ Public Class AttributeTag
             ElementID = value
         End Set
     End Property
-    Public ReadOnly Property TagID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
 End Class
 
 Public Class Constraint
@@ -494,21 +442,12 @@ Public Class Constraint
     Public Property Name As String = ""
     Public Property Notes As String = ""
     Public Property Type As String = ""
-    Public Property Status As String = ""
     Public Property ParentID As Integer
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otConstraint
-        End Get
-    End Property
 End Class
 
 Public Class Diagram
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
-    Public Property Type As String = ""
-    Public Property Stereotype As String = ""
     Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public ReadOnly Property DiagramID As Integer
@@ -519,11 +458,6 @@ Public Class Diagram
     Public ReadOnly Property DiagramGUID As String
         Get
             Return Guid
-        End Get
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otDiagram
         End Get
     End Property
     Public ReadOnly Property DiagramObjects As Collection
@@ -543,16 +477,6 @@ Public Class DiagramObject
     Public Property top As Integer
     Public Property bottom As Integer
     Public Property Sequence As Integer
-    Public ReadOnly Property InstanceID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otDiagramObject
-        End Get
-    End Property
     Friend Overrides Sub SetUp(ByVal pPosition As String, ByVal pType As String)
         For Each part As String In pPosition.Split(";"c)
             Dim kv() As String = part.Split("="c)
@@ -571,7 +495,6 @@ End Class
 Public Class Author
     Inherits Item
     Public Property Name As String = ""
-    Public Property Notes As String = ""
 End Class
 
 Public Class PropertyType
