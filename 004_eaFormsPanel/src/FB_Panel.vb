@@ -544,7 +544,7 @@ Friend Class FB_Panel
 
             ' Need to prompt as well for control values to be added
             If pPrompt Then
-                Dim myResult As DialogResult = DialogResult.Ignore
+                Dim myResult As DialogResult = Windows.Forms.DialogResult.Ignore
                 Select Case pControlStereotype
                     Case "eaformsbutton"
                         Dim myForm As New frmSetButtonAction(FP_Repository, FP_FormDefinition, myNewControlDefinition, pListOfFDNames)
@@ -604,7 +604,7 @@ Friend Class FB_Panel
 
                 ' Only Cancel discards the new definition. OK, Ignore (left for an unknown
                 ' type, where no dialog opens) or any other result adds it.
-                If myResult = DialogResult.Cancel Then
+                If myResult = Windows.Forms.DialogResult.Cancel Then
                     Return Nothing ' Do not save input, exit
                 End If
 
@@ -656,10 +656,10 @@ Friend Class FB_Panel
             myForm.BringToFront()
             Dim myResult As DialogResult = myForm.ShowDialog()
 
-            If myResult = DialogResult.Cancel Then Return False ' Do not save input, exit
+            If myResult = Windows.Forms.DialogResult.Cancel Then Return False ' Do not save input, exit
 
             ' Results other than OK and Cancel return False without adding anything.
-            If myResult = DialogResult.OK Then
+            If myResult = Windows.Forms.DialogResult.OK Then
                 ' Add the label
                 Dim myNewControlDefinition As New eaFormsLibrary.ControlDefinition("eaformslabel", _
                                                         myForm.labelname, "", "", "", pX, pY, 100, 20)

@@ -263,7 +263,7 @@ Friend Class eafCheckBox
         End Try
     End Sub
 
-    Public Overrides Sub Refresh()
+    Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
         MyBase.Refresh()
     End Sub
 

@@ -234,7 +234,7 @@ Friend Class eafLabel
         End Try
     End Sub
 
-    Public Overrides Sub Refresh()
+    Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
         MyBase.Refresh()
     End Sub
 

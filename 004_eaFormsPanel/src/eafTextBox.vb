@@ -266,7 +266,7 @@ Friend Class eafTextBox
         Me.myText = Text
     End Sub
 
-    Public Overrides Sub Refresh()
+    Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
         MyBase.Refresh()
 
     End Sub

@@ -250,7 +250,7 @@ Friend Class eafbutton
         End Try
     End Sub
     '_____________________________________________________________________
-    Public Overrides Sub Refresh()
+    Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
         MyBase.Refresh()
 
     End Sub
@@ -289,6 +289,6 @@ Friend Class eafbutton
     ''' </summary>
     Protected Overrides Sub SetBoundsCore(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal specified As BoundsSpecified)
         MyBase.SetBoundsCore(x, y, width, height, specified)
-        MyBase.Location = New System.Drawing.Point(x, y)
+        If MyBase.Location <> New System.Drawing.Point(x, y) Then MyBase.Location = New System.Drawing.Point(x, y)
     End Sub
 End Class

@@ -94,6 +94,150 @@ Partial Public Class RMCH
         End Try
     End Sub
 
+    Private Sub AlignLeft_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(r.Left, c.Top))
+    End Sub
+
+    Private Sub AlignRight_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(r.Right - c.Width, c.Top))
+    End Sub
+
+    Private Sub AlignTop_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(c.Left, r.Top))
+    End Sub
+
+    Private Sub AlignBottom_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(c.Left, r.Bottom - c.Height))
+    End Sub
+
+    ''' <summary>
+    ''' Moves the controls sideways so their centres stand on the reference control's vertical
+    ''' centre line.
+    ''' </summary>
+    Private Sub AlignCentresHorizontally_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(r.Left + (r.Width - c.Width) \ 2, c.Top))
+    End Sub
+
+    ''' <summary>
+    ''' Moves the controls up or down so their centres stand on the reference control's horizontal
+    ''' centre line.
+    ''' </summary>
+    Private Sub AlignCentresVertically_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        alignSelectedControls(Function(c, r) New Point(c.Left, r.Top + (r.Height - c.Height) \ 2))
+    End Sub
+
+    Private Sub SpaceHorizontally_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        spaceSelectedControls(True)
+    End Sub
+
+    Private Sub SpaceVertically_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        spaceSelectedControls(False)
+    End Sub
+
+    ''' <summary>
+    ''' Returns the selected controls and, in pReference, the last selected one (the first if none
+    ''' holds the panel's last-selected handle). As in SameWidth_Click, LastControls is cleared and
+    ''' takes the old bounds of every selected control, for undo.
+    ''' </summary>
+    Private Function getSelectedControls(ByRef pReference As Control) As List(Of Control)
+        Dim lSelected As New List(Of Control)
+        pReference = Nothing
+        myPanel.LastControls.Clear()
+        For Each c As Control In myPanel.Controls
+            If isValidControlSenderSelected(c) Then
+                lSelected.Add(c)
+                myPanel.LastControls.Add(c.Handle, New ControlInfo(c.Handle, c.Left, c.Top, c.Height, c.Width))
+                If c.Handle.ToInt64 = myPanel.HandleOfLastSelectedControl Then pReference = c
+            End If
+        Next
+        If pReference Is Nothing AndAlso lSelected.Count > 0 Then pReference = lSelected(0)
+        Return lSelected
+    End Function
+
+    ''' <summary>
+    ''' Moves each selected control, and its definition, to the point pLocation gives from the
+    ''' control and the reference control.
+    ''' </summary>
+    Private Sub alignSelectedControls(ByVal pLocation As Func(Of Control, Control, Point))
+        Try
+            If myPanel Is Nothing Then Return
+            Dim lReference As Control = Nothing
+            For Each c As Control In getSelectedControls(lReference)
+                setControlLocation(c, pLocation(c, lReference))
+            Next
+        Catch ex As Exception
+            reportException("RMC FormEditFunctions - align exception ", ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Leaves the first and the last selected control (along x or y) where they are and puts equal
+    ''' gaps between all of them.
+    ''' </summary>
+    Private Sub spaceSelectedControls(ByVal pHorizontally As Boolean)
+        Try
+            If myPanel Is Nothing Then Return
+            Dim lStart As Func(Of Control, Integer) = Function(c) If(pHorizontally, c.Left, c.Top)
+            Dim lSize As Func(Of Control, Integer) = Function(c) If(pHorizontally, c.Width, c.Height)
+            Dim lSelected As List(Of Control) = getSelectedControls(Nothing)
+            If lSelected.Count < 3 Then Return
+            lSelected.Sort(Function(a, b) lStart(a).CompareTo(lStart(b)))
+            Dim lLast As Control = lSelected(lSelected.Count - 1)
+            Dim lPos As Integer = lStart(lSelected(0))
+            Dim lFree As Integer = lStart(lLast) + lSize(lLast) - lPos - lSelected.Sum(lSize)
+            For i As Integer = 0 To lSelected.Count - 1
+                Dim c As Control = lSelected(i)
+                Dim p As Integer = lPos + lFree * i \ (lSelected.Count - 1)
+                setControlLocation(c, If(pHorizontally, New Point(p, c.Top), New Point(c.Left, p)))
+                lPos += lSize(c)
+            Next
+        Catch ex As Exception
+            reportException("RMC FormEditFunctions - space exception ", ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub setControlLocation(ByVal c As Control, ByVal pLocation As Point)
+        c.Location = pLocation
+        CType(c, I_FB_Control).myCD.x = pLocation.X
+        CType(c, I_FB_Control).myCD.y = pLocation.Y
+    End Sub
+
+    ''' <summary>
+    ''' Puts the edited definition's position and size, raised to the type's minimum size, on the
+    ''' control. The sender is the menu item, so the control is the one this RMCH serves.
+    ''' </summary>
+    Private Sub updateControlGeometry(ByVal sender As Object, ByVal pCD As ControlDefinition)
+        Try
+            pCD.width = Geometry.getControlWidth(ourRMCHControl, pCD.width)
+            pCD.height = Geometry.getControlHeight(ourRMCHControl, pCD.height)
+            ourRMCHControl.SetBounds(pCD.x, pCD.y, pCD.width, pCD.height)
+        Catch ex As Exception
+            reportException("RMC updateControlGeometry - exception", ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds a copy of the control's definition to the form definition, 10 pixels down and right
+    ''' of the original, with the next control ID, and redraws the panel.
+    ''' </summary>
+    Private Sub menuItemCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Dim c As I_FB_Control = CType(ourRMCHControl, I_FB_Control)
+            If c.myCD Is Nothing Then
+                reportAppError("No control definition found for control")
+                Return
+            End If
+            Dim lCopy As New ControlDefinition(c.myCD)
+            lCopy.x += 10
+            lCopy.y += 10
+            lCopy.FormID = myPanel.FP_FormDefinition.sessionID
+            lCopy.ControlID = myPanel.FP_FormDefinition.Controls.Count + 1
+            If AddCD2CurrentFD(lCopy) Then myPanel.adviseCDUpdateAndRefreshPanel(lCopy.FormID)
+        Catch ex As Exception
+            reportException("RMC menuItemCopy_Click - exception", ex.ToString)
+        End Try
+    End Sub
+
 #End Region
 
 #Region "CIXX features"
