@@ -341,7 +341,7 @@ Public Class FG_Panel
                     ' created.
                     Try
                         Dim MyTextBox1 As FG_TextBox
-                        MyTextBox1 = New FG_TextBox(Me, MyControlDef, _Tooltip, Nothing)
+                        MyTextBox1 = New FG_TextBox(Me, MyControlDef, _Tooltip, FG_Controller.FG_ConfiguredPrograms)
                         If MyTextBox1 IsNot Nothing Then
                             Me.Controls.Add(MyTextBox1)
                         End If

@@ -71,6 +71,7 @@ Class FG_TextBox
             ' The element name is kept on one line; every other field allows several lines.
             If pCD.Value = "element.Name" Then Me.Multiline = False
             MyBase.Name = pCD.Name
+            Name = pCD.Name
             ManFlag = pCD.Mandatory
 
             ' Only types 1 and 2 load a value; any other type leaves the box empty.
