@@ -38,7 +38,7 @@ Public Class eaFormsLibraryTests
     End Function
 
     Private Function Describe(fs As FS_FormStore) As String()
-        Return fs.FDs.Cast(Of FormDefinition).Select(Function(f) String.Join("|", f.Name, f.EAFormType, f.ElementType, f.isActive,
+        Return fs.FDs.Cast(Of FormDefinition).Select(Function(f) String.Join("|", f.Name, f.EAFormType, f.ElementType, f.isActive, f.Font,
             String.Join(",", f.Stereotypes.Cast(Of String)), f.PreLoadScript, String.Join(";", f.Controls.Cast(Of ControlDefinition).Select(
             Function(c) String.Join(",", c.ControlType, c.Name, c.Value, c.DefaultValue, c.x, c.y, c.width, c.height))))).ToArray()
     End Function
@@ -53,7 +53,7 @@ Public Class eaFormsLibraryTests
     Private Function Dismissing(work As Action) As String
         Dim titles As String = "", t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
                                    titles &= f.Text & ";" : f.Close()
                                Next
                            End Sub
@@ -132,16 +132,26 @@ Public Class eaFormsLibraryTests
     <Fact>
     Public Sub JScriptPreLoadScriptSeesRepositoryAndElement()
         Dim el = NewElement(model, "S1")
+        PririLia.VELVIVANLogForm.TracingOn = True
+        PririLia.VELVIVANLogForm.TraceLevel = PririLia.VELVIVANLogForm.VELVIVANLogLevel.Info
         Assert.True(ScriptFunctions.RunPreloadScript(r, el, "JScript" & vbCrLf &
             "function main() { Element.Alias = Repository.Models.Count + ':' + Element.Name; return Element.Alias; }"))
+        PririLia.VELVIVANLogForm.TracingOn = False
         Assert.Equal("1:Login", el.Alias)
+        ' main's result is logged
+        Dim log = Application.OpenForms.OfType(Of PririLia.VELVIVANLogForm)().Single()
+        Assert.EndsWith("my script control result = 1:Login", log.LBTrace.Items.Cast(Of String)().Last())
     End Sub
 
     <Fact>
     Public Sub VBScriptFailsWithTheControlsError()
         Dim ok As Boolean = True
+        PririLia.VELVIVANLogForm.TracingOn = True
         Assert.Equal("Script error;", Dismissing(Sub() ok = ScriptFunctions.RunPreloadScript(r, NewElement(model, ""),
             "VBScript" & vbCrLf & "Function main() : main = 1 : End Function")))
+        PririLia.VELVIVANLogForm.TracingOn = False
         Assert.False(ok)
+        Dim log = Application.OpenForms.OfType(Of PririLia.VELVIVANLogForm)().Single()
+        Assert.Contains("Description:No interpreter for 'VBScript'", log.LBTrace.Items.Cast(Of String)().Last())
     End Sub
 End Class
