@@ -62,6 +62,17 @@ Public Class eaFormsPanelTests
     End Sub
 
     <Fact>
+    Public Sub ButtonActionDialogFillsTheActionAndNextForm()
+        Dim cd As New ControlDefinition("eaformsbutton", "Data source", "", "", "", 0, 0, 50, 20)
+        Dim f As New frmSetButtonAction(New EA.Repository, New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}, cd, {"Form A"})
+        f.Show()
+        f.cbButtonAction.SelectedItem = "Next Form"
+        f.cbFormNames.SelectedItem = "Form A"
+        f.btAdd.PerformClick()
+        Assert.Equal({"Next Form", "Next Form", "Form A", DialogResult.OK.ToString}, {cd.Value, cd.Text, cd.NextPlace, f.DialogResult.ToString})
+    End Sub
+
+    <Fact>
     Public Sub MoveAndResizeThroughRMCHLandInTheDefinition()
         Dim p As FB_Panel = PanelWithTwo(New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"})
         Dim t As eafTextBox = p.Controls.OfType(Of eafTextBox).Single
