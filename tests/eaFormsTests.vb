@@ -4,13 +4,14 @@ Imports Xunit
 
 ' The add-in as EA drives it through its entry class, in the licence's Lite mode (no key).
 Public Class eaFormsTests
+    Private Shared ReadOnly Settings As Global.eaForms.My.MySettings = Global.eaForms.My.MySettings.Default
     Private r As New EA.Repository
     Private addIn As New eaFormsAddIn
     Private customer As EA.Element
 
     Public Sub New()
-        My.MySettings.Default.InfoWarning1 = False
-        My.MySettings.Default.CryptoKey = ""
+        Settings.InfoWarning1 = False
+        Settings.CryptoKey = ""
         Dim model As EA.Package = r.Models.AddNew("Model", "") : model.Update()
         Dim package As EA.Package = model.Packages.AddNew("Orders", "") : package.Update()
         customer = package.Elements.AddNew("Customer", "Class") : customer.Update()
@@ -45,7 +46,7 @@ Public Class eaFormsTests
 
     <Fact>
     Public Sub EditElementPropertiesOpensTheGenericForm()
-        My.MySettings.Default.TabAsDefault = False
+        Settings.TabAsDefault = False
         addIn.EA_OnContextItemChanged(r, customer.ElementGUID, EA.ObjectType.otElement)
         Dim shown As String = ""
         Dim t As New Timer With {.Interval = 300}
@@ -57,34 +58,34 @@ Public Class eaFormsTests
         t.Start()
         addIn.EA_MenuClick(r, "MainMenu", "-&eaForms", "Edit Element Properties")
         t.Stop()
-        Assert.Contains("Customer", shown)
+        Assert.Equal("Generic", shown)
     End Sub
 
     <Fact>
     Public Sub DoubleClickIsLeftToEAWithoutIntercept()
-        My.MySettings.Default.Intercept = False
+        Settings.Intercept = False
         Assert.False(addIn.EA_OnContextItemDoubleClicked(r, customer.ElementGUID, EA.ObjectType.otElement))
-        My.MySettings.Default.Intercept = True
+        Settings.Intercept = True
     End Sub
 
     <Fact>
     Public Sub ConfigurationFileAppliesSettingsAndPasswordsWhenNewer()
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllLines(file, {"DATE{2099010100}", "US{tab:true}", "US{generic:false}", "GP{RTPW-1}"})
-        My.MySettings.Default.ConfigurationFile = file
-        My.MySettings.Default.LastConfigurationFileDate = 0
-        My.MySettings.Default.TabAsDefault = False
+        Settings.ConfigurationFile = file
+        Settings.LastConfigurationFileDate = 0
+        Settings.TabAsDefault = False
         addIn.EA_Connect(r)
-        Assert.True(My.MySettings.Default.TabAsDefault)
-        Assert.False(My.MySettings.Default.EnableGeneric)
-        Assert.Contains("RTPW-1", My.MySettings.Default.RTPWs.Cast(Of String))
+        Assert.True(Settings.TabAsDefault)
+        Assert.False(Settings.EnableGeneric)
+        Assert.Contains("RTPW-1", Settings.RTPWs.Cast(Of String))
         ' Not newer than the one applied: nothing changes.
-        My.MySettings.Default.TabAsDefault = False
+        Settings.TabAsDefault = False
         addIn.EA_Connect(r)
-        Assert.False(My.MySettings.Default.TabAsDefault)
-        My.MySettings.Default.ConfigurationFile = ""
-        My.MySettings.Default.EnableGeneric = True
-        My.MySettings.Default.RTPWs.Remove("RTPW-1")
+        Assert.False(Settings.TabAsDefault)
+        Settings.ConfigurationFile = ""
+        Settings.EnableGeneric = True
+        Settings.RTPWs.Remove("RTPW-1")
         IO.File.Delete(file)
     End Sub
 
@@ -93,13 +94,14 @@ Public Class eaFormsTests
         Dim screen As New frmSettings
         CType(screen.settingControl("Autoload"), CheckBox).Checked = False
         screen.tbPrograms.Text = "txt|gedit" & vbCrLf & "*|xdg-open"
+        screen.Show()
         screen.btSave.PerformClick()
-        My.MySettings.Default.Reload()
-        Assert.False(My.MySettings.Default.Autoload)
-        configuredPrograms.Load(My.MySettings.Default.configuredProgramsDictionary)
+        Settings.Reload()
+        Assert.False(Settings.Autoload)
+        configuredPrograms.Load(Settings.configuredProgramsDictionary)
         Assert.Equal("xdg-open", configuredPrograms("*"))
-        My.MySettings.Default.Autoload = True
-        My.MySettings.Default.configuredProgramsDictionary = ""
-        My.MySettings.Default.Save()
+        Settings.Autoload = True
+        Settings.configuredProgramsDictionary = ""
+        Settings.Save()
     End Sub
 End Class

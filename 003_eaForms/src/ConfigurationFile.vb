@@ -79,7 +79,7 @@ Friend Class ConfigurationFile
                     parts = s.Split("{"c)
                     If parts.Length > 1 Then
                         If parts(1).Length > 1 Then
-                            parts(1) = Left(parts(1), parts(1).Length - 1)
+                            parts(1) = Strings.Left(parts(1), parts(1).Length - 1)
                         End If
                         Select Case parts(0)
                             Case "DATE"
@@ -95,7 +95,7 @@ Friend Class ConfigurationFile
                     parts = s.Split("{"c)
                     If parts.Length > 1 Then
                         If parts(1).Length > 1 Then
-                            parts(1) = Left(parts(1), parts(1).Length - 1)
+                            parts(1) = Strings.Left(parts(1), parts(1).Length - 1)
                         End If
                         Select Case parts(0)
                             Case "GP"
@@ -139,7 +139,7 @@ Friend Class ConfigurationFile
     Public Function GetConfigurationFile(ByVal ConfigurationFileName As String) As ArrayList
         Dim myArray As New ArrayList
         Try
-            If Left(ConfigurationFileName, Len(cHttp)) = cHttp Then
+            If Strings.Left(ConfigurationFileName, Len(cHttp)) = cHttp Then
                 Dim myApplicationData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
                 Dim myEABase As String = myApplicationData & "\DorviBex\eaForms\"
                 If Not Directory.Exists(myEABase) Then
@@ -234,7 +234,7 @@ Friend Class ConfigurationFile
                     End If
                     Dim mySharedImportLocation As String = ""
                     mySharedImportLocation = myEABase & mFilename
-                    If Left(mdg, Len(cHttp)) = cHttp Then
+                    If Strings.Left(mdg, Len(cHttp)) = cHttp Then
                         Dim mdgWebClient = New System.Net.WebClient
                         If File.Exists(mySharedImportLocation) Then
                             Dim backupFilename As String = myEABase & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & mFilename
@@ -311,8 +311,8 @@ Friend Class ConfigurationFile
                     preference = preference.Trim
                     Dim index As Integer = InStr(preference, ":")
                     If index > 0 Then
-                        settingName = Left(preference, index - 1)
-                        settingValue = Right(preference, preference.Length - index)
+                        settingName = Strings.Left(preference, index - 1)
+                        settingValue = Strings.Right(preference, preference.Length - index)
                         settingName = settingName.ToLower
                         Select Case settingName
                             Case cSettingEnabled
@@ -384,13 +384,13 @@ Friend Class ConfigurationFile
         Try
             pName = pName.Trim()
             Dim varName As String = ""
-            Dim startWith As String = Left(pName, 1)
+            Dim startWith As String = Strings.Left(pName, 1)
             If startWith = "%" Then
-                Dim parts As String = Right(pName, pName.Length - 1)
+                Dim parts As String = Strings.Right(pName, pName.Length - 1)
                 Dim index As Integer = InStr(parts, "%")
                 If index > 0 Then
-                    varName = Left(parts, index - 1)
-                    pName = Right(parts, parts.Length - index)
+                    varName = Strings.Left(parts, index - 1)
+                    pName = Strings.Right(parts, parts.Length - index)
                     If varName <> "" Then
                         Dim myExpanded As String = System.Environment.GetEnvironmentVariable(varName)
                         pName = myExpanded & pName
@@ -426,7 +426,7 @@ Friend Class ConfigurationFile
                     Exit Sub
                 End If
 
-                If Left(FDFileName, Len(cHttp)) = cHttp Then
+                If Strings.Left(FDFileName, Len(cHttp)) = cHttp Then
                     Dim backupFilename As String = ""
                     If File.Exists(myImportLoc) Then
                         backupFilename = myEABase & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & myFDName

@@ -690,7 +690,7 @@ Public Class frmSystemCheck
     ''' </summary>
     Private Sub btClrRE_Click(sender As Object, e As System.EventArgs) Handles btClrRE.Click
         Try
-            eaFormsGenerator.FG_GUIDElementIDHelper.GUIDElementDictionary.Clear()
+            eaFormsPanel.RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.Clear()
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString)
         End Try

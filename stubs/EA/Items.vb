@@ -8,6 +8,8 @@ Public Enum ObjectType
     otPackage
     otAttribute
     otMethod
+    otConnector
+    otDiagram
 End Enum
 
 Public Interface IDualRepository
@@ -130,6 +132,7 @@ Public Class Element
     Public Property Gentype As String = ""
     Public Property Tag As String = ""
     Public Property Locked As Boolean
+    Public Property IsComposite As Boolean
     Public Property Created As Date = Now
     Public Property Modified As Date = Now
     Public Property PackageID As Integer
