@@ -1,0 +1,100 @@
+Imports System.IO
+Imports System.Collections.Specialized
+Imports eaFormsLibrary
+Imports eaFormsManager
+Imports eaFormsPanel
+Imports RalnoRo
+Imports Xunit
+
+' No licence key gives Lite, and FB_Controller then opens no library window, so FM1 is driven
+' here through the members FB_Controller calls and those its buttons call.
+Public Class eaFormsManagerTests
+
+    Private Shared Function newManager(pDesignerFile As String, Optional pPassword As String = "rt-pw") As FM1
+        Dim settings As New FB_Settings With {.DesignerFDFilename = pDesignerFile, .WarnBeforeDelete = False}
+        settings.RTPWs.Add(pPassword)
+        Dim fm As New FM1
+        fm.setupInfo(Nothing, settings, New LicenceFunctions)
+        fm.Refreshlist(0)
+        Return fm
+    End Function
+
+    Private Shared Function newForm(fm As FM1, pName As String) As FormDefinition
+        Dim fd As New FormDefinition With {.Name = pName, .ElementType = "Class"}
+        Return fm.addNewForm(fd)
+    End Function
+
+    Private Shared Function rows(fm As FM1) As String
+        Return String.Join(";", fm.lvFDs.Items.Cast(Of ListViewItem).Select(
+            Function(i) String.Join(",", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))))
+    End Function
+
+    <Fact>
+    Public Sub NewFormsAreListedSavedAndLoadedBack()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = newManager("")
+        Assert.Equal(4, newForm(fm, "Order").Controls.Count)
+        newForm(fm, "Invoice").Stereotypes.Add("doc")
+        fm.Refreshlist(0)
+        Assert.Equal("Order,Class,<All>,No;Invoice,Class,doc,No", rows(fm))
+
+        Dim raised As String = ""
+        AddHandler fm.RefreshDesignerFileName, Sub(f) raised = f
+        Assert.Equal(file, fm.saveLibrary(file, False))
+        Assert.Equal(file, raised)
+        newForm(fm, "Extra")
+        fm.loadLibrary(file, False)
+        Assert.Equal("Order,Class,<All>,No;Invoice,Class,doc,No", rows(fm))
+        Assert.Equal(rows(fm), rows(newManager(file)))
+    End Sub
+
+    <Theory>
+    <InlineData(".xml")>
+    <InlineData(".eafd")>
+    Public Sub ExportForRunTimeIsLoadedByARunTimeStoreWithThePassword(ext As String)
+        Dim file As String = Path.GetTempFileName() & ext
+        Dim fm As FM1 = newManager("")
+        fm.FormStore.setFDActive(newForm(fm, "Active"))
+        newForm(fm, "Inactive")
+        Dim raised As String = ""
+        AddHandler fm.RefreshRTFileName, Sub(f) raised = f
+        Assert.Equal(file, fm.exportForRunTime(file))
+        Assert.Equal(file, raised)
+
+        Dim rt As New FS_FormStore(LicenceFunctions.operatingmode.eaFormRT_issued, New StringCollection From {"rt-pw"}, Nothing)
+        Assert.Equal(file, rt.LoadFDs(file))
+        Assert.Equal("Active", String.Join(",", rt.getListOfFDs().ToArray()))
+        Dim other As New FS_FormStore(LicenceFunctions.operatingmode.eaFormRT_issued, New StringCollection From {"other"}, Nothing)
+        other.LoadFDs(file)
+        Assert.Empty(other.FDs())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheForm()
+        Dim fm As FM1 = newManager("")
+        Dim fd As FormDefinition = newForm(fm, "Gone")
+        newForm(fm, "Kept")
+        Assert.True(fm.deleteFD(fd))
+        Assert.Equal("Kept", String.Join(",", fm.FormStore.getListOfFDs().ToArray()))
+        Assert.Equal(1, fm.lvFDs.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DesignShowsTheControlsAndKeepsAMove()
+        Dim fm As FM1 = newManager("")
+        Dim fd As FormDefinition = newForm(fm, "Drawn")
+        Dim frm As FB_Form = fm.designFD(fd)
+        Try
+            Dim panel As FB_Panel = frm.Controls.OfType(Of FB_Panel).Single()
+            Assert.Equal(fd.Controls.Count, panel.Controls.Count)
+            Dim c As Control = panel.Controls(0)
+            c.Location = New Point(33, 44)
+            frm.SetRedrawFormFlag()
+            Dim cd As ControlDefinition = CType(c, I_FB_Control).myCD
+            Assert.Equal({33, 44}, {cd.x, cd.y})
+            Assert.Contains(cd, fd.Controls.Cast(Of ControlDefinition))
+        Finally
+            frm.closeMe()
+        End Try
+    End Sub
+End Class
