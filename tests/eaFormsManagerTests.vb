@@ -30,6 +30,17 @@ Public Class eaFormsManagerTests
     End Function
 
     <Fact>
+    Public Sub WithoutAKeyTheControllerOpensNoLibraryWindow()
+        Dim repo As New EA.Repository
+        Assert.NotNull(FB_Controller.getFBController(repo, New LicenceFunctions, New FB_Settings, Nothing))
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text = "eaForms design library")
+        ' The window FB_Controller asks for in developing mode is made from FM1's full name.
+        Dim fm As Object = repo.AddWindow("eaForms design library", "eaFormsManager.FM1")
+        Assert.IsType(Of FM1)(fm)
+        CType(fm, Control).FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub NewFormsAreListedSavedAndLoadedBack()
         Dim file As String = Path.GetTempFileName()
         Dim fm As FM1 = newManager("")

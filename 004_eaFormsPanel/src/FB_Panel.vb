@@ -999,6 +999,8 @@ Friend Class FB_Panel
 #End Region
 
 #Region "Menu item Edit Form"
+    ''' <summary>The definition's name or target may have changed, so its list must be redrawn.</summary>
+    Friend Event FormUpdatedListEvent(ByVal pFD As eaFormsLibrary.FormDefinition)
     Private Sub menuItemEdit_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
             ' Colours, parent size and redraw are applied only when editFD returns True.
@@ -1013,6 +1015,7 @@ Friend Class FB_Panel
 
                 ' Advise the cd object of the update needed - there is a method attached to this form
                 Call adviseCDUpdateAndRefreshPanel(FP_FormDefinition)
+                RaiseEvent FormUpdatedListEvent(FP_FormDefinition)
 
             End If
 

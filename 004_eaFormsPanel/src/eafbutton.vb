@@ -283,12 +283,17 @@ Friend Class eafbutton
         End Try
     End Sub
 
+    Private inBounds As Boolean
     ''' <summary>
     ''' Re-applies x and y through Location after the base call, so the control ends at the
     ''' point passed in.
     ''' </summary>
     Protected Overrides Sub SetBoundsCore(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal specified As BoundsSpecified)
         MyBase.SetBoundsCore(x, y, width, height, specified)
+        ' Under Mono the layout this move starts comes back here; the flag ends the loop.
+        If inBounds Then Exit Sub
+        inBounds = True
         MyBase.Location = New System.Drawing.Point(x, y)
+        inBounds = False
     End Sub
 End Class

@@ -18,7 +18,7 @@ Friend Class FB_Form
     Implements I_FBForm
 
     Shared _FBD_EARepository As EA.Repository
-    Private _FBD_FormNames As ArrayList
+    Private _FBD_FormNames As List(Of String)
 
     ''' <summary>
     ''' Resource name is the default namespace followed by the file name.
@@ -36,6 +36,11 @@ Friend Class FB_Form
 
     Friend WithEvents FormUpdatedListEvent As FB_Panel
     Friend statusbar As FB_StatusStrip
+    Private ReadOnly Property I_FBForm_statusbar As FB_StatusStrip Implements I_FBForm.statusbar
+        Get
+            Return statusbar
+        End Get
+    End Property
     Public ssh As Integer = 0
 
     Friend redrawFlag As Boolean = False
@@ -43,7 +48,7 @@ Friend Class FB_Form
     '**************************************************************************
     ' Name: Form.Size
     '**************************************************************************
-    Public Overloads Property Size() As System.Drawing.Size
+    Public Overloads Property Size() As System.Drawing.Size Implements I_FBForm.Size
         Set(ByVal value As System.Drawing.Size)
             MyBase.Size = value
         End Set
@@ -55,7 +60,7 @@ Friend Class FB_Form
     '**************************************************************************
     ' Name: Form.ClientSize
     '**************************************************************************
-    Public Overloads Property ClientSize() As System.Drawing.Size
+    Public Overloads Property ClientSize() As System.Drawing.Size Implements I_FBForm.ClientSize
         Set(ByVal value As System.Drawing.Size)
             MyBase.ClientSize = value
         End Set
@@ -163,7 +168,7 @@ Friend Class FB_Form
             AutoScroll = True
 
             'init form names
-            _FBD_FormNames = pFormNames
+            _FBD_FormNames = pFormNames.Cast(Of String).ToList
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
@@ -259,7 +264,7 @@ Friend Class FB_Form
             ' Must run before the panel is built, because the panel is given this strip.
             addStatusBar()
 
-            myPanel = New FB_Panel(_FBD_EARepository, FB_Panel.PanelType.implementation, pFD, True, _
+            myPanel = New FB_Panel(_FBD_EARepository, FB_Panel.PanelType.Form, pFD, True, _
                                     _FBD_FormNames, statusbar, PanelSettings)
             AddHandler myPanel.FormUpdatedListEvent, AddressOf RefreshFormListhandler
             Me.Controls.Add(myPanel)
@@ -305,7 +310,7 @@ Friend Class FB_Form
 
             addStatusBar()
 
-            myPanel = New FB_Panel(_FBD_EARepository, FB_Panel.PanelType.implementation,
+            myPanel = New FB_Panel(_FBD_EARepository, FB_Panel.PanelType.Form,
                                      FBD_FD, True,
                                     _FBD_FormNames, statusbar, PanelSettings)
             AddHandler myPanel.FormUpdatedListEvent, AddressOf RefreshFormListhandler
