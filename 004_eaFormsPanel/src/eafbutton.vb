@@ -250,7 +250,7 @@ Friend Class eafbutton
         End Try
     End Sub
     '_____________________________________________________________________
-    Public Overrides Sub Refresh()
+    Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
         MyBase.Refresh()
 
     End Sub
