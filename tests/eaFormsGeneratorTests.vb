@@ -1,0 +1,168 @@
+Imports System.Collections.Specialized
+Imports eaFormsGenerator
+Imports eaFormsLibrary
+Imports RalnoRo
+Imports Xunit
+
+' The run-time forms the controller opens on a model element, in the mode the licence gives without a key (Lite).
+Public Class eaFormsGeneratorTests
+
+    Private r As New EA.Repository
+    Private model As EA.Package
+    Private store As FS_FormStore
+    Private el As EA.Element
+
+    Public Sub New()
+        Dim licence As New LicenceFunctions
+        licence.initLicence("")
+        store = New FS_FormStore(licence.getOperatingMode, New StringCollection, r)
+        model = r.Models.AddNew("Model", "") : model.Update()
+        el = NewElement("Login")
+        el.Alias = "A1" : el.Status = "Proposed" : el.Update()
+        el.TaggedValues.AddNew("Owner", "Ann").Update()
+        el.Attributes.AddNew("Id", "int").Update()
+    End Sub
+
+    Private Function NewElement(name As String, Optional type As String = "Class") As EA.Element
+        Dim e As EA.Element = model.Elements.AddNew(name, type)
+        e.Update()
+        Return e
+    End Function
+
+    Private Shared Function Cd(type As String, value As String, Optional y As Integer = 10, Optional defaultValue As String = "") As ControlDefinition
+        Return New ControlDefinition("eaforms" & type, value, "", "", "", 10, y, 200, 20) With {.DefaultValue = defaultValue}
+    End Function
+
+    ' An active form for Class elements with the given controls and Save and Cancel buttons.
+    Private Sub AddForm(ParamArray cds() As ControlDefinition)
+        Dim fd As New FormDefinition With {.Name = "Order", .EAFormType = EAFFormType.Element, .ElementType = "Class", .isActive = True, .Height = 400}
+        fd.Controls.AddRange(cds)
+        fd.Controls.Add(Cd("button", "Save", 300)) : fd.Controls.Add(Cd("button", "Cancel", 330))
+        store.AddNewFD(fd)
+    End Sub
+
+    ' Opens the element's form through the controller; each timer tick hands the topmost modal window to the next step.
+    Private Function Present(e As EA.Element, ParamArray steps() As Action(Of Form)) As Boolean
+        Dim i = 0, t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f IsNot Nothing AndAlso i < steps.Length Then i += 1 : f.BeginInvoke(steps(i - 1), f)
+                           End Sub
+        t.Start()
+        Try
+            Return New FG_Controller(r, store, New Dictionary(Of String, String), New FG_FormSettings(True, True, "")).HandleRequest(r, New EAFElement(e))
+        Finally
+            t.Stop()
+        End Try
+    End Function
+
+    Private Shared Function C(f As Form, name As String) As Control
+        Return DirectCast(f, FG_Form).FG_FormPanel.Controls(name)
+    End Function
+
+    Private Shared Sub Click(f As Form, name As String)
+        DirectCast(C(f, name), Button).PerformClick()
+    End Sub
+
+    Private Shared Function Rows(f As Form, name As String) As String
+        Return String.Join(",", DirectCast(C(f, name), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
+    End Function
+
+    Private Function Tag(name As String) As String
+        Return VelriNex.TaggedValueFunctions.getElementTaggedValueValue(r, r.GetElementByID(el.ElementID), name)
+    End Function
+
+    <Fact>
+    Public Sub FormShowsTheElementAndSaveWritesEditsBack()
+        Dim status = Cd("combobox", "element.Status", 100)
+        status.ComboListSource = "Proposed,Approved"
+        AddForm(Cd("textbox", "element.Name"), Cd("textbox", "TV.Owner", 40), Cd("checkbox", "TV.Done", 70, "False"), status, Cd("listview", "lvAttributes", 130))
+        Dim shown As String = ""
+        Assert.True(Present(el, Sub(f)
+                                    shown = String.Join("|", C(f, "element.Name").Text, C(f, "TV.Owner").Text, DirectCast(C(f, "TV.Done"), CheckBox).Checked,
+                                                        DirectCast(C(f, "element.Status"), ComboBox).SelectedItem, Rows(f, "lvAttributes"))
+                                    C(f, "element.Name").Text = "Logon" : C(f, "TV.Owner").Text = "Bob"
+                                    DirectCast(C(f, "TV.Done"), CheckBox).Checked = True
+                                    DirectCast(C(f, "element.Status"), ComboBox).SelectedItem = "Approved"
+                                    Click(f, "Save")
+                                End Sub))
+        Assert.Equal("Login|Ann|False|Proposed|Id", shown)
+        Dim saved = r.GetElementByID(el.ElementID)
+        Assert.Equal({"Logon", "Approved", "Bob", "True"}, {saved.Name, saved.Status, Tag("Owner"), Tag("Done")})
+    End Sub
+
+    <Fact>
+    Public Sub EmptyMandatoryFieldBlocksTheSaveAndCancelWritesNothing()
+        Dim [alias] = Cd("textbox", "element.Alias", 40)
+        [alias].Mandatory = True
+        AddForm(Cd("textbox", "element.Name"), [alias])
+        Dim box As String = "", stillOpen As Boolean
+        Present(el, Sub(f)
+                        C(f, "element.Alias").Text = ""
+                        Click(f, "Save")
+                    End Sub,
+                Sub(f)
+                    box = f.Text
+                    f.Close()
+                End Sub,
+                Sub(f)
+                    stillOpen = TypeOf f Is FG_Form
+                    C(f, "element.Name").Text = "Logon"
+                    Click(f, "Cancel")
+                End Sub)
+        Assert.Equal("eaForms - Mandatory fields require inputs", box)
+        Assert.True(stillOpen)
+        Dim saved = r.GetElementByID(el.ElementID)
+        Assert.Equal({"Login", "A1"}, {saved.Name, saved.Alias})
+    End Sub
+
+    <Fact>
+    Public Sub ElementNoDefinitionMatchesGetsTheGenericForm()
+        AddForm(Cd("textbox", "element.Name"))
+        Dim title As String = ""
+        Assert.True(Present(NewElement("User", "Actor"), Sub(f)
+                                                             title = f.Text
+                                                             Click(f, "Cancel")
+                                                         End Sub))
+        Assert.Equal("Generic", title)
+    End Sub
+
+    <Fact>
+    Public Sub JScriptButtonRunsAgainstTheElement()
+        AddForm(Cd("button", "Run script", 40, "JScript" & vbCrLf & "function main() { Element.Alias = 'by ' + Element.Name; Element.Update(); return 1; }"))
+        Present(el, Sub(f) Click(f, "Run script"), Sub(f) Click(f, "Cancel"))
+        Assert.Equal("by Login", r.GetElementByID(el.ElementID).Alias)
+    End Sub
+
+    <Fact>
+    Public Sub SqlListViewListsTheElementsItsQueryReturns()
+        NewElement("Logout") : NewElement("Other")
+        AddForm(Cd("listview", "lvSQL", 10, "select ea_guid from t_object where Name like 'Log%' order by Name"))
+        Dim listed As String = ""
+        Present(el, Sub(f)
+                        listed = Rows(f, "lvSQL")
+                        Click(f, "Cancel")
+                    End Sub)
+        Assert.Equal("Login,Logout", listed)
+    End Sub
+
+    <Fact>
+    Public Sub AddAttributeButtonAddsTheAttributeFromFrmAttribute()
+        AddForm(Cd("button", "Add Attribute", 40), Cd("listview", "lvAttributes", 70))
+        Dim listed As String = ""
+        Present(el, Sub(f) Click(f, "Add Attribute"),
+                Sub(f)
+                    Dim a = DirectCast(f, frmAttribute)
+                    a.tbName.Text = "Code" : a.tbType.Text = "string"
+                    a.btUpdate.PerformClick()
+                End Sub,
+                Sub(f)
+                    listed = Rows(f, "lvAttributes")
+                    Click(f, "Cancel")
+                End Sub)
+        Assert.Equal("Id,Code", listed)
+        Dim code = r.GetElementByID(el.ElementID).Attributes.GetByName("Code")
+        Assert.Equal("string", code.Type)
+    End Sub
+End Class
+
