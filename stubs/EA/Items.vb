@@ -3,7 +3,6 @@
 Imports System.Reflection
 
 Public Enum ObjectType
-    otNone
     otElement
     otPackage
     otAttribute
@@ -14,11 +13,6 @@ End Enum
 
 Public Interface IDualRepository
     Function GetPackageByID(ByVal PackageID As Integer) As Package
-End Interface
-
-Public Interface IDualElement
-    Property Stereotype As String
-    ReadOnly Property MetaType As String
 End Interface
 
 Public MustInherit Class Item
@@ -40,12 +34,6 @@ Public MustInherit Class Item
 
     Public Sub Refresh()
     End Sub
-
-    Public Overridable ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otNone
-        End Get
-    End Property
 
     Friend Function Copy() As Item
         Return DirectCast(MemberwiseClone(), Item)
@@ -74,17 +62,12 @@ Public Class Package
     Public Property StereotypeEx As String = ""
     Public Property ParentID As Integer
     Public Property IsVersionControlled As Boolean
-    Public ReadOnly Property PackageID As Integer
-        Get
-            Return Id
-        End Get
-    End Property
     Public ReadOnly Property PackageGUID As String
         Get
             Return Guid
         End Get
     End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
+    Public ReadOnly Property ObjectType As ObjectType
         Get
             Return ObjectType.otPackage
         End Get
@@ -113,12 +96,11 @@ End Class
 
 Public Class Element
     Inherits Item
-    Implements IDualElement
     Public Property Name As String = ""
     Public Property [Alias] As String = ""
     Public Property Notes As String = ""
     Public Property Type As String = ""
-    Public Property Stereotype As String = "" Implements IDualElement.Stereotype
+    Public Property Stereotype As String = ""
     Public Property Status As String = ""
     Public Property Author As String = ""
     Public Property Version As String = ""
@@ -148,20 +130,12 @@ Public Class Element
             Return Guid
         End Get
     End Property
-    Public ReadOnly Property MetaType As String Implements IDualElement.MetaType
+    Public ReadOnly Property MetaType As String
         Get
             Return Type
         End Get
     End Property
-    Public Property StereotypeEx As String
-        Get
-            Return Stereotype
-        End Get
-        Set(ByVal value As String)
-            Stereotype = value
-        End Set
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
+    Public ReadOnly Property ObjectType As ObjectType
         Get
             Return ObjectType.otElement
         End Get
@@ -228,7 +202,7 @@ Public Class Element
     End Property
     Public ReadOnly Property Diagrams As Collection
         Get
-            Return New Collection(R, GetType(Diagram), Function(d) d.ParentID = Id, AddressOf Child)
+            Return C(GetType(Diagram), "ParentID")
         End Get
     End Property
     ' Collections the model keeps no items for.
@@ -373,7 +347,7 @@ Public Class Attribute
             Return Id
         End Get
     End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
+    Public ReadOnly Property ObjectType As ObjectType
         Get
             Return ObjectType.otAttribute
         End Get
@@ -395,11 +369,6 @@ Public Class Method
     Public ReadOnly Property MethodID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public Overrides ReadOnly Property ObjectType As ObjectType
-        Get
-            Return ObjectType.otMethod
         End Get
     End Property
 End Class
@@ -451,16 +420,10 @@ End Class
 Public Class Diagram
     Inherits Item
     Public Property Name As String = ""
-    Public Property PackageID As Integer
     Public Property ParentID As Integer
     Public ReadOnly Property DiagramID As Integer
         Get
             Return Id
-        End Get
-    End Property
-    Public ReadOnly Property DiagramGUID As String
-        Get
-            Return Guid
         End Get
     End Property
     Public ReadOnly Property DiagramObjects As Collection

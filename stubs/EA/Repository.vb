@@ -3,7 +3,7 @@
 ' own (XML: one element per item, named after its class, with ID, GUID and its properties as
 ' attributes, and rows of other tables as <t_name column="value"/>, e.g. t_secuser, t_connectortypes,
 ' t_stereotypes, t_image, t_lists (List, Value: reference lists), t_search (Name, SQL: saved searches,
-' <Search Term> standing for the term)); CloseFile and Exit write it back. SQLQuery runs the SQL it
+' <Search Term> standing for the term)); CloseFile writes it back. SQLQuery runs the SQL it
 ' is given, through SQLite, over tables made from the model.
 Imports System.Globalization
 Imports System.Reflection
@@ -21,10 +21,9 @@ Public Class Repository
     Private ReadOnly Windows As New Dictionary(Of String, Form)(StringComparer.OrdinalIgnoreCase)
 
     ' The host's current selection.
-    Public CurrentDiagramID As Integer
-    Public TreeSelectedPackageID As Integer
-    Public Technologies As New List(Of String)
-    Public ActiveTechnology As String = ""
+    Private CurrentDiagramID As Integer
+    Private TreeSelectedPackageID As Integer
+    Private Technologies As New List(Of String)
 
     Public Property ProjectGUID As String = NewGuid()
 
@@ -63,19 +62,6 @@ Public Class Repository
     End Function
 
     Public Sub CloseFile()
-        Save()
-        Store.Clear() : Rows.Clear()
-        Path = ""
-    End Sub
-
-    Public Sub [Exit]()
-        Save()
-        For Each f As Form In Windows.Values.ToList
-            f.Close()
-        Next
-    End Sub
-
-    Private Sub Save()
         If Path = "" Then Return
         Dim root As New XElement("Model", New XAttribute("ProjectGUID", ProjectGUID), New XAttribute("Technologies", String.Join(";", Technologies)))
         For Each it As Item In Store
@@ -90,6 +76,8 @@ Public Class Repository
         Next
         root.Add(Rows)
         root.Save(Path)
+        Store.Clear() : Rows.Clear()
+        Path = ""
     End Sub
 
     ' An item's stored properties: its auto-properties.
@@ -218,7 +206,6 @@ Public Class Repository
 
     Public Sub ShowInProjectView(ByVal Item As Object)
         If TypeOf Item Is Element Then TreeSelectedPackageID = Item.PackageID
-        If TypeOf Item Is Package Then TreeSelectedPackageID = Item.PackageID
     End Sub
 
     Public Sub OpenDiagram(ByVal DiagramID As Integer)
@@ -266,7 +253,6 @@ Public Class Repository
     End Function
 
     Public Function ActivateTechnology(ByVal ID As String) As Boolean
-        If IsTechnologyEnabled(ID) Then ActiveTechnology = ID
         Return IsTechnologyEnabled(ID)
     End Function
 #End Region
