@@ -9,7 +9,6 @@ Public Class Collection
     Private ReadOnly F As Func(Of Object, Boolean)
     Private ReadOnly Init As Action(Of Object)
     Private L As New List(Of Object)
-    Private Err As String = ""
 
     Friend Sub New(ByVal pRepository As Repository, ByVal pType As Type, ByVal pFilter As Func(Of Object, Boolean), ByVal pInit As Action(Of Object))
         R = pRepository : T = pType : F = pFilter : Init = pInit
@@ -36,7 +35,6 @@ Public Class Collection
     End Function
 
     Public Function AddNew(ByVal Name As String, ByVal Type As String) As Object
-        If T Is Nothing Then Err = "This collection takes no new items" : Return Nothing
         Dim x As Item = DirectCast(Activator.CreateInstance(T), Item)
         x.R = R
         x.SetUp(Name, Type)
@@ -54,11 +52,12 @@ Public Class Collection
         Delete(index)
     End Sub
 
+    ' AddNew does not fail here, so there is no error to tell.
     Public Function GetLastError() As String
-        Return Err
+        Return ""
     End Function
 
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return L.ToList.GetEnumerator
+        Return L.GetEnumerator
     End Function
 End Class

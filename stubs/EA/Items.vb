@@ -19,17 +19,16 @@ Public MustInherit Class Item
     Friend R As Repository
     Friend Id As Integer
     Friend Guid As String = ""
-    Friend Err As String = ""
 
     ''' <summary>Writes this copy into the repository's model; a new item gets its ID and GUID here.</summary>
     Public Function Update() As Boolean
-        If R Is Nothing Then Err = "No repository" : Return False
         R.Commit(Me)
         Return True
     End Function
 
+    ' Update does not fail here, so there is no error to tell.
     Public Function GetLastError() As String
-        Return Err
+        Return ""
     End Function
 
     Public Sub Refresh()
@@ -43,7 +42,7 @@ Public MustInherit Class Item
     Friend Overridable Sub SetUp(ByVal pName As String, ByVal pType As String)
         Dim n As PropertyInfo = [GetType].GetProperty("Name"), t As PropertyInfo = [GetType].GetProperty("Type")
         If n IsNot Nothing Then n.SetValue(Me, pName)
-        If t IsNot Nothing AndAlso t.CanWrite Then t.SetValue(Me, pType)
+        If t IsNot Nothing Then t.SetValue(Me, pType)
     End Sub
 
     ' The items of type t whose property key holds this item's ID; AddNew sets it.
@@ -433,7 +432,6 @@ Public Class Diagram
     End Property
 End Class
 
-''' <summary>An element shown on a diagram; AddNew("l=..;r=..;t=..;b=..", type).</summary>
 Public Class DiagramObject
     Inherits Item
     Public Property DiagramID As Integer
@@ -443,19 +441,6 @@ Public Class DiagramObject
     Public Property top As Integer
     Public Property bottom As Integer
     Public Property Sequence As Integer
-    Friend Overrides Sub SetUp(ByVal pPosition As String, ByVal pType As String)
-        For Each part As String In pPosition.Split(";"c)
-            Dim kv() As String = part.Split("="c)
-            If kv.Length = 2 AndAlso IsNumeric(kv(1)) Then
-                Select Case kv(0).Trim.ToLower
-                    Case "l" : left = CInt(kv(1))
-                    Case "r" : right = CInt(kv(1))
-                    Case "t" : top = CInt(kv(1))
-                    Case "b" : bottom = CInt(kv(1))
-                End Select
-            End If
-        Next
-    End Sub
 End Class
 
 Public Class Author

@@ -40,7 +40,7 @@ Public Class Repository
     End Property
 
 #Region "Model file"
-    Public Function OpenFile(ByVal FilePath As String) As Boolean
+    Public Sub OpenFile(ByVal FilePath As String)
         Dim root As XElement = XDocument.Load(FilePath).Root
         Store.Clear() : Rows.Clear()
         Path = FilePath
@@ -58,8 +58,7 @@ Public Class Repository
             Store.Add(it)
         Next
         NextId = If(Store.Count = 0, 0, Store.Max(Function(i) i.Id))
-        Return True
-    End Function
+    End Sub
 
     Public Sub CloseFile()
         If Path = "" Then Return
@@ -93,7 +92,7 @@ Public Class Repository
     ' below a root model keeps an element of type Package with its GUID.
     Friend Sub Commit(ByVal x As Item)
         If x.Id = 0 Then NextId += 1 : x.Id = NextId
-        If x.Guid = "" AndAlso Not (TypeOf x Is DiagramObject OrElse TypeOf x Is Constraint) Then x.Guid = NewGuid()
+        If x.Guid = "" Then x.Guid = NewGuid()
         If TypeOf x Is Element Then DirectCast(x, Element).Modified = Now
         Dim i As Integer = Store.FindIndex(Function(s) s.GetType Is x.GetType AndAlso s.Id = x.Id)
         If i < 0 Then Store.Add(x.Copy) Else Store(i) = x.Copy
@@ -385,13 +384,13 @@ Public Class Repository
         Next
     End Sub
 
-    ''' <summary>Lets the user choose an element of the IncludedTypes (e.g. "IncludedTypes=Package"); 0 when cancelled.</summary>
+    ''' <summary>Lets the user choose an element of the type named in "IncludedTypes=type" (e.g. Package); 0 when cancelled.</summary>
     Public Function InvokeConstructPicker(ByVal ConstructType As String) As Integer
-        Dim types As String() = ConstructType.Split(";"c).Where(Function(s) s.StartsWith("IncludedTypes=")).SelectMany(Function(s) s.Substring(14).Split(","c)).ToArray
+        Dim type As String = ConstructType.Substring(ConstructType.IndexOf("="c) + 1)
         Using f As New Form With {.Text = "Select", .Width = 320, .Height = 400, .StartPosition = FormStartPosition.CenterScreen}
             Dim lb As New ListBox With {.Dock = DockStyle.Fill, .DisplayMember = "Name"}
             Dim ok As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
-            lb.Items.AddRange(Store.OfType(Of Element).Where(Function(e) e.GetType Is GetType(Element) AndAlso (types.Length = 0 OrElse types.Contains(e.Type, StringComparer.OrdinalIgnoreCase))).ToArray)
+            lb.Items.AddRange(Store.OfType(Of Element).Where(Function(e) e.Type = type).ToArray)
             f.Controls.Add(lb) : f.Controls.Add(ok) : f.AcceptButton = ok
             If f.ShowDialog = DialogResult.OK AndAlso lb.SelectedItem IsNot Nothing Then Return DirectCast(lb.SelectedItem, Element).ElementID
         End Using
