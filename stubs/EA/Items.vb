@@ -49,10 +49,6 @@ Public MustInherit Class Item
     Friend Function C(ByVal t As Type, ByVal key As String) As Collection
         Return New Collection(R, t, Function(x) CallByName(x, key, CallType.Get) = Id, Sub(x) CallByName(x, key, CallType.Let, Id))
     End Function
-
-    Friend Function None() As Collection
-        Return New Collection(Nothing, Nothing, Nothing, Nothing)
-    End Function
 End Class
 
 Public Class Package
@@ -205,81 +201,22 @@ Public Class Element
         End Get
     End Property
     ' Collections the model keeps no items for.
-    Public ReadOnly Property BaseClasses As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Realizes As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property CustomProperties As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Efforts As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Files As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Issues As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Metrics As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Partitions As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Requirements As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property RequirementsEx As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Resources As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Risks As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Scenarios As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property StateTransitions As Collection
-        Get
-            Return None()
-        End Get
-    End Property
-    Public ReadOnly Property Tests As Collection
-        Get
-            Return None()
-        End Get
-    End Property
+    Private Shared ReadOnly NoItems As New Collection(Nothing, Nothing, Nothing, Nothing)
+    Public ReadOnly Property BaseClasses As Collection = NoItems
+    Public ReadOnly Property Realizes As Collection = NoItems
+    Public ReadOnly Property CustomProperties As Collection = NoItems
+    Public ReadOnly Property Efforts As Collection = NoItems
+    Public ReadOnly Property Files As Collection = NoItems
+    Public ReadOnly Property Issues As Collection = NoItems
+    Public ReadOnly Property Metrics As Collection = NoItems
+    Public ReadOnly Property Partitions As Collection = NoItems
+    Public ReadOnly Property Requirements As Collection = NoItems
+    Public ReadOnly Property RequirementsEx As Collection = NoItems
+    Public ReadOnly Property Resources As Collection = NoItems
+    Public ReadOnly Property Risks As Collection = NoItems
+    Public ReadOnly Property Scenarios As Collection = NoItems
+    Public ReadOnly Property StateTransitions As Collection = NoItems
+    Public ReadOnly Property Tests As Collection = NoItems
 End Class
 
 Public Class Connector
