@@ -276,20 +276,11 @@ Public Class Repository
 #End Region
 
 #Region "SQL"
-    Private Const Map As String = "t_object=Element:ID=Object_ID,GUID=ea_guid,Type=Object_Type,Notes=Note,PackageID=Package_ID,TreePos=TPos,Created=CreatedDate,Modified=ModifiedDate|" &
-        "t_package=Package:ID=Package_ID,GUID=ea_guid,ParentID=Parent_ID|" &
-        "t_connector=Connector:ID=Connector_ID,GUID=ea_guid,Type=Connector_Type,ClientID=Start_Object_ID,SupplierID=End_Object_ID|" &
-        "t_attribute=Attribute:GUID=ea_guid,ParentID=Object_ID|" &
-        "t_operation=Method:ID=OperationID,GUID=ea_guid,ParentID=Object_ID|" &
-        "t_objectproperties=TaggedValue:ID=PropertyID,GUID=ea_guid,ElementID=Object_ID,Name=Property|" &
-        "t_attributetag=AttributeTag:ID=PropertyID,GUID=ea_guid,Name=Property|" &
-        "t_connectortag=ConnectorTag:ID=PropertyID,GUID=ea_guid,Name=Property|" &
-        "t_objectconstraint=Constraint:ParentID=Object_ID,Name=Constraint,Type=ConstraintType|" &
-        "t_diagram=Diagram:ID=Diagram_ID,GUID=ea_guid,PackageID=Package_ID,Type=Diagram_Type|" &
-        "t_diagramobjects=DiagramObject:ID=Instance_ID,DiagramID=Diagram_ID,ElementID=Object_ID,top=RectTop,left=RectLeft,right=RectRight,bottom=RectBottom|" &
-        "t_authors=Author:Name=AuthorName|t_propertytypes=PropertyType:Tag=Property,Detail=Notes"
+    Private Const Map As String = "t_object=Element:ID=Object_ID,GUID=ea_guid,Type=Object_Type|t_connector=Connector:GUID=ea_guid,Type=Connector_Type|" &
+        "t_attribute=Attribute:GUID=ea_guid|t_operation=Method:GUID=ea_guid,ParentID=Object_ID|t_objectproperties=TaggedValue:ElementID=Object_ID,Name=Property|" &
+        "t_attributetag=AttributeTag:Name=Property|t_connectortag=ConnectorTag:Name=Property|t_diagram=Diagram:GUID=ea_guid"
     ' Tables of other rows, with the columns they always have.
-    Private Const Other As String = "t_secuser:UserLogin|t_connectortypes:Connector_Type,Description|t_stereotypes:Stereotype,AppliesTo,Description|t_image:ImageID,Name,Type|t_lists:List,Value|t_search:Name,SQL"
+    Private Const Other As String = "t_secuser:UserLogin|t_connectortypes:Connector_Type|t_stereotypes:Stereotype,AppliesTo|t_image:ImageID,Name"
 
     ''' <summary>Runs the SQL over the model; the answer is the rows as XML, &lt;EADATA&gt;&lt;Dataset_0&gt;&lt;Data&gt;&lt;Row&gt;&lt;column&gt;value&lt;/column&gt;….</summary>
     Public Function SQLQuery(ByVal SQL As String) As String
