@@ -356,6 +356,7 @@ End Class
 Public Class Diagram
     Inherits Item
     Public Property Name As String = ""
+    Public Property Notes As String = ""
     Public Property ParentID As Integer
     Public ReadOnly Property DiagramID As Integer
         Get
