@@ -30,7 +30,6 @@ Public Class IXMLDOMNode
             Return Node.Value
         End Get
         Set(value As Object)
-            If TypeOf value Is [Enum] Then value = Convert.ToInt64(value)
             Node.Value = CStr(value)
         End Set
     End Property
