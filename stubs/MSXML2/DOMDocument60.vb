@@ -145,14 +145,11 @@ Public Class DOMDocument60
         Return New IXMLDOMNode(Doc.CreateComment(data))
     End Function
 
-    ''' <summary>The target "xml" makes the document's XML declaration from data, e.g. version='1.0'.</summary>
+    ''' <summary>Read from its text, so that the target "xml" makes the document's XML declaration, e.g. version='1.0'.</summary>
     Public Function createProcessingInstruction(target As String, data As String) As IXMLDOMNode
-        If target = "xml" Then
-            Dim lDeclaration As New XmlDocument
-            lDeclaration.LoadXml("<?xml " & data & "?><x/>")
-            Return New IXMLDOMNode(Doc.ImportNode(lDeclaration.FirstChild, True))
-        End If
-        Return New IXMLDOMNode(Doc.CreateProcessingInstruction(target, data))
+        Dim lInstruction As New XmlDocument
+        lInstruction.LoadXml("<?" & target & " " & data & "?><x/>")
+        Return New IXMLDOMNode(Doc.ImportNode(lInstruction.FirstChild, True))
     End Function
 End Class
 
