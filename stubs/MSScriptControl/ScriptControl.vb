@@ -52,7 +52,7 @@ Public Class ScriptControl
     Public Function Run(procedureName As String, ParamArray parameters() As Object) As Object
         Return Execute(Function(e)
                            If e.GetValue(procedureName).IsUndefined() Then Throw New MissingMethodException("Procedure '" & procedureName & "' is not defined")
-                           Return e.Invoke(procedureName, If(parameters, New Object() {})).ToObject()
+                           Return e.Invoke(procedureName, parameters).ToObject()
                        End Function)
     End Function
 
