@@ -60,14 +60,14 @@ Public Class eaFormsAddIn
     Public Function EA_GetMenuItems(ByVal Repository As EA.Repository, ByVal Location As String, ByVal MenuName As String) As Object
         If MenuName = "" Then Return frmSystemCheck._meaForms
         If MenuName <> frmSystemCheck._meaForms Then Return ""
-        If myLicence.LicenceLevel >= RalnoRo.LicenceFunctions.eaFormsLicenceLevel.unlimited Then
-            Return New String() {frmSystemCheck.mFormDefinitions, frmSystemCheck.mEditElement, frmSystemCheck.mUserFormDefinitions,
-                frmSystemCheck.mSettings, frmSystemCheck.mSpacer, frmSystemCheck.mLicenceAgreement, frmSystemCheck.mLicense,
-                frmSystemCheck.mHelp, frmSystemCheck.mAbout}
-        End If
-        Return New String() {frmSystemCheck.mEditElement, frmSystemCheck.mUserFormDefinitions, frmSystemCheck.mSettings,
+        Dim runTimeMenus() As String = {frmSystemCheck.mEditElement, frmSystemCheck.mUserFormDefinitions, frmSystemCheck.mSettings,
             frmSystemCheck.mSpacer, frmSystemCheck.mLicenceAgreement, frmSystemCheck.mLicense, frmSystemCheck.mHelp,
             frmSystemCheck.mAbout}
+        ' The design list is the run-time list after Manage Form Definitions.
+        If myLicence.LicenceLevel >= RalnoRo.LicenceFunctions.eaFormsLicenceLevel.unlimited Then
+            Return {frmSystemCheck.mFormDefinitions}.Concat(runTimeMenus).ToArray
+        End If
+        Return runTimeMenus
     End Function
 
     Public Sub EA_GetMenuState(ByVal Repository As EA.Repository, ByVal Location As String, ByVal MenuName As String,
@@ -164,7 +164,6 @@ Public Class eaFormsAddIn
                 End If
                 myFBController = Nothing
             End If
-            My.Settings.configuredProgramsDictionary = configuredPrograms.ToString
             My.Settings.Save()
         Catch ex As Exception
             reportException("EA_Disconnect exception", ex.ToString)
