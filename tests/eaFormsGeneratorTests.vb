@@ -76,19 +76,23 @@ Public Class eaFormsGeneratorTests
     Public Sub FormShowsTheElementAndSaveWritesEditsBack()
         Dim status = Cd("combobox", "element.Status", 100)
         status.ComboListSource = "Proposed,Approved"
-        AddForm(Cd("textbox", "element.Name"), Cd("textbox", "TV.Owner", 40), Cd("checkbox", "TV.Done", 70, "False"), status, Cd("listview", "lvAttributes", 130))
+        el.Notes = "Hi" : el.Update()
+        AddForm(Cd("textbox", "element.Name"), Cd("textbox", "TV.Owner", 40), Cd("checkbox", "TV.Done", 70, "False"), status, Cd("listview", "lvAttributes", 130),
+                Cd("richtextbox", "element.Notes", 230))
         Dim shown As String = ""
         Assert.True(Present(el, Sub(f)
+                                    Dim notes = DirectCast(C(f, "element.Notes"), FG_RichTextBox).rtb
                                     shown = String.Join("|", C(f, "element.Name").Text, C(f, "TV.Owner").Text, DirectCast(C(f, "TV.Done"), CheckBox).Checked,
-                                                        DirectCast(C(f, "element.Status"), ComboBox).SelectedItem, Rows(f, "lvAttributes"))
-                                    C(f, "element.Name").Text = "Logon" : C(f, "TV.Owner").Text = "Bob"
+                                                        DirectCast(C(f, "element.Status"), ComboBox).SelectedItem, Rows(f, "lvAttributes"), notes.Text.Trim)
+                                    C(f, "element.Name").Text = "Logon" : C(f, "TV.Owner").Text = "Bob" : notes.Text = "Bye"
                                     DirectCast(C(f, "TV.Done"), CheckBox).Checked = True
                                     DirectCast(C(f, "element.Status"), ComboBox).SelectedItem = "Approved"
                                     Click(f, "Save")
                                 End Sub))
-        Assert.Equal("Login|Ann|False|Proposed|Id", shown)
+        Assert.Equal("Login|Ann|False|Proposed|Id|Hi", shown)
         Dim saved = r.GetElementByID(el.ElementID)
         Assert.Equal({"Logon", "Approved", "Bob", "True"}, {saved.Name, saved.Status, Tag("Owner"), Tag("Done")})
+        Assert.Contains("Bye", saved.Notes)
     End Sub
 
     <Fact>

@@ -46,7 +46,6 @@ Friend Class FG_RichTextBox
 
     Friend Sub refreshControl() Implements I_FG_Control.RefreshControl
         Try
-            If myPanel Is Nothing Then Exit Sub
             rtb.Rtf = TypeConversions.ConvertEA2RTF(FG_Panel.FG_PanelRepository, EAItemContent.getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value))
             ' As for the text box, the box is read-only exactly when the item is locked.
             rtb.ReadOnly = myPanel.LockedItem
@@ -60,7 +59,7 @@ Friend Class FG_RichTextBox
     ''' </summary>
     Public Function UpdateElement() As Boolean Implements I_FG_Control.UpdateElement
         Try
-            If myPanel Is Nothing OrElse myPanel.LockedItem Then Return True
+            If myPanel.LockedItem Then Return True
             If manflag And rtb.Text = "" Then Return False
             EAItemContent.SaveEAItem(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value, rtb.Rtf, True)
         Catch ex As Exception
