@@ -5,7 +5,7 @@
 Friend Class eafRichTextBox
     Inherits UserControl
 
-    Friend WithEvents rtb As New RichTextBox With {.Dock = DockStyle.Fill}
+    Private rtb As New RichTextBox With {.Dock = DockStyle.Fill}
 
     Public Property manflag As Boolean = False
     Public Property myCD As ControlDefinition
