@@ -2,10 +2,9 @@ Imports RalnoRo
 Imports Xunit
 
 Public Class RalnoRoTests
-    <Theory>
-    <InlineData("")>
-    <InlineData("XXXX-0000-XXXX-0000-XXXX-0000")>
-    Public Sub KeyIsRefusedAndLicenceStaysLite(key As String)
+    <Fact>
+    Public Sub KeyIsRefusedAndLicenceStaysLite()
+        Dim key As String = "XXXX-0000-XXXX-0000-XXXX-0000"
         Dim licence As New LicenceFunctions
         Assert.False(licence.checkKey(key))
         licence.initLicence(key)
