@@ -214,26 +214,17 @@ Partial Public Class VELVIVANLogForm
             Debug.Write(ex.ToString)
         End Try
     End Sub
-    Public Shared Property LogFileOn() As Boolean
-        Get
-            Return MyLogFileOn
-        End Get
+    Public Shared WriteOnly Property LogFileOn() As Boolean
         Set(ByVal value As Boolean)
             setLogFileOn(value)
         End Set
     End Property
-    Public Shared Property TracingOn() As Boolean
-        Get
-            Return myTracingOn
-        End Get
+    Public Shared WriteOnly Property TracingOn() As Boolean
         Set(ByVal value As Boolean)
             setTraceOn(value)
         End Set
     End Property
-    Public Shared Property TraceLevel() As VELVIVANLogLevel
-        Get
-            Return myTraceLevel
-        End Get
+    Public Shared WriteOnly Property TraceLevel() As VELVIVANLogLevel
         Set(ByVal value As VELVIVANLogLevel)
             setTraceLevel(value)
         End Set
