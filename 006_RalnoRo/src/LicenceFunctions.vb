@@ -56,7 +56,6 @@ Public Class LicenceFunctions
     ''' Every key is refused (see the class comment), so the licence stays Lite.
     ''' </summary>
     Public Function checkKey(ByVal pKey As String) As Boolean
-        disposeOfCurrentInstance()
         Return False
     End Function
 
