@@ -6,18 +6,28 @@ Imports eaFormsLibrary
 ''' Rich text box bound to the item field named by the definition's Value. The field is shown as
 ''' RTF in rtb and saved back from it; the dialogs use it as a plain rich text editor.
 ''' </summary>
-Friend Class FG_RichTextBox
-    Inherits eafRichTextBox
+Public Class FG_RichTextBox
+    Inherits UserControl
     Implements I_FG_Control
 
+    Friend rtb As New RichTextBox
+    Public Property manflag As Boolean = False
+    Friend Property myCD As ControlDefinition = Nothing
+    Public Property myFont As Font = Nothing
+    Public Property myText As String = ""
+    Public Property myToolTip As String = ""
+    Public Property Selected As Boolean = False
     Public Shadows Property Name As String Implements I_FG_Control.Name
 
     Private myPanel As FG_Panel = Nothing
 
     Public Sub New()
+        rtb.Dock = DockStyle.Fill
+        Controls.Add(rtb)
     End Sub
 
     Friend Sub New(ByRef pPanel As FG_Panel, ByVal pCD As ControlDefinition, ByVal pToolTipsRequired As Boolean)
+        Me.New()
         Try
             myPanel = pPanel
             myCD = pCD
