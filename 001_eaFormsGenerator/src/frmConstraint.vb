@@ -31,7 +31,7 @@ Friend Class frmConstraint
         myConstraint.Name = tbName.Text
         myConstraint.Notes = TypeConversions.convertRTF2EA(myRepository, RtbEditor.rtb.Rtf)
         myConstraint.Update()
-        If myElement IsNot Nothing Then myElement.Constraints.Refresh()
+        myElement.Constraints.Refresh()
         Return True
     End Function
 End Class
