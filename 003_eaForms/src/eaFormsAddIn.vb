@@ -164,6 +164,7 @@ Public Class eaFormsAddIn
                 End If
                 myFBController = Nothing
             End If
+            My.Settings.configuredProgramsDictionary = configuredPrograms.ToString
             My.Settings.Save()
         Catch ex As Exception
             reportException("EA_Disconnect exception", ex.ToString)
