@@ -12,7 +12,6 @@ Imports VelriNex
 Public Class FM1
     Private _Repository As Repository
     Private _Settings As FB_Settings
-    Private _Licence As LicenceFunctions
     Friend FormStore As FS_FormStore
     Private _Designer As FB_Form
 
@@ -25,12 +24,12 @@ Public Class FM1
 
     ''' <summary>
     ''' The store is built and filled from the designer file on the first call only; later calls
-    ''' keep the definitions being edited.
+    ''' keep the definitions being edited. pLicence is not read: FB_Controller makes this window
+    ''' only in developing mode.
     ''' </summary>
     Friend Sub setupInfo(ByVal pRepository As Repository, ByVal pSettings As FB_Settings, ByVal pLicence As LicenceFunctions)
         Try
             _Repository = pRepository
-            _Licence = pLicence
             If FormStore Is Nothing Then
                 ' The design library holds the designer's own definitions, so it loads them
                 ' without run-time validation.
