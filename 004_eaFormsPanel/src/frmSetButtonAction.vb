@@ -7,11 +7,8 @@ Imports PririLia
 ''' target package's GUID (next package actions), NextPlace the next form's name.
 ''' </summary>
 Friend Class frmSetButtonAction
-    Inherits System.Windows.Forms.Form
+    Inherits frmSetInCode
 
-    Private _Control As ControlDefinition = Nothing
-    Private _Repository As EA.Repository = Nothing
-    Private _FD As FormDefinition = Nothing
     Private _DefaultValue As String = ""
 
     Friend WithEvents cbButtonAction As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
@@ -20,32 +17,14 @@ Friend Class frmSetButtonAction
     Friend WithEvents btPackage As New Button With {.Text = "Package..."}
     Friend WithEvents lbPackage As New Label With {.AutoSize = True}
     Friend WithEvents cbFormNames As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend WithEvents btAdd As New Button With {.Text = "OK"}
-    Friend WithEvents btCancel As New Button With {.Text = "Cancel"}
 
     Public Sub New(ByVal pRepository As EA.Repository, ByVal pFormDefinition As FormDefinition, ByRef pControl As ControlDefinition, ByVal pFormNames As IEnumerable)
         _Repository = pRepository
-        _FD = pFormDefinition
         _Control = pControl
-        Text = "Set button action"
-        ClientSize = New Size(380, 190)
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        AcceptButton = btAdd
-        CancelButton = btCancel
-        Dim y As Integer = 12
-        For Each row As Object() In {New Object() {"Action", cbButtonAction}, New Object() {"Button text", tbButtonText},
-                                     New Object() {"Script", btScript}, New Object() {"Next package", btPackage},
-                                     New Object() {"Next form", cbFormNames}}
-            Controls.Add(New Label With {.Text = CStr(row(0)), .Location = New Point(12, y + 3), .AutoSize = True})
-            Dim c As Control = CType(row(1), Control)
-            c.SetBounds(100, y, If(TypeOf c Is Button, 80, 260), 21)
-            Controls.Add(c)
-            y += 28
-        Next
+        layOut("Set button action", 380, 100, "Action", cbButtonAction, "Button text", tbButtonText,
+               "Script", btScript, "Next package", btPackage, "Next form", cbFormNames)
         lbPackage.Location = New Point(190, 12 + 3 * 28 + 3)
-        btAdd.SetBounds(212, y + 4, 75, 23)
-        btCancel.SetBounds(293, y + 4, 75, 23)
-        Controls.AddRange(New Control() {lbPackage, btAdd, btCancel})
+        Controls.Add(lbPackage)
 
         cbFormNames.Items.Add(Ref_Buttons.cSelectFormName)
         If pFormNames IsNot Nothing Then
@@ -54,7 +33,7 @@ Friend Class frmSetButtonAction
             Next
         End If
         cbFormNames.SelectedIndex = 0
-        For Each lAction As String In Ref_Buttons.getEAItemButtonActionList(_FD.EAFormType, _FD.ElementType)
+        For Each lAction As String In Ref_Buttons.getEAItemButtonActionList(pFormDefinition.EAFormType, pFormDefinition.ElementType)
             cbButtonAction.Items.Add(lAction)
         Next
         cbButtonAction.SelectedIndex = 0
@@ -108,11 +87,6 @@ Friend Class frmSetButtonAction
         If btScript.Enabled Or btPackage.Enabled Then _Control.DefaultValue = _DefaultValue
         If cbFormNames.Enabled And cbFormNames.SelectedIndex > 0 Then _Control.NextPlace = cbFormNames.Text
         DialogResult = DialogResult.OK
-        Close()
-    End Sub
-
-    Private Sub btCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btCancel.Click
-        DialogResult = DialogResult.Cancel
         Close()
     End Sub
 End Class

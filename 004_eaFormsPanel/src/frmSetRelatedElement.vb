@@ -7,48 +7,27 @@ Imports PririLia
 ''' lists come from the repository, as in the control definition editor.
 ''' </summary>
 Friend Class frmSetRelatedElement
-    Inherits System.Windows.Forms.Form
-
-    Private Const cSelectStereotype As String = "Select from list of type stereotype"
-    Private _Control As ControlDefinition = Nothing
-    Private _Repository As EA.Repository = Nothing
+    Inherits frmSetInCode
 
     Friend WithEvents tbREName As New TextBox
     Friend WithEvents cbRET As New ComboBox
     Friend WithEvents cbREST As New ComboBox
     Friend WithEvents cbRCT As New ComboBox
     Friend WithEvents cbRCST As New ComboBox
-    Friend WithEvents btAdd As New Button With {.Text = "OK"}
-    Friend WithEvents btCancel As New Button With {.Text = "Cancel"}
 
     Public Sub New(ByVal pRepository As EA.Repository, ByVal pFormDefinition As FormDefinition, ByRef pControl As ControlDefinition)
         _Repository = pRepository
         _Control = pControl
-        Text = "Set related element"
-        ClientSize = New Size(400, 190)
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        AcceptButton = btAdd
-        CancelButton = btCancel
-        Dim y As Integer = 12
-        For Each row As Object() In {New Object() {"Name", tbREName}, New Object() {"Element type", cbRET},
-                                     New Object() {"Element stereotype", cbREST}, New Object() {"Connector type", cbRCT},
-                                     New Object() {"Connector stereotype", cbRCST}}
-            Controls.Add(New Label With {.Text = CStr(row(0)), .Location = New Point(12, y + 3), .AutoSize = True})
-            CType(row(1), Control).SetBounds(130, y, 258, 21)
-            Controls.Add(CType(row(1), Control))
-            y += 28
-        Next
-        btAdd.SetBounds(232, y + 4, 75, 23)
-        btCancel.SetBounds(313, y + 4, 75, 23)
-        Controls.AddRange(New Control() {btAdd, btCancel})
+        layOut("Set related element", 400, 130, "Name", tbREName, "Element type", cbRET,
+               "Element stereotype", cbREST, "Connector type", cbRCT, "Connector stereotype", cbRCST)
         Try
             tbREName.Text = _Control.RelatedElementName
             cbRET.Items.AddRange(TypeLists.CreateElementTypesList(_Repository, "").ToArray)
             cbRCT.Items.AddRange(RelatedElementReference.getREConnectorTypes(_Repository, "").ToArray)
             cbRET.Text = _Control.RelatedElementType
             cbRCT.Text = _Control.RelatedConnectorType
-            cbREST.Text = If(_Control.RelatedElementStereotype = "", cSelectStereotype, _Control.RelatedElementStereotype)
-            cbRCST.Text = If(_Control.RelatedConnectorStereotype = "", cSelectStereotype, _Control.RelatedConnectorStereotype)
+            cbREST.Text = If(_Control.RelatedElementStereotype = "", RelatedElementReference.cRSTx, _Control.RelatedElementStereotype)
+            cbRCST.Text = If(_Control.RelatedConnectorStereotype = "", RelatedElementReference.cRSTx, _Control.RelatedConnectorStereotype)
         Catch ex As Exception
             VELVIVANLogForm.reportException("Set related element load exception ", ex.ToString)
         End Try
@@ -90,15 +69,10 @@ Friend Class frmSetRelatedElement
         _Control.RelatedElementName = tbREName.Text
         _Control.Name = tbREName.Text
         _Control.RelatedElementType = cbRET.Text
-        _Control.RelatedElementStereotype = If(cbREST.Text = cSelectStereotype, "", cbREST.Text)
+        _Control.RelatedElementStereotype = If(cbREST.Text = RelatedElementReference.cRSTx, "", cbREST.Text)
         _Control.RelatedConnectorType = cbRCT.Text
-        _Control.RelatedConnectorStereotype = If(cbRCST.Text = cSelectStereotype, "", cbRCST.Text)
+        _Control.RelatedConnectorStereotype = If(cbRCST.Text = RelatedElementReference.cRSTx, "", cbRCST.Text)
         DialogResult = DialogResult.OK
-        Close()
-    End Sub
-
-    Private Sub btCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btCancel.Click
-        DialogResult = DialogResult.Cancel
         Close()
     End Sub
 End Class
