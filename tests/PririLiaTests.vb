@@ -8,11 +8,16 @@ Imports Xunit
 
 Public Class PririLiaTests
     <Fact>
-    Public Sub InfoAndExceptionAreCountedShownAndLogged()
-        VELVIVANLogForm.LogFileOn = True
-        VELVIVANLogForm.TracingOn = True
-        ' Set after the window shows, as its Load reads the saved level.
-        VELVIVANLogForm.TraceLevel = VELVIVANLogForm.VELVIVANLogLevel.Info
+    Public Sub SavedSwitchesHoldAtTheNextStartAndCancelTracingEndsThem()
+        For Each f In Application.OpenForms.OfType(Of VELVIVANLogForm)().ToList()
+            f.Close()
+        Next
+        ' Tracing, the log file and level All saved, then the log set up anew as at the next start.
+        PririLia.My.Settings.TracingOn = True
+        PririLia.My.Settings.LoggingOn = True
+        PririLia.My.Settings.TraceLevel = VELVIVANLogForm.VELVIVANLogLevel.Info
+        PririLia.My.Settings.Save()
+        GetType(VELVIVANLogForm).TypeInitializer.Invoke(Nothing, Nothing)
         VELVIVANLogForm.resetInfoCount()
         VELVIVANLogForm.resetExeceptionCount()
         VELVIVANLogForm.info("plain info line")
@@ -21,8 +26,9 @@ Public Class PririLiaTests
         Assert.Equal(2, VELVIVANLogForm.getInfoCount())
         Assert.Equal(1, VELVIVANLogForm.getExeceptionCount())
         Dim form = Application.OpenForms.OfType(Of VELVIVANLogForm)().Single()
+        Assert.Equal("eaForms", form.Text)
         Dim lines = form.LBTrace.Items.Cast(Of String)().ToList()
-        Dim exLine = "PririLiaTests>>InfoAndExceptionAreCountedShownAndLogged exception: broken thing"
+        Dim exLine = "PririLiaTests>>SavedSwitchesHoldAtTheNextStartAndCancelTracingEndsThem exception: broken thing"
         Assert.EndsWith(" -  plain info line", lines(lines.Count - 2))
         Assert.EndsWith(exLine, lines.Last())
         Assert.True(form.btMoreDetails.Enabled)
@@ -34,9 +40,14 @@ Public Class PririLiaTests
             text = r.ReadToEnd()
         End Using
         File.Delete(logFile)
-        VELVIVANLogForm.LogFileOn = False
-        VELVIVANLogForm.TracingOn = False
         Assert.Contains(lines(lines.Count - 2), text)
         Assert.Contains(exLine, text)
+
+        ' Cancel tracing leaves tracing off, and saved off: a further message opens no window.
+        form.BTCancelTracing.PerformClick()
+        VELVIVANLogForm.info("after cancel")
+        Assert.Empty(Application.OpenForms.OfType(Of VELVIVANLogForm)())
+        Assert.False(VELVIVANLogForm.getTracingOn())
+        VELVIVANLogForm.LogFileOn = False
     End Sub
 End Class

@@ -428,7 +428,7 @@ FailedPassword:
                     lblEvalCurrentDaysUsed.Text = eaFormsTopLevelSharedData.myLicence.getCurrentUsageDays.ToString
             End Select
             LbllicencedTo.Text = eaFormsTopLevelSharedData.myLicence.LicenseUserData
-            lblCryptoKey.Text = eaFormsTopLevelSharedData.myLicence.getCryptoKey
+            lblCryptoKey.Text = If(eaFormsTopLevelSharedData.myLicence.getCryptoKey = "", "none", eaFormsTopLevelSharedData.myLicence.getCryptoKey)
             eaFormsTopLevelSharedData.RTFormStore.OperatingMode = eaFormsTopLevelSharedData.myLicence.getOperatingMode
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("Licence tab change exception ", ex.ToString)

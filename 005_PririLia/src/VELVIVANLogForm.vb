@@ -3,11 +3,6 @@ Imports System.Text
 
 Partial Public Class VELVIVANLogForm
     Public Delegate Sub VELVIVANHelpHandler()
-    ''' <summary>
-    ''' A single shared instance is created when the class is first used; the constructor is
-    ''' private, so other code reaches the form only through the shared methods.
-    ''' </summary>
-    Private Shared theTraceWindow As VELVIVANLogForm = New VELVIVANLogForm
     Private Shared WindowTitle As String = "eaForms"
     Private Shared myHelpHandle As VELVIVANHelpHandler = Nothing
 
@@ -75,6 +70,12 @@ Partial Public Class VELVIVANLogForm
     End Function
     Private Shared myLocation As Point
     Private Shared TraceWindowStatus As Boolean = False ' defines the status of the trace window, which can be vidble or invisible, only when Tracing is on
+    ''' <summary>
+    ''' A single shared instance is created when the class is first used; the constructor is
+    ''' private, so other code reaches the form only through the shared methods. It is declared after
+    ''' the other shared fields, so that their initialisers do not reset what the constructor reads.
+    ''' </summary>
+    Private Shared theTraceWindow As VELVIVANLogForm = New VELVIVANLogForm
     '----------------------------- </System-Stuff>
     Private Sub New()
 
@@ -154,7 +155,7 @@ Partial Public Class VELVIVANLogForm
                     theTraceWindow.Visible = False
                 End If
             End If
-        Else
+        ElseIf TraceWindowStatus Then
             Call setTraceOn(True)
         End If
 
