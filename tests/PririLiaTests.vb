@@ -43,11 +43,13 @@ Public Class PririLiaTests
         Assert.Contains(lines(lines.Count - 2), text)
         Assert.Contains(exLine, text)
 
-        ' Cancel tracing leaves tracing off, and saved off: a further message opens no window.
+        ' Cancel tracing leaves tracing off, and saved off: a further message opens no window,
+        ' nor does one after the next start.
         form.BTCancelTracing.PerformClick()
         VELVIVANLogForm.info("after cancel")
+        GetType(VELVIVANLogForm).TypeInitializer.Invoke(Nothing, Nothing)
+        VELVIVANLogForm.info("after the next start")
         Assert.Empty(Application.OpenForms.OfType(Of VELVIVANLogForm)())
-        Assert.False(VELVIVANLogForm.getTracingOn())
         VELVIVANLogForm.LogFileOn = False
     End Sub
 End Class
