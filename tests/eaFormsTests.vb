@@ -62,6 +62,26 @@ Public Class eaFormsTests
     End Sub
 
     <Fact>
+    Public Sub EditElementPropertiesShowsAndSavesTheElementAsItIsNow()
+        Settings.TabAsDefault = False
+        addIn.EA_OnContextItemChanged(r, customer.ElementGUID, EA.ObjectType.otElement)
+        ' Changed in the model after the selection, as a form's script does.
+        customer.Name = "Client" : customer.Update()
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As eaFormsGenerator.FG_Form In Application.OpenForms.OfType(Of eaFormsGenerator.FG_Form).ToList()
+                                   shown = f.FG_FormPanel.Controls("element.Name").Text
+                                   DirectCast(f.FG_FormPanel.Controls("Save"), Button).PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        addIn.EA_MenuClick(r, "MainMenu", "-&eaForms", "Edit Element Properties")
+        t.Stop()
+        Assert.Equal({"Client", "Client"}, {shown, r.GetElementByID(customer.ElementID).Name})
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickIsLeftToEAWithoutIntercept()
         Settings.Intercept = False
         Assert.False(addIn.EA_OnContextItemDoubleClicked(r, customer.ElementGUID, EA.ObjectType.otElement))

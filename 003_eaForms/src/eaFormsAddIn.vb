@@ -193,9 +193,9 @@ Public Class eaFormsAddIn
     Private Function editSelectedItem(ByVal Repository As EA.Repository) As Boolean
         Dim item As I_EAFormItem = Nothing
         If currentlySelectedObjectType = EA.ObjectType.otElement AndAlso lastElement IsNot Nothing Then
-            item = New EAFElement(lastElement)
+            item = New EAFElement(Repository.GetElementByGuid(currentlySelectedObjectGUID))
         ElseIf currentlySelectedObjectType = EA.ObjectType.otConnector AndAlso lastConnector IsNot Nothing Then
-            item = New EAFConnector(lastConnector)
+            item = New EAFConnector(Repository.GetConnectorByGuid(currentlySelectedObjectGUID))
         End If
         If item Is Nothing Then Return False
         Return myFGController.HandleRequest(Repository, item, My.Settings.TabAsDefault)
