@@ -94,6 +94,7 @@ Public Class eaFormsAddIn
                 Case frmSystemCheck.mSettings
                     Dim settingsForm As New frmSettings
                     settingsForm.ShowDialog()
+                    myFGController.FG_FormSettings = New eaFormsGenerator.FG_FormSettings(My.Settings.EnableGeneric, My.Settings.EnableToolTips, "")
                 Case frmSystemCheck.mLicenceAgreement
                     Dim agreement As New Form With {.Text = frmSystemCheck.mLicenceAgreement, .Width = 640, .Height = 480}
                     agreement.Controls.Add(New RichTextBox With {.Dock = DockStyle.Fill, .ReadOnly = True, .Rtf = My.Resources.LicenceAgreement})
