@@ -132,6 +132,21 @@ Public Class eaFormsGeneratorTests
     End Sub
 
     <Fact>
+    Public Sub DataGridSitsAtItsPlaceWithTheIDColumnHidden()
+        Dim grid = Cd("datagrid", "Attributes", 40)
+        grid.DGDefinition = New FDCD.DGDefinition("Attributes", "", New ArrayList From {New FDCD.DGtriplets With {.ElementType = "Attribute"}},
+                                                  New ArrayList From {New FDCD.DGColumn With {.ColumnName = "Name", .DataField = "attribute.Name", .columnType = "DGTB"}})
+        AddForm(grid)
+        Dim shown As String = ""
+        Present(el, Sub(f)
+                        Dim g = DirectCast(C(f, "Attributes"), DataGridView)
+                        shown = String.Join("|", g.Location, g.Columns(0).Visible, g.Rows(0).Cells(1).Value)
+                        Click(f, "Cancel")
+                    End Sub)
+        Assert.Equal("{X=10,Y=40}|False|Id", shown)
+    End Sub
+
+    <Fact>
     Public Sub JScriptButtonRunsAgainstTheElement()
         AddForm(Cd("button", "Run script", 40, "JScript" & vbCrLf & "function main() { Element.Alias = 'by ' + Element.Name; Element.Update(); return 1; }"))
         Present(el, Sub(f) Click(f, "Run script"), Sub(f) Click(f, "Cancel"))

@@ -228,9 +228,8 @@ Friend Class FG_DataGridView
 
 
                 ' Column 0 holds each row's model ID (element, package element or attribute ID).
-                ' It stays present but hidden and zero-width, and every index calculation in this
+                ' It stays present but hidden, and every index calculation in this
                 ' class assumes it sits at index 0.
-                Columns(0).Width = 0
                 Columns(0).ReadOnly = True
                 Columns(0).Visible = False
                 Me.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
@@ -1078,7 +1077,7 @@ Friend Class FG_DataGridView
             runningColumnTotal = 0
             dgw = Me.Columns.GetColumnsWidth(DataGridViewElementStates.Displayed)
             ' Columns 1 to N-2 scale by Me.Width / lastDGwidth. The last column takes the rest, so
-            ' the total matches the control width, and column 0 stays at 0. Example: growing from
+            ' the total matches the control width, and column 0 stays hidden. Example: growing from
             ' 400 to 500 turns an 80-pixel column into 80 * 500 / 400 = 100.
             For currentColumn = 1 To NoColumns - 2
                 Columns(currentColumn).Width = _
@@ -1086,7 +1085,6 @@ Friend Class FG_DataGridView
                 runningColumnTotal = runningColumnTotal + Columns(currentColumn).Width
             Next currentColumn
             Columns(NoColumns - 1).Width = Me.Width - runningColumnTotal
-            Columns(0).Width = 0
             lastDGwidth = Me.Width
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString)
@@ -1142,7 +1140,6 @@ Friend Class FG_DataGridView
             End If
             Columns(NoColumns - 1).Width = TerminalColumGap
 
-            Columns(0).Width = 0
             lastDGwidth = Me.Width
             ' Rows are reloaded so read-only text is cut again to the new column widths.
             refreshControl()
