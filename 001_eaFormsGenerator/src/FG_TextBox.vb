@@ -77,13 +77,13 @@ Class FG_TextBox
             ' Only types 1 and 2 load a value; any other type leaves the box empty.
             Select Case myPanel.EAItem.EAFType
                 Case 1 ' Element
-                    ' This field shows the item's status only when the default value is a GUID
-                    ' from this model; otherwise the box stays empty.
+                    ' This field shows the status of the element whose GUID is the default value,
+                    ' when that GUID is from this model; otherwise the box stays empty.
                     If pCD.Value = "Linked package status" Then
                         ' see if we have a valid element guid
                         If ItemChecks.isValidObjectGUIDForThisModel(FG_Panel.FG_PanelRepository, myCD.DefaultValue) Then
                             Dim ldEl As EA.Element = FG_Panel.FG_PanelRepository.GetElementByGuid(myCD.DefaultValue)
-                            Me.Text = EAItemContent.getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, "element.Status")
+                            Me.Text = ldEl.Status
                         End If
                     Else
                         Me.Text = EAItemContent.getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value)
