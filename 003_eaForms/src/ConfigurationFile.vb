@@ -127,7 +127,7 @@ Friend Class ConfigurationFile
 
     Private Function getDateStamp() As UInt32
         Try
-            Dim ss As String = DateTime.Now.ToString("yyyyMMddhh")
+            Dim ss As String = DateTime.Now.ToString("yyyyMMddHH")
             Dim rr As UInt32 = Convert.ToUInt32(ss)
             Return rr
         Catch ex As Exception
