@@ -181,7 +181,7 @@ Friend Class FS_FormStore
                 ElseIf OperatingMode = RalnoRo.LicenceFunctions.operatingmode.eaFormRT_issued Then
                     fileModeText = "RunTime"
                 End If
-                filename = FileFunctions.GetAnImportFromFilename(pFilename, "", "Load file", "XML")
+                filename = FileFunctions.GetAnImportFromFilename(pFilename, fileModeText, "Load file", "XML")
             End If
             content = ""
             Try
@@ -199,7 +199,11 @@ Friend Class FS_FormStore
                         Return False
                     End Try
 
-                    content = file.ReadToEnd()
+                    Try
+                        content = file.ReadToEnd()
+                    Finally
+                        file.Close()
+                    End Try
                     Dim header As String = Strings.Left(content, 5)
                     If header = "<?xml" And OperatingMode = RalnoRo.LicenceFunctions.operatingmode.eaFormLITE Then
                         MsgBox("Form Definition file not valid for eaForms Lite", MsgBoxStyle.Critical Or vbSystemModal Or vbQuestion)
@@ -214,7 +218,6 @@ Friend Class FS_FormStore
                             MsgBox("Failed to read contents from file " & filename, MsgBoxStyle.Critical Or vbSystemModal Or vbQuestion)
                         End If
                     End If
-                    file.Close()
                 Else
                     VELVIVANLogForm.info("Definition load - File does not exist, filename = " & filename)
                     Return ""
