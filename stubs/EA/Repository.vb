@@ -74,7 +74,9 @@ Public Class Repository
             root.Add(x)
         Next
         root.Add(Rows)
-        root.Save(Path)
+        ' Written beside the model file and then put in its place, so a failed write leaves the model file whole.
+        root.Save(Path & ".new")
+        IO.File.Replace(Path & ".new", Path, Nothing)
         Store.Clear() : Rows.Clear()
         Path = ""
     End Sub
