@@ -94,6 +94,7 @@ Public Class eaFormsAddIn
                 Case frmSystemCheck.mSettings
                     Dim settingsForm As New frmSettings
                     settingsForm.ShowDialog()
+                    myFGController.FG_FormSettings = New eaFormsGenerator.FG_FormSettings(My.Settings.EnableGeneric, My.Settings.EnableToolTips, "")
                 Case frmSystemCheck.mLicenceAgreement
                     Dim agreement As New Form With {.Text = frmSystemCheck.mLicenceAgreement, .Width = 640, .Height = 480}
                     agreement.Controls.Add(New RichTextBox With {.Dock = DockStyle.Fill, .ReadOnly = True, .Rtf = My.Resources.LicenceAgreement})
@@ -193,9 +194,9 @@ Public Class eaFormsAddIn
     Private Function editSelectedItem(ByVal Repository As EA.Repository) As Boolean
         Dim item As I_EAFormItem = Nothing
         If currentlySelectedObjectType = EA.ObjectType.otElement AndAlso lastElement IsNot Nothing Then
-            item = New EAFElement(lastElement)
+            item = New EAFElement(Repository.GetElementByGuid(currentlySelectedObjectGUID))
         ElseIf currentlySelectedObjectType = EA.ObjectType.otConnector AndAlso lastConnector IsNot Nothing Then
-            item = New EAFConnector(lastConnector)
+            item = New EAFConnector(Repository.GetConnectorByGuid(currentlySelectedObjectGUID))
         End If
         If item Is Nothing Then Return False
         Return myFGController.HandleRequest(Repository, item, My.Settings.TabAsDefault)
