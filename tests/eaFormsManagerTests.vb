@@ -19,10 +19,33 @@ Public Class eaFormsManagerTests
         Return fm
     End Function
 
+    ' On a shown window, where the list keeps its selection, as in EA's add-in window.
+    Private Shared Function shownManager(pRepository As EA.Repository) As FM1
+        Dim fm As New FM1, host As New Form
+        host.Controls.Add(fm) : host.Show()
+        fm.setupInfo(pRepository, New FB_Settings, New LicenceFunctions)
+        Return fm
+    End Function
+
     Private Shared Function newForm(fm As FM1, pName As String) As FormDefinition
         Dim fd As New FormDefinition With {.Name = pName, .ElementType = "Class"}
         Return fm.addNewForm(fd)
     End Function
+
+    ' Runs the work; each timer tick hands the topmost modal window to the next step.
+    Private Shared Sub Answering(work As Action, ParamArray steps() As Action(Of Form))
+        Dim i = 0, t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f IsNot Nothing AndAlso i < steps.Length Then i += 1 : f.BeginInvoke(steps(i - 1), f)
+                           End Sub
+        t.Start()
+        Try
+            work()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
 
     Private Shared Function rows(fm As FM1) As String
         Return String.Join(";", fm.lvFDs.Items.Cast(Of ListViewItem).Select(
@@ -107,5 +130,21 @@ Public Class eaFormsManagerTests
         Finally
             frm.closeMe()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub PreviewShowsTheFormOnTheElementSelectedInTheModel()
+        Dim repo As New EA.Repository
+        Dim model As EA.Package = repo.Models.AddNew("Model", "") : model.Update()
+        Dim el As EA.Element = model.Elements.AddNew("Login", "Class") : el.Update()
+        repo.ShowInProjectView(el)
+        Dim fm As FM1 = shownManager(repo)
+        newForm(fm, "Shown")
+        Dim shown As String = ""
+        Answering(AddressOf fm.btPreview.PerformClick, Sub(f)
+                                                          f.Close()
+                                                          shown = f.Text & "|" & CType(f, eaFormsGenerator.FG_Form).FG_FormPanel?.Controls("element.Name")?.Text
+                                                      End Sub)
+        Assert.Equal("Preview - Shown|Login", shown)
     End Sub
 End Class

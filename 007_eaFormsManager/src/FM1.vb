@@ -239,8 +239,21 @@ Public Class FM1
     Private Sub btPreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btPreview.Click
         Dim fd As FormDefinition = selectedFD()
         If fd Is Nothing Then Exit Sub
+        ' The form is filled from the item selected in the model: a connector for a connector form,
+        ' else an element.
+        Dim selected As Object = _Repository.GetContextObject()
+        Dim item As I_EAFormItem = Nothing
+        If fd.EAFormType = EAFFormType.Connector Then
+            If TypeOf selected Is Connector Then item = New EAFConnector(selected)
+        ElseIf TypeOf selected Is Element Then
+            item = New EAFElement(selected)
+        End If
+        If item Is Nothing Then
+            MsgBox("Select in the model the " & If(fd.EAFormType = EAFFormType.Connector, "connector", "element") & " to preview the form on", MsgBoxStyle.Information, "Preview")
+            Exit Sub
+        End If
         Dim fgc As New eaFormsGenerator.FG_Controller(_Repository, False)
-        fgc.presentViewForm(Nothing, fd, True, "Preview - " & fd.Name, False, My.Settings.DefaultVBScript, My.Settings.DefaultJScript)
+        fgc.presentViewForm(item, fd, True, "Preview - " & fd.Name, False, My.Settings.DefaultVBScript, My.Settings.DefaultJScript)
     End Sub
 
     Private Sub btLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btLoad.Click

@@ -24,7 +24,10 @@ Module Host
             tree.Nodes.Add(packageNode(model))
         Next
         tree.ExpandAll()
-        AddHandler tree.AfterSelect, Sub(s, e) addIn.EA_OnContextItemChanged(repository, e.Node.Tag(0), e.Node.Tag(1))
+        AddHandler tree.AfterSelect, Sub(s, e)
+                                         repository.ShowInProjectView(e.Node.Tag(2))
+                                         addIn.EA_OnContextItemChanged(repository, e.Node.Tag(0), e.Node.Tag(1))
+                                     End Sub
         AddHandler tree.NodeMouseDoubleClick, Sub(s, e) addIn.EA_OnContextItemDoubleClicked(repository, e.Node.Tag(0), e.Node.Tag(1))
 
         Dim menuBar As New MenuStrip
@@ -57,16 +60,16 @@ Module Host
     End Sub
 
     Private Function packageNode(ByVal package As EA.Package) As TreeNode
-        Dim node As New TreeNode(package.Name) With {.Tag = New Object() {package.PackageGUID, EA.ObjectType.otPackage}}
+        Dim node As New TreeNode(package.Name) With {.Tag = New Object() {package.PackageGUID, EA.ObjectType.otPackage, package}}
         For Each child As EA.Package In package.Packages
             node.Nodes.Add(packageNode(child))
         Next
         For Each element As EA.Element In package.Elements
             Dim elementNode As TreeNode = node.Nodes.Add(element.Name)
-            elementNode.Tag = New Object() {element.ElementGUID, EA.ObjectType.otElement}
+            elementNode.Tag = New Object() {element.ElementGUID, EA.ObjectType.otElement, element}
             For Each connector As EA.Connector In element.Connectors
                 If connector.ClientID = element.ElementID Then
-                    elementNode.Nodes.Add(New TreeNode(connector.Type & " " & connector.Name) With {.Tag = New Object() {connector.ConnectorGUID, EA.ObjectType.otConnector}})
+                    elementNode.Nodes.Add(New TreeNode(connector.Type & " " & connector.Name) With {.Tag = New Object() {connector.ConnectorGUID, EA.ObjectType.otConnector, connector}})
                 End If
             Next
         Next

@@ -23,6 +23,7 @@ Public Class Repository
     ' The host's current selection.
     Private CurrentDiagramID As Integer
     Private TreeSelectedPackageID As Integer
+    Private ContextItem As Item
     Private Technologies As New List(Of String)
 
     Public Property ProjectGUID As String = NewGuid()
@@ -203,7 +204,14 @@ Public Class Repository
         Return If(Find(Of Package)(Function(x) x.Id = TreeSelectedPackageID), Find(Of Package)(Function(x) x.ParentID = 0))
     End Function
 
+    ''' <summary>The item the host has selected, as the model now holds it; Nothing when none is.</summary>
+    Public Function GetContextObject() As Object
+        Return Store.FirstOrDefault(Function(s) ContextItem IsNot Nothing AndAlso s.GetType Is ContextItem.GetType AndAlso s.Id = ContextItem.Id)?.Copy
+    End Function
+
+    ''' <summary>Selects the item, as the host does when one is chosen in its tree.</summary>
     Public Sub ShowInProjectView(ByVal Item As Object)
+        ContextItem = Item
         If TypeOf Item Is Element Then TreeSelectedPackageID = Item.PackageID
     End Sub
 
