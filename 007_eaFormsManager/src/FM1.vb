@@ -194,7 +194,13 @@ Public Class FM1
         Try
             Dim fd As New FormDefinition
             fd.EAFormType = If(chkConnector.Checked, EAFFormType.Connector, EAFFormType.Element)
-            If New frmNewElementInformation(_Repository, fd).ShowDialog() = DialogResult.OK Then addNewForm(fd)
+            ' frmNewElementInformation lists element types only, so a connector form gets its
+            ' starter controls and is then named and typed in the definition dialog.
+            If Not chkConnector.Checked Then
+                If New frmNewElementInformation(_Repository, fd).ShowDialog() = DialogResult.OK Then addNewForm(fd)
+            ElseIf New afrmFormDefinition(_Repository, FormDefinition.createNewConnectorFormDefinition(fd), FormStore).ShowDialog() = DialogResult.Yes AndAlso FormStore.AddNewFD(fd) Then
+                Refreshlist(fd.sessionID)
+            End If
         Catch ex As Exception
             reportException("Manage form definitions - new form exception", ex.ToString)
         End Try
