@@ -147,4 +147,15 @@ Public Class eaFormsManagerTests
                                                       End Sub)
         Assert.Equal("Preview - Shown|Login", shown)
     End Sub
+
+    <Fact>
+    Public Sub CancelInSaveLibraryAndExportWritesNothing()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = newManager("")
+        fm.FormStore.setFDActive(newForm(fm, "Kept"))
+        fm.updatesettings(New FB_Settings With {.RunTimeFDFilename = file})
+        Answering(Sub() Assert.Equal("", fm.saveLibrary(file, True)), Sub(f) f.Close())
+        Answering(AddressOf fm.btExport.PerformClick, Sub(f) f.Close())
+        Assert.Equal(0, New FileInfo(file).Length)
+    End Sub
 End Class

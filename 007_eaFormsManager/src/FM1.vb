@@ -173,7 +173,12 @@ Public Class FM1
     End Function
 
     Friend Function saveLibrary(ByVal pFilename As String, ByVal pPrompt As Boolean) As String
-        saveLibrary = FormStore.SaveFormStore(pFilename, "Save design library", True, pPrompt)
+        ' Asked here, so that Cancel writes nothing.
+        If pPrompt Then
+            pFilename = FileFunctions.GetASaveAsFilename(pFilename, "Save design library", "XML", True)
+            If pFilename = "" Then Return ""
+        End If
+        saveLibrary = FormStore.SaveFormStore(pFilename, "Save design library", True, False)
         If saveLibrary <> "" Then RaiseEvent RefreshDesignerFileName(saveLibrary)
     End Function
 
@@ -271,7 +276,7 @@ Public Class FM1
     End Sub
 
     Private Sub btExport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btExport.Click
-        Dim filename As String = FileFunctions.GetASaveAsFilename(_Settings.RunTimeFDFilename, "Export for run time", "")
+        Dim filename As String = FileFunctions.GetASaveAsFilename(_Settings.RunTimeFDFilename, "Export for run time", "", True)
         If filename <> "" Then exportForRunTime(filename)
     End Sub
 

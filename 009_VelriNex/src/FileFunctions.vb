@@ -38,11 +38,12 @@ Public Module FileFunctions
     ' ==============================================================
     Public Function GetASaveAsFilename(ByVal pFileName As String _
                                          , ByVal myFileDialogTitle As String _
-                                         , Optional ByVal pExt As String = "XML") As String
+                                         , Optional ByVal pExt As String = "XML" _
+                                         , Optional ByVal pEmptyOnCancel As Boolean = False) As String
         ' ==============================================================
         '
         ' Raises a FileSave dialog, initialised with the input filename. 
-        ' Returns the chosen filename (unchanged if the User cancels out)
+        ' Returns the chosen filename (unchanged if the User cancels out, or "" with pEmptyOnCancel)
         '
         Try
             Dim myFileName As String
@@ -69,8 +70,12 @@ Public Module FileFunctions
             filenamedialog.FileName = myFileName
             filenamedialog.AddExtension = True
             ' On cancel the input or default name comes back, so a caller cannot tell a cancel
-            ' from choosing that same name.
-            If filenamedialog.ShowDialog() = DialogResult.OK Then myFileName = filenamedialog.FileName
+            ' from choosing that same name, unless it asks for "" with pEmptyOnCancel.
+            If filenamedialog.ShowDialog() = DialogResult.OK Then
+                myFileName = filenamedialog.FileName
+            ElseIf pEmptyOnCancel Then
+                myFileName = ""
+            End If
 
             filenamedialog.Dispose()
             Return myFileName
