@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Collections.Specialized
+Imports System.Reflection
 Imports eaFormsLibrary
 Imports eaFormsManager
 Imports eaFormsPanel
@@ -157,5 +158,35 @@ Public Class eaFormsManagerTests
         Answering(Sub() Assert.Equal("", fm.saveLibrary(file, True)), Sub(f) f.Close())
         Answering(AddressOf fm.btExport.PerformClick, Sub(f) f.Close())
         Assert.Equal(0, New FileInfo(file).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ChangesMadeInDialogsStayWhenTheMouseCrossesTheDesigner()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = shownManager(New EA.Repository)
+        Dim fd As FormDefinition = newForm(fm, "Edited")
+        Dim cd As ControlDefinition = CType(fd.Controls(0), ControlDefinition)
+        Dim frm As FB_Form = fm.designFD(fd)
+        ' Runs a handler of the designer's panel: the mouse leaving it, or its Edit Form menu item.
+        Dim onPanel As Action(Of String, Object()) = Sub(m, args) GetType(FB_Panel).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.Controls.OfType(Of FB_Panel).Single(), args)
+        ' Each dialog moves the control (as its control editor does) and widens the form.
+        Dim edit As Func(Of Integer, Action(Of Form)) = Function(n) Sub(f)
+                                                                       cd.x = n : cd.y = n
+                                                                       CType(f, afrmFormDefinition).tbFormWidth.Text = CStr(700 + n)
+                                                                       CType(f, afrmFormDefinition).btUpdate.PerformClick()
+                                                                   End Sub
+        Try
+            Answering(AddressOf fm.btEditFD.PerformClick, edit(40))
+            onPanel("OnMouseLeave", {EventArgs.Empty})
+            Assert.Equal({40, 40, 740}, {cd.x, cd.y, fd.Width})
+            Answering(Sub() onPanel("menuItemEdit_Click", {Nothing, EventArgs.Empty}), edit(60))
+            onPanel("OnMouseLeave", {EventArgs.Empty})
+            fm.saveLibrary(file, False)
+            Dim saved As FormDefinition = newManager(file).FormStore.FDs()(0)
+            Dim savedCD As ControlDefinition = CType(saved.Controls(0), ControlDefinition)
+            Assert.Equal({60, 60, 760}, {savedCD.x, savedCD.y, saved.Width})
+        Finally
+            frm.closeMe()
+        End Try
     End Sub
 End Class

@@ -224,6 +224,9 @@ Friend Class FB_Panel
                 ' definition with a 22 pixel bar gives a 600 x 422 form, and
                 ' FB_Panel_MouseLeave reverses this.
                 myI_FBForm = CType(Me.Parent, I_FBForm)
+                ' The definition is newer than the controls on screen, so FB_Panel_Resize must not
+                ' write them back while the parent is resized; RefreshPanel clears the flag.
+                refreshingPanel = True
                 ' Resize the parent form to fit the new
                 myI_FBForm.Size = New Size(pFD.Width, pFD.Height + myI_FBForm.statusbar.Height)
                 ' Then the panel is refreshed
@@ -253,6 +256,7 @@ Friend Class FB_Panel
                 ' Only the current definition sizes the parent and goes to DataToSave; any
                 ' other ID is just logged. The panel is redrawn in both cases.
                 If pFDID = FP_FormDefinition.sessionID Then
+                    refreshingPanel = True
                     ' Resize the parent form to fit the new
                     myI_FBForm.Size = New Size(FP_FormDefinition.Width, FP_FormDefinition.Height + myI_FBForm.statusbar.Height)
                     ' Then the panel is refreshed

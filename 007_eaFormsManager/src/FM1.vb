@@ -233,6 +233,7 @@ Public Class FM1
     Private Sub btEditFD_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btEditFD.Click
         Dim fd As FormDefinition = selectedFD()
         If fd IsNot Nothing AndAlso fd.editFD(_Repository, FormStore) Then Refreshlist(fd.sessionID)
+        redrawDesigner()
     End Sub
 
     Private Sub btEditControls_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btEditControls.Click
@@ -241,6 +242,15 @@ Public Class FM1
         Dim frm As New frmControlProperties(_Repository, fd, FormStore)
         frm.ShowDialog()
         frm.Dispose()
+        redrawDesigner()
+    End Sub
+
+    ''' <summary>
+    ''' The open designer is drawn again from its definition after a dialog, or the mouse crossing
+    ''' it writes its old layout back over the dialog's changes.
+    ''' </summary>
+    Private Sub redrawDesigner()
+        If _Designer IsNot Nothing AndAlso Not _Designer.IsDisposed Then _Designer.RedrawForm()
     End Sub
 
     Private Sub btDesign_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btDesign.Click
