@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Collections.Specialized
+Imports System.Reflection
 Imports eaFormsLibrary
 Imports eaFormsManager
 Imports eaFormsPanel
@@ -19,10 +20,33 @@ Public Class eaFormsManagerTests
         Return fm
     End Function
 
+    ' On a shown window, where the list keeps its selection, as in EA's add-in window.
+    Private Shared Function shownManager(pRepository As EA.Repository) As FM1
+        Dim fm As New FM1, host As New Form
+        host.Controls.Add(fm) : host.Show()
+        fm.setupInfo(pRepository, New FB_Settings, New LicenceFunctions)
+        Return fm
+    End Function
+
     Private Shared Function newForm(fm As FM1, pName As String) As FormDefinition
         Dim fd As New FormDefinition With {.Name = pName, .ElementType = "Class"}
         Return fm.addNewForm(fd)
     End Function
+
+    ' Runs the work; each timer tick hands the topmost modal window to the next step.
+    Private Shared Sub Answering(work As Action, ParamArray steps() As Action(Of Form))
+        Dim i = 0, t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
+                               If f IsNot Nothing AndAlso i < steps.Length Then i += 1 : f.BeginInvoke(steps(i - 1), f)
+                           End Sub
+        t.Start()
+        Try
+            work()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
 
     Private Shared Function rows(fm As FM1) As String
         Return String.Join(";", fm.lvFDs.Items.Cast(Of ListViewItem).Select(
@@ -104,6 +128,63 @@ Public Class eaFormsManagerTests
             Dim cd As ControlDefinition = CType(c, I_FB_Control).myCD
             Assert.Equal({33, 44}, {cd.x, cd.y})
             Assert.Contains(cd, fd.Controls.Cast(Of ControlDefinition))
+        Finally
+            frm.closeMe()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PreviewShowsTheFormOnTheElementSelectedInTheModel()
+        Dim repo As New EA.Repository
+        Dim model As EA.Package = repo.Models.AddNew("Model", "") : model.Update()
+        Dim el As EA.Element = model.Elements.AddNew("Login", "Class") : el.Update()
+        repo.ShowInProjectView(el)
+        Dim fm As FM1 = shownManager(repo)
+        newForm(fm, "Shown")
+        Dim shown As String = ""
+        Answering(AddressOf fm.btPreview.PerformClick, Sub(f)
+                                                          f.Close()
+                                                          shown = f.Text & "|" & CType(f, eaFormsGenerator.FG_Form).FG_FormPanel?.Controls("element.Name")?.Text
+                                                      End Sub)
+        Assert.Equal("Preview - Shown|Login", shown)
+    End Sub
+
+    <Fact>
+    Public Sub CancelInSaveLibraryAndExportWritesNothing()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = newManager("")
+        fm.FormStore.setFDActive(newForm(fm, "Kept"))
+        fm.updatesettings(New FB_Settings With {.RunTimeFDFilename = file})
+        Answering(Sub() Assert.Equal("", fm.saveLibrary(file, True)), Sub(f) f.Close())
+        Answering(AddressOf fm.btExport.PerformClick, Sub(f) f.Close())
+        Assert.Equal(0, New FileInfo(file).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ChangesMadeInDialogsStayWhenTheMouseCrossesTheDesigner()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = shownManager(New EA.Repository)
+        Dim fd As FormDefinition = newForm(fm, "Edited")
+        Dim cd As ControlDefinition = CType(fd.Controls(0), ControlDefinition)
+        Dim frm As FB_Form = fm.designFD(fd)
+        ' Runs a handler of the designer's panel: the mouse leaving it, or its Edit Form menu item.
+        Dim onPanel As Action(Of String, Object()) = Sub(m, args) GetType(FB_Panel).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.Controls.OfType(Of FB_Panel).Single(), args)
+        ' Each dialog moves the control (as its control editor does) and widens the form.
+        Dim edit As Func(Of Integer, Action(Of Form)) = Function(n) Sub(f)
+                                                                       cd.x = n : cd.y = n
+                                                                       CType(f, afrmFormDefinition).tbFormWidth.Text = CStr(700 + n)
+                                                                       CType(f, afrmFormDefinition).btUpdate.PerformClick()
+                                                                   End Sub
+        Try
+            Answering(AddressOf fm.btEditFD.PerformClick, edit(40))
+            onPanel("OnMouseLeave", {EventArgs.Empty})
+            Assert.Equal({40, 40, 740}, {cd.x, cd.y, fd.Width})
+            Answering(Sub() onPanel("menuItemEdit_Click", {Nothing, EventArgs.Empty}), edit(60))
+            onPanel("OnMouseLeave", {EventArgs.Empty})
+            fm.saveLibrary(file, False)
+            Dim saved As FormDefinition = newManager(file).FormStore.FDs()(0)
+            Dim savedCD As ControlDefinition = CType(saved.Controls(0), ControlDefinition)
+            Assert.Equal({60, 60, 760}, {savedCD.x, savedCD.y, saved.Width})
         Finally
             frm.closeMe()
         End Try

@@ -173,7 +173,12 @@ Public Class FM1
     End Function
 
     Friend Function saveLibrary(ByVal pFilename As String, ByVal pPrompt As Boolean) As String
-        saveLibrary = FormStore.SaveFormStore(pFilename, "Save design library", True, pPrompt)
+        ' Asked here, so that Cancel writes nothing.
+        If pPrompt Then
+            pFilename = FileFunctions.GetASaveAsFilename(pFilename, "Save design library", "XML", True)
+            If pFilename = "" Then Return ""
+        End If
+        saveLibrary = FormStore.SaveFormStore(pFilename, "Save design library", True, False)
         If saveLibrary <> "" Then RaiseEvent RefreshDesignerFileName(saveLibrary)
     End Function
 
@@ -194,7 +199,13 @@ Public Class FM1
         Try
             Dim fd As New FormDefinition
             fd.EAFormType = If(chkConnector.Checked, EAFFormType.Connector, EAFFormType.Element)
-            If New frmNewElementInformation(_Repository, fd).ShowDialog() = DialogResult.OK Then addNewForm(fd)
+            ' frmNewElementInformation lists element types only, so a connector form gets its
+            ' starter controls and is then named and typed in the definition dialog.
+            If Not chkConnector.Checked Then
+                If New frmNewElementInformation(_Repository, fd).ShowDialog() = DialogResult.OK Then addNewForm(fd)
+            ElseIf New afrmFormDefinition(_Repository, FormDefinition.createNewConnectorFormDefinition(fd), FormStore).ShowDialog() = DialogResult.Yes AndAlso FormStore.AddNewFD(fd) Then
+                Refreshlist(fd.sessionID)
+            End If
         Catch ex As Exception
             reportException("Manage form definitions - new form exception", ex.ToString)
         End Try
@@ -222,6 +233,7 @@ Public Class FM1
     Private Sub btEditFD_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btEditFD.Click
         Dim fd As FormDefinition = selectedFD()
         If fd IsNot Nothing AndAlso fd.editFD(_Repository, FormStore) Then Refreshlist(fd.sessionID)
+        redrawDesigner()
     End Sub
 
     Private Sub btEditControls_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btEditControls.Click
@@ -230,6 +242,15 @@ Public Class FM1
         Dim frm As New frmControlProperties(_Repository, fd, FormStore)
         frm.ShowDialog()
         frm.Dispose()
+        redrawDesigner()
+    End Sub
+
+    ''' <summary>
+    ''' The open designer is drawn again from its definition after a dialog, or the mouse crossing
+    ''' it writes its old layout back over the dialog's changes.
+    ''' </summary>
+    Private Sub redrawDesigner()
+        If _Designer IsNot Nothing AndAlso Not _Designer.IsDisposed Then _Designer.RedrawForm()
     End Sub
 
     Private Sub btDesign_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btDesign.Click
@@ -239,8 +260,21 @@ Public Class FM1
     Private Sub btPreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btPreview.Click
         Dim fd As FormDefinition = selectedFD()
         If fd Is Nothing Then Exit Sub
+        ' The form is filled from the item selected in the model: a connector for a connector form,
+        ' else an element.
+        Dim selected As Object = _Repository.GetContextObject()
+        Dim item As I_EAFormItem = Nothing
+        If fd.EAFormType = EAFFormType.Connector Then
+            If TypeOf selected Is Connector Then item = New EAFConnector(selected)
+        ElseIf TypeOf selected Is Element Then
+            item = New EAFElement(selected)
+        End If
+        If item Is Nothing Then
+            MsgBox("Select in the model the " & If(fd.EAFormType = EAFFormType.Connector, "connector", "element") & " to preview the form on", MsgBoxStyle.Information, "Preview")
+            Exit Sub
+        End If
         Dim fgc As New eaFormsGenerator.FG_Controller(_Repository, False)
-        fgc.presentViewForm(Nothing, fd, True, "Preview - " & fd.Name, False, My.Settings.DefaultVBScript, My.Settings.DefaultJScript)
+        fgc.presentViewForm(item, fd, True, "Preview - " & fd.Name, False, My.Settings.DefaultVBScript, My.Settings.DefaultJScript)
     End Sub
 
     Private Sub btLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btLoad.Click
@@ -252,7 +286,7 @@ Public Class FM1
     End Sub
 
     Private Sub btExport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btExport.Click
-        Dim filename As String = FileFunctions.GetASaveAsFilename(_Settings.RunTimeFDFilename, "Export for run time", "")
+        Dim filename As String = FileFunctions.GetASaveAsFilename(_Settings.RunTimeFDFilename, "Export for run time", "", True)
         If filename <> "" Then exportForRunTime(filename)
     End Sub
 
