@@ -344,14 +344,16 @@ Public Class Repository
 #End Region
 
 #Region "Windows"
-    ''' <summary>Makes the control of that full class name (from the loaded assemblies) and shows it in a window.</summary>
+    ''' <summary>Makes the control of that full class name (from the loaded assemblies) and shows it in a window of its size.</summary>
     Public Function AddWindow(ByVal WindowName As String, ByVal ControlID As String) As Object
         Dim t As Type = AppDomain.CurrentDomain.GetAssemblies.Select(Function(a) a.GetType(ControlID)).FirstOrDefault(Function(x) x IsNot Nothing)
         If t Is Nothing Then Return Nothing
         Dim c As Control = DirectCast(Activator.CreateInstance(t), Control)
-        Dim f As New Form With {.Text = WindowName}
+        Dim f As New Form With {.Text = WindowName, .ClientSize = c.Size}
         c.Dock = DockStyle.Fill
         f.Controls.Add(c)
+        ' A control filled after it is shown (a run-time form's tab) gets a window that fits what it holds.
+        AddHandler c.ControlAdded, Sub() f.ClientSize = c.PreferredSize
         Windows(WindowName) = f
         f.Show()
         Return c
