@@ -24,8 +24,15 @@ Module Host
             tree.Nodes.Add(packageNode(model))
         Next
         tree.ExpandAll()
-        AddHandler tree.AfterSelect, Sub(s, e) addIn.EA_OnContextItemChanged(repository, e.Node.Tag(0), e.Node.Tag(1))
-        AddHandler tree.NodeMouseDoubleClick, Sub(s, e) addIn.EA_OnContextItemDoubleClicked(repository, e.Node.Tag(0), e.Node.Tag(1))
+        ' A package selected in the tree is the tree-selected package; a double-clicked diagram that the
+        ' add-in leaves to EA opens as the current diagram.
+        AddHandler tree.AfterSelect, Sub(s, e)
+                                         If e.Node.Tag(1) = EA.ObjectType.otPackage Then repository.ShowInProjectView(repository.GetPackageByGuid(e.Node.Tag(0)))
+                                         addIn.EA_OnContextItemChanged(repository, e.Node.Tag(0), e.Node.Tag(1))
+                                     End Sub
+        AddHandler tree.NodeMouseDoubleClick, Sub(s, e)
+                                                  If Not addIn.EA_OnContextItemDoubleClicked(repository, e.Node.Tag(0), e.Node.Tag(1)) AndAlso e.Node.Tag(1) = EA.ObjectType.otDiagram Then repository.OpenDiagram(repository.GetDiagramByGuid(e.Node.Tag(0)).DiagramID)
+                                              End Sub
 
         Dim menuBar As New MenuStrip
         Dim rootName As String = CStr(addIn.EA_GetMenuItems(repository, MenuLocation, ""))
@@ -60,6 +67,9 @@ Module Host
         Dim node As New TreeNode(package.Name) With {.Tag = New Object() {package.PackageGUID, EA.ObjectType.otPackage}}
         For Each child As EA.Package In package.Packages
             node.Nodes.Add(packageNode(child))
+        Next
+        For Each diagram As EA.Diagram In package.Diagrams
+            node.Nodes.Add(New TreeNode(diagram.Name) With {.Tag = New Object() {diagram.DiagramGUID, EA.ObjectType.otDiagram}})
         Next
         For Each element As EA.Element In package.Elements
             Dim elementNode As TreeNode = node.Nodes.Add(element.Name)

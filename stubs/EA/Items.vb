@@ -87,6 +87,11 @@ Public Class Package
             Return New Collection(R, GetType(Element), Function(e) e.PackageID = Id AndAlso e.ParentID = 0 AndAlso e.Type <> "Package", Sub(e) e.PackageID = Id)
         End Get
     End Property
+    Public ReadOnly Property Diagrams As Collection
+        Get
+            Return C(GetType(Diagram), "PackageID")
+        End Get
+    End Property
 End Class
 
 Public Class Element
@@ -358,9 +363,15 @@ Public Class Diagram
     Public Property Name As String = ""
     Public Property Notes As String = ""
     Public Property ParentID As Integer
+    Public Property PackageID As Integer
     Public ReadOnly Property DiagramID As Integer
         Get
             Return Id
+        End Get
+    End Property
+    Public ReadOnly Property DiagramGUID As String
+        Get
+            Return Guid
         End Get
     End Property
     Public ReadOnly Property DiagramObjects As Collection

@@ -205,6 +205,7 @@ Public Class Repository
 
     Public Sub ShowInProjectView(ByVal Item As Object)
         If TypeOf Item Is Element Then TreeSelectedPackageID = Item.PackageID
+        If TypeOf Item Is Package Then TreeSelectedPackageID = DirectCast(Item, Package).Id
     End Sub
 
     Public Sub OpenDiagram(ByVal DiagramID As Integer)
