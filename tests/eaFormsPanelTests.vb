@@ -116,4 +116,20 @@ Public Class eaFormsPanelTests
         Assert.Equal({"eaformsbutton", "eaformstextbox"}, fd.Controls.Cast(Of ControlDefinition).Select(Function(c) c.ControlType))
         Assert.Equal(2, p.Controls.OfType(Of I_FB_Control).Count)
     End Sub
+
+    <Fact>
+    Public Sub AfterADeleteAndAnAddDeleteRemovesTheNewControl()
+        Dim fd As New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}
+        Dim p As FB_Panel = PanelWithTwo(fd)
+        Dim deleteTheTextBox = Sub()
+                                   Dim t As eafTextBox = p.Controls.OfType(Of eafTextBox).Single
+                                   t.myRS.mControl_MouseDown(t, Mouse(MouseButtons.Left, 5, 5))
+                                   Choose(t.myRS, "menuItemDelete_Click", DialogResult.Yes)
+                               End Sub
+        deleteTheTextBox()
+        ClickAt(p, 30, 200)
+        Choose(p, "SubMenuAddTextBox_Click")
+        deleteTheTextBox()
+        Assert.Equal({"eaformsbutton"}, fd.Controls.Cast(Of ControlDefinition).Select(Function(c) c.ControlType))
+    End Sub
 End Class

@@ -613,9 +613,9 @@ Friend Class FB_Panel
             ' Before saving the controls
             myNewControlDefinition.FormID = FP_FormDefinition.sessionID
             ' Set a new id for the control in the FD
-            myNewControlDefinition.ControlID = FP_FormDefinition.Controls.Count + 1
-            ' FormID and ControlID are set only after the dialog. With three controls the new
-            ' one gets ControlID 4.
+            myNewControlDefinition.ControlID = newControlID(FP_FormDefinition)
+            ' FormID and ControlID are set only after the dialog. With controls 1, 2 and 4 the
+            ' new one gets ControlID 5.
             FP_FormDefinition.Controls.Add(myNewControlDefinition)
 
             Return myNewControlDefinition
@@ -626,6 +626,17 @@ Friend Class FB_Panel
         End Try
 
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' One above the highest ControlID in the form definition, so no control of it has the new
+    ''' ID, also after a delete. Delete Control finds its control by this ID.
+    ''' </summary>
+    Friend Shared Function newControlID(ByVal pFormDefinition As eaFormsLibrary.FormDefinition) As Integer
+        newControlID = 1
+        For Each cd As eaFormsLibrary.ControlDefinition In pFormDefinition.Controls
+            If cd.ControlID >= newControlID Then newControlID = cd.ControlID + 1
+        Next
     End Function
 #End Region
 
@@ -676,7 +687,7 @@ Friend Class FB_Panel
                 ' Set the form id
                 myNewControlDefinition.FormID = pFormDefinition.sessionID
                 ' Set a new id for the control in the FD
-                myNewControlDefinition.ControlID = pFormDefinition.Controls.Count + 1
+                myNewControlDefinition.ControlID = newControlID(pFormDefinition)
                 ' Add the control to the FD
                 pFormDefinition.Controls.Add(myNewControlDefinition)
 
@@ -698,13 +709,13 @@ Friend Class FB_Panel
                 ' Set the form id
                 myNewControlDefinition.FormID = pFormDefinition.sessionID
                 ' Set a new id for the control in the FD
-                myNewControlDefinition.ControlID = pFormDefinition.Controls.Count + 1
+                myNewControlDefinition.ControlID = newControlID(pFormDefinition)
                 ' Add the control to the FD
                 pFormDefinition.Controls.Add(myNewControlDefinition)
 
                 ' Both definitions are now in the form definition, and the caller redraws.
-                ' Their IDs are consecutive because the count is read after the label is
-                ' added: with five controls they get 6 and 7.
+                ' Their IDs are consecutive because the highest ID is read after the label is
+                ' added: with 5 the highest, they get 6 and 7.
                 Return True
             End If ' of myResult OK
 

@@ -231,7 +231,7 @@ Partial Public Class RMCH
             lCopy.x += 10
             lCopy.y += 10
             lCopy.FormID = myPanel.FP_FormDefinition.sessionID
-            lCopy.ControlID = myPanel.FP_FormDefinition.Controls.Count + 1
+            lCopy.ControlID = FB_Panel.newControlID(myPanel.FP_FormDefinition)
             If AddCD2CurrentFD(lCopy) Then myPanel.adviseCDUpdateAndRefreshPanel(lCopy.FormID)
         Catch ex As Exception
             reportException("RMC menuItemCopy_Click - exception", ex.ToString)
