@@ -88,8 +88,6 @@ Friend Class frmControlProperties
             Dim o As PropertyGrid
             o = s
             If TypeOf o.SelectedObject Is CSD_ComboBox Then
-                Dim c As CSD_ComboBox = o.SelectedObject
-                c.DefaultValue = "Hello1"
             End If
         Catch ex As Exception
             reportException(ex.ToString, "")
