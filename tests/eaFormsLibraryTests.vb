@@ -154,4 +154,15 @@ Public Class eaFormsLibraryTests
         Dim log = Application.OpenForms.OfType(Of PririLia.VELVIVANLogForm)().Single()
         Assert.Contains("Description:No interpreter for 'VBScript'", log.LBTrace.Items.Cast(Of String)().Last())
     End Sub
+
+    <Fact>
+    Public Sub ControlEditorSavedUntouchedKeepsAComboBoxName()
+        Dim fd As New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}
+        Dim cd As New ControlDefinition("eaformscombobox", "element.Status", "", "", "", 10, 10, 140, 20) With {.Text = "New Combo Box"}
+        fd.Controls.Add(cd)
+        Dim f As New frmEditControlDefinition(r, cd, fd, New List(Of String))
+        f.Show()
+        f.btUpdate.PerformClick()
+        Assert.Equal({"element.Status", "New Combo Box"}, {cd.Name, cd.Text})
+    End Sub
 End Class

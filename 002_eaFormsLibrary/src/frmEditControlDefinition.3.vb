@@ -326,8 +326,9 @@ Partial Friend Class frmEditControlDefinition
                 cbComboBoxListSelector.Text = Ref_ComboBox.getEAItemComboboxReferenceListData(_FD.EAFormType, _Repository, cbComboBoxListSelector.Text, _FD.MDG, _FD.MDGStereotype, _FD.ElementType, False)
             End If
 
-            ' Name and Text both come from tbControlName, which the load fills from _Control.Text.
-            _Control.Name = tbControlName.Text
+            ' Text comes from tbControlName, which the load fills from _Control.Text. Name follows
+            ' the data source, as the run-time combo box saves to its Name.
+            _Control.Name = _Control.Value
             _Control.Text = tbControlName.Text
             _Control.ComboListSorted = cbComboBoxListSorted.Checked
             cbBorderStyle.Visible = False
