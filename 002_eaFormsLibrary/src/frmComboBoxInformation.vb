@@ -159,8 +159,8 @@ Class frmComboBoxInformation
             ' SelectedItem is Nothing unless an entry was picked from the list, so typed text or
             ' "NOT SET" comes back as Nothing.
             ComboBoxDefaultvalue = cbDefaultValue.SelectedItem
-            ' The result properties stay Nothing unless Save ran, so callers can check them to
-            ' tell Save from Cancel.
+            ' OK tells the caller to take the result properties; Cancel leaves them Nothing.
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString(), "")

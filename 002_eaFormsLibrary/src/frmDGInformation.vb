@@ -34,6 +34,10 @@ Friend Class frmDGInformation
 
     Dim myDG As DataGridView = Nothing
     Dim myDGSelectedRow As DataGridViewRow = Nothing
+    ''' <summary>
+    ''' The current cell when SelectionChanged last ran.
+    ''' </summary>
+    Dim lastSelectionCell As DataGridViewCell = Nothing
 
     ''' <summary>
     ''' The menu handlers compare sender.Text with these, so each menu item and its handler share
@@ -498,6 +502,10 @@ skipping:
 
     Private Sub dgElements_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgElements.SelectionChanged
         Try
+            ' One click can raise this several times for the same current cell; the combo box
+            ' editor opens on the first only.
+            If dgElements.CurrentCell Is lastSelectionCell Then Exit Sub
+            lastSelectionCell = dgElements.CurrentCell
             If TypeOf sender.currentCell Is DataGridViewComboBoxCell Then
                 Dim cell As DataGridViewComboBoxCell = CType(sender.currentcell, DataGridViewComboBoxCell)
 
@@ -516,15 +524,15 @@ skipping:
                             pType = tbMDGCoreElement.Text
                             pstereotype = cbElementTypes.SelectedItem
                         End If
-                        ' The current values are passed in so the editor starts from them.
-                        ' ShowDialog's result is not checked, so the editor's values are written
-                        ' back however it closed.
+                        ' The current values are passed in so the editor starts from them, and
+                        ' its values are written back on Save (OK) only.
                         Dim ComboBoxDefinition As New frmComboBoxInformation(_Repository, _FD, pDataset, _
                                                                              CType(dgElements.CurrentRow.Cells(colidxComboBoxValues).Value, String), _
                                                                               CType(dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value, String))
-                        ComboBoxDefinition.ShowDialog()
-                        dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
-                        dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
+                        If ComboBoxDefinition.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                            dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
+                            dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
+                        End If
                     End If
                 End If
             End If
@@ -612,9 +620,10 @@ skipping:
                             Dim ComboBoxDefinition As New frmComboBoxInformation(_Repository, _FD, pDataset, _
                                                                                  CType(dgElements.CurrentRow.Cells(colidxComboBoxValues).Value, String), _
                                                                                   CType(dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value, String))
-                            ComboBoxDefinition.ShowDialog()
-                            dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
-                            dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
+                            If ComboBoxDefinition.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                                dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
+                                dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
+                            End If
                         End If
                     End If
                 End If
