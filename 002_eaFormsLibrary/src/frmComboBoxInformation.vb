@@ -55,7 +55,7 @@ Class frmComboBoxInformation
 
                 'load and configure the combobox with the reference list names
                 If Strings.Left(myDataSource, 8) = "element." Or Strings.Left(myDataSource, 10) = "connector." Then
-                    For Each listref As String In _reflist
+                    For Each listref As String In If(_reflist, New ArrayList)
                         cbComboListSelection.Items.Add(listref)
                     Next
                 Else
