@@ -41,19 +41,11 @@ Public Class eaFormsGeneratorTests
         store.AddNewFD(fd)
     End Sub
 
-    ' Opens the element's form through the controller; each timer tick hands the topmost modal window to the next step.
+    ' Opens the element's form through the controller, its windows answered by the steps in turn.
     Private Function Present(e As EA.Element, ParamArray steps() As Action(Of Form)) As Boolean
-        Dim i = 0, t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
-                               If f IsNot Nothing AndAlso i < steps.Length Then i += 1 : f.BeginInvoke(steps(i - 1), f)
-                           End Sub
-        t.Start()
-        Try
-            Return New FG_Controller(r, store, New Dictionary(Of String, String), New FG_FormSettings(True, True, "")).HandleRequest(r, New EAFElement(e))
-        Finally
-            t.Stop()
-        End Try
+        Dim shown As Boolean
+        eaFormsManagerTests.Answering(Sub() shown = New FG_Controller(r, store, New Dictionary(Of String, String), New FG_FormSettings(True, True, "")).HandleRequest(r, New EAFElement(e)), steps)
+        Return shown
     End Function
 
     Private Shared Function C(f As Form, name As String) As Control

@@ -34,7 +34,7 @@ Public Class eaFormsManagerTests
     End Function
 
     ' Runs the work; each timer tick hands the topmost modal window to the next step.
-    Private Shared Sub Answering(work As Action, ParamArray steps() As Action(Of Form))
+    Friend Shared Sub Answering(work As Action, ParamArray steps() As Action(Of Form))
         Dim i = 0, t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal)
