@@ -23,8 +23,7 @@ Public Class eaFormsAddIn
             RTFormStore = New FS_FormStore(myLicence.getOperatingMode, My.Settings.RTPWs, Repository)
             RTFormStore.RTPassword = My.Settings.RunTimePassword
             configuredPrograms.Load(My.Settings.configuredProgramsDictionary)
-            myFGController = New eaFormsGenerator.FG_Controller(Repository, RTFormStore, configuredPrograms,
-                New eaFormsGenerator.FG_FormSettings(My.Settings.EnableGeneric, My.Settings.EnableToolTips, ""))
+            myFGController = New eaFormsGenerator.FG_Controller(Repository, RTFormStore, configuredPrograms, savedFormSettings())
         Catch ex As Exception
             reportException("EA_Connect exception", ex.ToString)
         End Try
@@ -94,7 +93,7 @@ Public Class eaFormsAddIn
                 Case frmSystemCheck.mSettings
                     Dim settingsForm As New frmSettings
                     settingsForm.ShowDialog()
-                    myFGController.FG_FormSettings = New eaFormsGenerator.FG_FormSettings(My.Settings.EnableGeneric, My.Settings.EnableToolTips, "")
+                    myFGController.FG_FormSettings = savedFormSettings()
                 Case frmSystemCheck.mLicenceAgreement
                     Dim agreement As New Form With {.Text = frmSystemCheck.mLicenceAgreement, .Width = 640, .Height = 480}
                     agreement.Controls.Add(New RichTextBox With {.Dock = DockStyle.Fill, .ReadOnly = True, .Rtf = My.Resources.LicenceAgreement})
@@ -190,6 +189,11 @@ Public Class eaFormsAddIn
             configuration.Dispose()
         End If
     End Sub
+
+    ''' <summary>The generator's switches as the Settings screen saved them.</summary>
+    Private Function savedFormSettings() As eaFormsGenerator.FG_FormSettings
+        Return New eaFormsGenerator.FG_FormSettings(My.Settings.EnableGeneric, My.Settings.EnableToolTips, "")
+    End Function
 
     Private Function editSelectedItem(ByVal Repository As EA.Repository) As Boolean
         Dim item As I_EAFormItem = Nothing
