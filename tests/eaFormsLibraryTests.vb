@@ -156,13 +156,22 @@ Public Class eaFormsLibraryTests
     End Sub
 
     <Fact>
-    Public Sub ControlEditorSavedUntouchedKeepsAComboBoxName()
+    Public Sub ControlEditorSavedUntouchedKeepsDataSourcesAndRelatedTypes()
+        Dim modelFile As String = Path.GetTempFileName()
+        File.WriteAllText(modelFile, "<Model><t_connectortypes Connector_Type=""Association"" /></Model>")
+        r.OpenFile(modelFile)
         Dim fd As New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}
         Dim cd As New ControlDefinition("eaformscombobox", "element.Status", "", "", "", 10, 10, 140, 20) With {.Text = "New Combo Box"}
-        fd.Controls.Add(cd)
-        Dim f As New frmEditControlDefinition(r, cd, fd, New List(Of String))
-        f.Show()
-        f.btUpdate.PerformClick()
-        Assert.Equal({"element.Status", "New Combo Box"}, {cd.Name, cd.Text})
+        Dim tagged As New ControlDefinition("eaformscombobox", "TV.Owner", "", "", "", 10, 40, 140, 20)
+        Dim related As New ControlDefinition("eaformsrelatedelement", "Related", "", "", "", 10, 70, 140, 80) With {
+            .RelatedElementType = "Class", .RelatedConnectorType = "Association"}
+        For Each c As ControlDefinition In {cd, tagged, related}
+            fd.Controls.Add(c)
+            Dim f As New frmEditControlDefinition(r, c, fd, New List(Of String))
+            f.Show()
+            f.btUpdate.PerformClick()
+        Next
+        Assert.Equal({"element.Status", "New Combo Box", "TV.Owner", "TV.Owner", "Class", "Association"},
+                     {cd.Name, cd.Text, tagged.Name, tagged.Value, related.RelatedElementType, related.RelatedConnectorType})
     End Sub
 End Class

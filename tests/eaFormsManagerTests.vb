@@ -189,4 +189,26 @@ Public Class eaFormsManagerTests
             frm.closeMe()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EditControlsChangesTheChosenTextBoxOfACopiedForm()
+        Dim file As String = Path.GetTempFileName()
+        Dim fm As FM1 = shownManager(New EA.Repository)
+        newForm(fm, "Original")
+        fm.btCopy.PerformClick()
+        ' The text box row is opened as a double-click opens it, and its x and width set as the grid sets them.
+        Answering(AddressOf fm.btEditControls.PerformClick, Sub(f)
+                                                               Dim cp As frmControlProperties = CType(f, frmControlProperties)
+                                                               cp.lvForms.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "eaformstextbox").Selected = True
+                                                               GetType(frmControlProperties).GetMethod("lvforms_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cp, {cp.lvForms, EventArgs.Empty})
+                                                               For Each p As String In {"x", "width"}
+                                                                   ComponentModel.TypeDescriptor.GetProperties(cp.pgControl.SelectedObject)(p).SetValue(cp.pgControl.SelectedObject, 77)
+                                                               Next
+                                                               cp.btSaveControlCD.PerformClick()
+                                                               f.Close()
+                                                           End Sub)
+        fm.saveLibrary(file, False)
+        Dim textBoxes = newManager(file).FormStore.FDs().Cast(Of FormDefinition).Select(Function(fd) fd.Controls.Cast(Of ControlDefinition).Single(Function(c) c.ControlType = "eaformstextbox"))
+        Assert.Equal({False, True}, textBoxes.Select(Function(c) c.x = 77 AndAlso c.width = 77))
+    End Sub
 End Class

@@ -23,6 +23,15 @@ Friend Class CSD_TextBox
 	End Sub
 
 	Public Overrides Function save() As ControlDefinition Implements I_CSD.save
-		
+		Try
+			' Text is a placeholder that is never loaded, so only Value is written back.
+			_CD = MyBase.save
+			If Not _CD Is Nothing Then
+				_CD.Value = Value
+			End If
+		Catch ex As Exception
+			PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
+		End Try
+		Return _CD
 	End Function
 End Class

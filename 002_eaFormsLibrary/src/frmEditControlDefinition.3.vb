@@ -281,7 +281,8 @@ Partial Friend Class frmEditControlDefinition
                     cbComboBoxDefaultValue.Items.Add(cbdefaultvalue)
                 Next
 
-                If Not _Control.Value = "" Then
+                ' A tagged value keeps the "Specify a tagged value" selection made above.
+                If Not _Control.Value = "" AndAlso Not TaggedValueFunctions.isTaggedValue(_Control.Value) Then
                     cbComboBoxDisplayItem.SelectedItem = _Control.Value
                 End If
 

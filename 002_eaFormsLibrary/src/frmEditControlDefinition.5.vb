@@ -343,12 +343,6 @@ Partial Friend Class frmEditControlDefinition
             gbTooltip.Visible = True
             gbRelatedElement.Location = New System.Drawing.Point(437, 5)  'added 20120628
             tbREName.Text = _Control.RelatedElementName
-            ' Assigning cbRET.Text fires cbRET_TextChanged, which reloads cbREST with the
-            ' stereotypes for this type; assigning cbRCT.Text reloads cbRCST the same way.
-            cbRET.Text = _Control.RelatedElementType
-            cbREST.Text = _Control.RelatedElementStereotype
-            cbRCT.Text = _Control.RelatedConnectorType
-            cbRCST.Text = _Control.RelatedConnectorStereotype
             cbRET.Items.Clear()
             For Each rE As String In TypeLists.CreateElementTypesList(_Repository, "")
                 cbRET.Items.Add(rE)
@@ -362,6 +356,13 @@ Partial Friend Class frmEditControlDefinition
             For Each rConnector As String In RelatedElementReference.getREConnectorStereotypes(_Repository, "")
                 cbRCST.Items.Add(rConnector)
             Next
+            ' Assigning cbRET.Text fires cbRET_TextChanged, which reloads cbREST with the
+            ' stereotypes for this type; assigning cbRCT.Text reloads cbRCST the same way.
+            ' The type lists are drop-down lists, so they are set once they hold their items.
+            cbRET.Text = _Control.RelatedElementType
+            cbREST.Text = _Control.RelatedElementStereotype
+            cbRCT.Text = _Control.RelatedConnectorType
+            cbRCST.Text = _Control.RelatedConnectorStereotype
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
         End Try

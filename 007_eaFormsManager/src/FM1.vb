@@ -215,6 +215,10 @@ Public Class FM1
         Dim fd As FormDefinition = selectedFD()
         If fd Is Nothing Then Exit Sub
         fd = New FormDefinition(fd)
+        ' The copied controls come without IDs; number them 1..n as a loaded library's are.
+        For i As Integer = 0 To fd.Controls.Count - 1
+            CType(fd.Controls(i), ControlDefinition).ControlID = i + 1
+        Next
         If FormStore.AddNewFD(fd) Then Refreshlist(fd.sessionID)
     End Sub
 
