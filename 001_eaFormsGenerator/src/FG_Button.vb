@@ -698,18 +698,18 @@ Friend Class FG_Button
             If Microsoft.VisualBasic.Left(pScript, 7) = JScript Then
                 lScriptCtl.Language() = JScript
                 pScript = Microsoft.VisualBasic.Right(pScript, Len(pScript) - 7)
-                pScript.Trim()
+                pScript = pScript.Trim()
             ElseIf Microsoft.VisualBasic.Left(pScript, 8) = VBScript Then
                 lScriptCtl.Language() = VBScript
                 pScript = Microsoft.VisualBasic.Right(pScript, Len(pScript) - 8)
-                pScript.Trim()
+                pScript = pScript.Trim()
             End If
             ' Reset drops the code and objects of any earlier run before this run's objects
             ' are added.
             lScriptCtl.Reset()
-            ' Scripts of ten characters or fewer, measured after any language prefix is cut,
-            ' are never run and count as OK. An empty script therefore lets a conditional save
-            ' go ahead.
+            ' Scripts of ten characters or fewer, measured after any language prefix and the
+            ' whitespace around the rest are cut, are never run and count as OK. An empty
+            ' script therefore lets a conditional save go ahead.
             If pScript.Length > 10 Then
                 lScriptCtl.AllowUI = True
                 ' True adds the object's members to the script's global namespace, so scripts
@@ -783,7 +783,7 @@ Friend Class FG_Button
                 ' A result of 2 means the script changed the item. It is fetched again by the
                 ' GUID kept before the run, the panel is redrawn and RefreshPanel is returned.
                 ' Conditional buttons treat RefreshPanel as not OK, so nothing is saved.
-                If lScriptResult = 2 Then
+                If IsNumeric(lScriptResult) AndAlso lScriptResult = 2 Then
 
                     Select Case CType(myPanel.EAItem.EAFType, EAFFormType)
                         Case EAFFormType.Element
@@ -1362,10 +1362,6 @@ Friend Class FG_Button
         Try
 
             Dim lPanelType = myPanel.FG_Panel_ParentType ' save panel type in case the panel is destroyed before we create a new form
-
-            ' Runs before the target GUID is checked. Its first argument is False where the
-            ' save-and-move buttons pass True.
-            myPanel.SavePanelAndClose(False, True)
             ' coding to seperate opening a form and 
             'don't want to save and delete data from a form if the form target is not available
 
@@ -1377,6 +1373,11 @@ Friend Class FG_Button
             ' ad infinitum or in a cycle.
 
             If VelriNex.ItemChecks.isValidObjectGUIDForThisModel(FG_Panel.FG_PanelRepository, myDefaultValue) Then
+                ' Runs once the target GUID is checked. Its first argument is False where the
+                ' save-and-move buttons pass True.
+                If Not myPanel.SavePanelAndClose(False, True) Then
+                    Return False
+                End If
                 'Get the element target from the GUID provided
                 Dim lFGTarget As Element = FG_Panel.FG_PanelRepository.GetElementByGuid(myDefaultValue)
 
@@ -1420,11 +1421,8 @@ Friend Class FG_Button
 
         Try
 
-            ' Saves first. If the GUID then proves invalid, the form is already closed and no
-            ' message is shown.
-            If Not myPanel.SavePanelAndClose(True, True) Then
-                Exit Sub
-            End If
+            ' The target GUID is checked first, so an invalid target leaves the form open and
+            ' unsaved.
 
             'coding to seperate opening a form and 
             'don't want to save and delete data from a form if the form target is not available
@@ -1435,6 +1433,9 @@ Friend Class FG_Button
             ' ad infinitum or in a cycle - now  myDefaultValue  - using DefaultValue tag to enter GUID
 
             If VelriNex.ItemChecks.isValidObjectGUIDForThisModel(FG_Panel.FG_PanelRepository, myDefaultValue) Then
+                If Not myPanel.SavePanelAndClose(True, True) Then
+                    Exit Sub
+                End If
                 'Get the element target from the GUID provided
                 Dim lFGTarget As Element = FG_Panel.FG_PanelRepository.GetElementByGuid(myDefaultValue)
 
@@ -1468,6 +1469,9 @@ Friend Class FG_Button
 
                 End If
 
+            Else
+
+                MsgBox("The target package specified in the form is not valid", MsgBoxStyle.SystemModal)
 
             End If
 
