@@ -37,8 +37,8 @@ Friend Class FG_CheckBox
     Public Sub New(ByRef pPanel As FG_Panel, ByVal pCP As ControlDefinition, ByRef pToolTip As System.Windows.Forms.ToolTip)
         MyBase.New()
         Me.Name = pCP.Name
-        ' Both names are set because UpdateElement saves under MyBase.Name, while callers of this
-        ' class see the shadowing Name.
+        ' Both names are set here, and setStandard below then sets the base Name to the
+        ' definition's Value. Callers of this class see the shadowing Name.
         MyBase.Name = pCP.Name
 
         myPanel = pPanel
@@ -84,7 +84,7 @@ Friend Class FG_CheckBox
                         myPanel.SavePanelContents()
                     End If
                     myPanel.Element.Locked = True
-                    myPanel.Element.Refresh()
+                    myPanel.Element.Update()
                     FG_Panel.FG_PanelRepository.AdviseElementChange(myPanel.Element.ElementID)
                     myPanel.LockOnSavePanel = True
                     myPanel.LockedItem = True
@@ -119,7 +119,7 @@ Friend Class FG_CheckBox
 
             ' Checked is saved as "True" or "False", which refreshControl reads back with a
             ' lowercase comparison.
-            If EAItemContent.SaveEAItem(FG_Panel.FG_PanelRepository, myPanel.EAItem, MyBase.Name, CStr(Checked), False) Then
+            If EAItemContent.SaveEAItem(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value, CStr(Checked), False) Then
                 Select Case myPanel.EAItem.EAFType
                     ' The element is fetched again by ID so the panel and EAItem hold the saved
                     ' state.
