@@ -146,7 +146,7 @@ Friend Class FG_ComboBox
             ' not save.
             If ManFlag And Me.SelectedItem = "" Then Return False
 
-            If EAItemContent.SaveEAItem(FG_Panel.FG_PanelRepository, myPanel.EAItem, MyBase.Name, CStr(Me.SelectedItem), False) Then
+            If EAItemContent.SaveEAItem(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value, CStr(Me.SelectedItem), False) Then
                 Select Case myPanel.EAItem.EAFType
                     ' The element is fetched again by ID so the panel and EAItem hold the saved
                     ' state.
