@@ -373,9 +373,7 @@ Friend Class FG_Controller
 
         Try
             If pEAItem IsNot Nothing Then
-                ' This is remembered on the instance because NextFormGenerateRequest uses it for
-                ' its generic fallback. That fallback uses the type from the last HandleRequest
-                ' call, not the type of the item it was given.
+                ' This is remembered on the instance as the type from the last HandleRequest call.
                 currentType = pEAItem.EAFType
                 Dim tLocked As String = ""
                 If pEAItem.EAFType = eaFormsLibrary.EAFFormType.Element Then
@@ -464,9 +462,8 @@ Friend Class FG_Controller
                               "Next form - no matching form definition") = MsgBoxResult.No Then
                         Return False
                     End If
-                    ' The generic definition is chosen by currentType, the type from the last
-                    ' HandleRequest on this instance, not by the type of pEAItem.
-                    aFormDefinition = FG_FormStore.getGenericFormDefinition(currentType)
+                    ' The generic definition is chosen by the type of pEAItem.
+                    aFormDefinition = FG_FormStore.getGenericFormDefinition(pEAItem.EAFType)
                 End If
                 ' False here marks the call as a follow-on form request.
                 If Not (aFormDefinition Is Nothing) Then Return presentForm(pEAItem, aFormDefinition, True, "", False)
