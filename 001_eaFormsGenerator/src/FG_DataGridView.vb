@@ -354,16 +354,16 @@ Friend Class FG_DataGridView
                         If DataField = "element.Locked" Then
                             ' CurrentCellDirtyStateChanged fires before the edit is committed, so
                             ' EditedFormattedValue holds the new checkbox state while Value still
-                            ' holds the old one. Unchecking unlocks and refreshes the element at
+                            ' holds the old one. Unchecking unlocks and updates the element at
                             ' once. Checking sets Locked on the fetched element and records True
-                            ' in the row Tag, and saveDatagridData applies that lock again after
-                            ' saving the row.
+                            ' in the row Tag, and saveDatagridData writes that lock after saving
+                            ' the row.
                             If CurrentCell.EditedFormattedValue = False Then 'Need to change as form return type is not as a databound form
                                 Dim elementID As Integer = Me.Item(0, rowNumber).Value
                                 If elementID > 0 Then
                                     Dim lockElement As Element = FG_Panel.FG_PanelRepository.GetElementByID(elementID)
                                     lockElement.Locked = False
-                                    lockElement.Refresh()
+                                    lockElement.Update()
                                     FG_Panel.FG_PanelRepository.AdviseElementChange(elementID)
                                     CurrentRow.Tag = False
                                 End If
@@ -542,6 +542,7 @@ Friend Class FG_DataGridView
             elementID = DG.Item(0, rowNumber).Value
             'Save any pending changes
             saveDatagridData()
+            elementID = DG.Item(0, rowNumber).Value
             ' Creation here is driven only by an "element.Name" column. Grids without one create
             ' nothing on double-click.
             If elementID = 0 And myCD.isReadOnly = False Then
@@ -1046,14 +1047,15 @@ Friend Class FG_DataGridView
         Dim myFont As String = "Arial"
         Dim mySize As Single = 9
         Dim Tolerance As Single = 1
-        Dim g As Graphics = grid.CreateGraphics()
-        Dim textWidth As Single = g.MeasureString(text, New Font(myFont, mySize)).Width
-        If g.MeasureString(text, New Font(myFont, mySize)).Width <= columnWidth + Tolerance Then
-            Return text
-        End If
-        Do While g.MeasureString(text + testString, New Font(myFont, mySize)).Width > columnWidth + Tolerance
-            text = text.Substring(0, text.Length - 1)
-        Loop
+        Using g As Graphics = grid.CreateGraphics(), measureFont As New Font(myFont, mySize)
+            Dim textWidth As Single = g.MeasureString(text, measureFont).Width
+            If g.MeasureString(text, measureFont).Width <= columnWidth + Tolerance Then
+                Return text
+            End If
+            Do While g.MeasureString(text + testString, measureFont).Width > columnWidth + Tolerance
+                text = text.Substring(0, text.Length - 1)
+            Loop
+        End Using
         Return text + testString
     End Function
 
@@ -1444,6 +1446,7 @@ Friend Class FG_DataGridView
                         If pItemID > 0 Then
                             Dim lockElement As Element = FG_Panel.FG_PanelRepository.GetElementByID(pItemID)
                             lockElement.Locked = True
+                            lockElement.Update()
                         End If
                     End If
                 End If
