@@ -72,9 +72,9 @@ Class FG_Form
     Private Sub ResizeEndCheck(ByVal Sender As Object, ByVal e As System.EventArgs)
 
         Try
-            ' Scrolling turns on only when both width and height are below the definition, e.g.
-            ' definition 600x400 and client 500x450 leaves AutoScroll off.
-            If Me.ClientSize.Width < panelwidth And Me.ClientSize.Height < panelheight Then
+            ' Scrolling turns on when either width or height is below the definition, e.g.
+            ' definition 600x400 and client 500x450 turns AutoScroll on.
+            If Me.ClientSize.Width < panelwidth Or Me.ClientSize.Height < panelheight Then
                 AutoScroll = True
                 Me.HorizontalScroll.Enabled = True
 
