@@ -64,10 +64,14 @@ Friend Class FG_LinkLabel
 
     Friend Sub refreshControl() Implements I_FG_Control.RefreshControl
         Try
-            ' Unlike the constructor, an empty Value is not replaced here, so the target then
-            ' starts with "?".
+            ' As in the constructor, an empty Value is replaced by the item value named by
+            ' DefaultValue.
             Dim lValue As String = myCD.Value
-            If myCD.DefaultValue <> "" And myCD.DefaultValue <> "Optionally selected argument" Then lValue = lValue & "?" & getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.DefaultValue)
+            If lValue = "" Then
+                lValue = getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.DefaultValue)
+            ElseIf myCD.DefaultValue <> "" And myCD.DefaultValue <> "Optionally selected argument" Then
+                lValue = lValue & "?" & getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.DefaultValue)
+            End If
             ' The links are cleared first so that Links(0) always holds the rebuilt target.
             Links.Clear()
             Links.Add(0, Len(lValue), lValue)
