@@ -68,8 +68,8 @@ Friend Class FG_ListView
             Size = New Size(lwidth, lHeight)
 
 
-            ' These are process-wide events, and every list view built adds another pair of
-            ' handlers, so one exception is logged once per instance.
+            ' These are process-wide events, and every live list view holds its own pair of
+            ' handlers until it is disposed, so one exception is logged once per instance.
             Dim myHandler As AppDomain
             myHandler = AppDomain.CurrentDomain
             AddHandler myHandler.UnhandledException, _
@@ -79,6 +79,7 @@ Friend Class FG_ListView
             AddHandler ColumnClick, AddressOf listViewsort
             AddHandler MouseUp, AddressOf lv_MouseUp
             AddHandler Resize, AddressOf lv_Resize
+            AddHandler Disposed, AddressOf lv_Disposed
             If Not pToolTip Is Nothing Then pToolTip.SetToolTip(Me, myCD.ToolTip)
 
         Catch ex As Exception
@@ -130,6 +131,11 @@ Friend Class FG_ListView
         sizeColumns()
     End Sub
 
+    Private Sub lv_Disposed(sender As Object, e As System.EventArgs)
+        RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf MYExnHandler
+        RemoveHandler Application.ThreadException, AddressOf MYThreadHandler
+    End Sub
+
     ''' <summary>
     ''' Initializes the ListView
     ''' </summary>
@@ -161,7 +167,7 @@ Friend Class FG_ListView
             ' sizeColumns does nothing.
             If ColumnSettings.Names.Count < 1 Then Exit Sub
 
-            lFullWidth = IDWidth + TypeWidth
+            lFullWidth = Me.Columns.Item(IDIdx).Width + Me.Columns.Item(TypeIdx).Width
             ' Widths needs an entry for every name except the last, because the last column takes
             ' whatever width remains.
             lColumnCount = ColumnSettings.Names.Count - 1
@@ -180,7 +186,7 @@ Friend Class FG_ListView
     End Sub
 
     ''' <summary>
-    ''' Sets the width of the fourth column to the listview width less the width of the third column
+    ''' Sets the width of the fourth column to the listview width less the widths of the other columns
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub sizeColumns()
@@ -190,7 +196,10 @@ Friend Class FG_ListView
             ' columns.
             If Me.Columns.Count < 4 Then Exit Sub
             Dim columnCount As Integer = Me.Columns.Count
-            Dim pWidth As Integer = Me.Columns.Item(2).Width
+            Dim pWidth As Integer = 0
+            For idx As Integer = 0 To columnCount - 1
+                If idx <> 3 Then pWidth += Me.Columns.Item(idx).Width
+            Next
             Me.Columns.Item(3).Width = Me.Width - pWidth
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString, "")
