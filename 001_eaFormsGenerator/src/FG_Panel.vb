@@ -244,7 +244,12 @@ Public Class FG_Panel
     ''' </summary>
     Private Sub GenerateAllControlsInPanel()
         Try
+            Dim oldControls(Me.Controls.Count - 1) As Windows.Forms.Control
+            Me.Controls.CopyTo(oldControls, 0)
             Me.Controls.Clear()
+            For Each oldControl As Windows.Forms.Control In oldControls
+                oldControl.Dispose()
+            Next
             If EAItem.EAFObject Is Nothing Then
                 reportAppError("No EAFObject configured for Generate All controls" & vbCrLf &
                                 "Unable to present contents")
@@ -267,7 +272,9 @@ Public Class FG_Panel
                         If FG_Panel_ParentType = PanelType.Tab Then
 
                         ElseIf FG_Panel_ParentType = PanelType.Form Then
-                            FG_Panel_ParentForm.Text = FG_Panel_ParentForm.Text & " - LOCKED"
+                            If Not FG_Panel_ParentForm.Text.Contains(" - LOCKED") Then
+                                FG_Panel_ParentForm.Text = FG_Panel_ParentForm.Text & " - LOCKED"
+                            End If
                         End If
                     Else
                         If FG_Panel_ParentType = PanelType.Form Then
@@ -413,6 +420,7 @@ Public Class FG_Panel
 
                 ElseIf strType = "eaformslistview" Then
                     Try
+                        _ListView = Nothing
                         Dim listName As String = MyControlDef.Value
                         ' Collection names are tested before the fixed list names, so a name
                         ' matching both builds an FG_lvCollections.
