@@ -97,6 +97,7 @@ Friend Class FG_lvActors
                         End If
                     End If
                 End If
+                MyfrmActor.Dispose()
             Else
                 MsgBox("Not a valid Actor")
             End If
