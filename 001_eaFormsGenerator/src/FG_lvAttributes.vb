@@ -97,7 +97,7 @@ Friend Class FG_lvAttributes
             'if the item is an attribute the show that attribute
             If VelriNex.ItemChecks.ValidSubElementInModel(FG_Panel.FG_PanelRepository, sElementid, "Attribute") Then
                 myEA_Attribute = FG_Panel.FG_PanelRepository.GetAttributeByID(sElementid)
-                Dim MyfrmAttribute As New FORMGEN.frmAttribute(myEA_Attribute, FG_Panel.FG_PanelRepository, myPanel.Element, "eaForms Edit Attribute")
+                Using MyfrmAttribute As New FORMGEN.frmAttribute(myEA_Attribute, FG_Panel.FG_PanelRepository, myPanel.Element, "eaForms Edit Attribute")
                 If MyfrmAttribute.ShowDialog = Windows.Forms.DialogResult.OK Then
                     ' Refresh the attribute collection first so populatelv reads the values saved
                     ' by the dialog.
@@ -112,6 +112,7 @@ Friend Class FG_lvAttributes
                         End If
                     End If
                 End If
+                End Using
             End If
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString, "")
