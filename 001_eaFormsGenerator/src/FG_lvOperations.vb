@@ -119,7 +119,7 @@ Class FG_lvOperations
             ' it is fetched.
             If ItemChecks.ValidSubElementInModel(FG_Panel.FG_PanelRepository, CInt(columnsting), "Operation") Then
                 Dim eaOp = FG_Panel.FG_PanelRepository.GetMethodByID(CInt(columnsting))
-                Dim frmOp As New frmOperation(eaOp, FG_Panel.FG_PanelRepository, myPanel.Element, "eaForms edit operation")
+                Using frmOp As New frmOperation(eaOp, FG_Panel.FG_PanelRepository, myPanel.Element, "eaForms edit operation")
                 ' The list and the parent panel are reloaded only when the edit is confirmed
                 ' with OK.
                 If frmOp.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -135,6 +135,7 @@ Class FG_lvOperations
                         End If
                     End If
                 End If
+                End Using
             End If
 
 
