@@ -64,11 +64,11 @@ Class FG_lvPostConditions
             ' the list stays empty.
             Items.Clear()
 
-            CCount = myPanel.Element.Constraints.Count
             ' The element is saved and its constraint collection reloaded so the rows reflect the
             ' repository.
             myPanel.Element.Update()
             myPanel.Element.Constraints.Refresh()
+            CCount = myPanel.Element.Constraints.Count
 
             If CCount < 1 Then
                 Exit Sub
@@ -126,7 +126,7 @@ Class FG_lvPostConditions
                         ' Constraints are matched by name, so when two post-conditions share a
                         ' name only the first is opened.
                         If postConditionFG.Name = selectedSubItems.item(2).text Then
-                            Dim modifyPostConditionFG As New frmConstraint("Post-condition", FG_Panel.FG_PanelRepository, mycontainingElement, postConditionFG)
+                            Using modifyPostConditionFG As New frmConstraint("Post-condition", FG_Panel.FG_PanelRepository, mycontainingElement, postConditionFG)
                             modifyPostConditionFG.btUpdate.Text = "Update"
                             modifyPostConditionFG.Text = " Edit post-condition"
                             modifyPostConditionFG.RtbEditor.rtb.Rtf = VelriNex.TypeConversions.ConvertEA2RTF(FG_Panel.FG_PanelRepository, postConditionFG.Notes)
@@ -150,6 +150,7 @@ Class FG_lvPostConditions
                                     End If
                                 End If
                             End If
+                            End Using
 
                             Exit For
                         End If
