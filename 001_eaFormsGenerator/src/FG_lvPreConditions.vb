@@ -63,11 +63,11 @@ Class FG_lvPreConditions
             ' the list stays empty.
             Items.Clear()
 
-            CCount = myPanel.Element.Constraints.Count
             ' The element is saved and its constraint collection reloaded so the rows reflect the
             ' repository.
             myPanel.Element.Update()
             myPanel.Element.Constraints.Refresh()
+            CCount = myPanel.Element.Constraints.Count
 
             If CCount < 1 Then
                 Exit Sub
@@ -138,6 +138,7 @@ Class FG_lvPreConditions
                                     End If
                                 End If
                             End If
+                            modifyPreConditionFG.Dispose()
                             Exit For
                         End If
                     End If
