@@ -84,6 +84,7 @@ Class FG_lvSQL
                 listGuids.Add(findFirstTextBetween(rowValue, "<ea_guid>", "</ea_guid>"))
             Next
             If listGuids.Count < 1 Then
+                Items.Clear()
                 Exit Sub
             End If
             Dim tmpElement As EA.Element = Nothing
@@ -220,7 +221,8 @@ Class FG_lvSQL
             Dim selectedSubItems As Object = sender.Items(sender.selectedindices.item(0)).subitems
             Dim tmpStr1 As String = selectedSubItems.item(0).text
             Dim tmpStr2 As String = selectedSubItems.item(1).text
-            Dim tmpElement As EA.Element = FG_Panel.FG_PanelRepository.GetElementByID(CInt(tmpStr1))
+            Dim tmpElement As EA.Element = Nothing
+            If Not (tmpStr2.StartsWith("Connector: ") OrElse tmpStr2 = "Attribute" OrElse tmpStr2 = "Operation") Then tmpElement = FG_Panel.FG_PanelRepository.GetElementByID(CInt(tmpStr1))
             If Not tmpElement Is Nothing Then
                 Dim fgController As New FG_Controller(FG_Panel.FG_PanelRepository, True)
                 ' When this returns False, the generic form is shown modally for the element
