@@ -40,14 +40,14 @@ Class FG_lvTaggedValues
             Dim subItem As System.Windows.Forms.ListViewItem
             ' Clearing comes first, so an element without tagged values shows an empty list.
             Me.Items.Clear()
+            ' The collection is refreshed before the values are read from it.
+            myPanel.Element.TaggedValues.Refresh()
             listViewLength = myPanel.Element.TaggedValues.Count
 
             If listViewLength < 1 Then
                 Exit Sub ' no tagged values
             End If
 
-            ' The collection is refreshed before the values are read from it.
-            myPanel.Element.TaggedValues.Refresh()
             For counter As Integer = 0 To listViewLength - 1
                 Dim tgv As EA.TaggedValue = myPanel.Element.TaggedValues.GetAt(counter)
                 ' The first column holds the element ID, which the double-click handler compares
