@@ -174,6 +174,7 @@ Public Class frmAddElement
                     If (myElement.Type = "Package") Then
                         pElement = myPackage.Elements.AddNew(tbName.Text, cbElementType.Text)
                         pElement.Notes = VelriNex.TypeConversions.convertRTF2EA(myRepository, eRTB.myRTF)
+                        pElement.Stereotype = cbElementStereotype.Text
                         ' The element gets its ElementID only once Update saves it, and the
                         ' connector below needs that ID as SupplierID.
                         pElement.Update()
@@ -181,6 +182,7 @@ Public Class frmAddElement
                     Else
                         pElement = myElement.Elements.AddNew(tbName.Text, cbElementType.Text)
                         pElement.Notes = VelriNex.TypeConversions.convertRTF2EA(myRepository, eRTB.myRTF)
+                        pElement.Stereotype = cbElementStereotype.Text
                         pElement.Update()
                         myElement.Elements.Refresh()
                     End If
@@ -188,6 +190,7 @@ Public Class frmAddElement
                     'just sitting in the current package
                     pElement = myPackage.Elements.AddNew(tbName.Text, cbElementType.Text)
                     pElement.Notes = VelriNex.TypeConversions.convertRTF2EA(myRepository, eRTB.myRTF)
+                    pElement.Stereotype = cbElementStereotype.Text
                     pElement.Update()
                     myPackage.Elements.Refresh()
                 End If
