@@ -86,7 +86,12 @@ Public Class frmAddNote
                         myName = "Note for " & myElement.Name
                         ChildElemNew = myElement.Elements.AddNew(myName, "Note")
                         ChildElemNew.Notes = myRepository.GetFieldFromFormat("RTF", Me.eRTBNote.myRTF)
-                        ChildElemNew.Update()
+                        If Not ChildElemNew.Update() Then
+                            reportAppError("Unable to update note element - Error:" + ChildElemNew.GetLastError, "")
+                            Me.DialogResult = Windows.Forms.DialogResult.Abort
+                            Me.Close()
+                            Exit Sub
+                        End If
                         myElement.Elements.Refresh() 'Must refresh elements collection before use
                         ChildConn = myElement.Connectors.AddNew("notelink", "NoteLink")
                         ' ChildElemNew has its ElementID only after its Update above, so the note
