@@ -54,8 +54,9 @@ Friend Class FG_lvElements
         ' collection claimed to hold.
         Dim lCount As Integer = 0
         Dim lvCounter As Integer = 1
+        Dim lIC As Integer
+        Dim theGUID As String = ""
         Try
-            Dim lIC As Integer
 
             Items.Clear()
             If (myPanel.Element.Type = "Package") Then
@@ -66,8 +67,10 @@ Friend Class FG_lvElements
                 lCount = pkg.Elements().Count
                 For lIC = 0 To lCount - 1
 
+                    theGUID = ""
                     Dim EL As EA.Element = pkg.Elements.GetAt(lIC)
                     If EL IsNot Nothing Then
+                        theGUID = EL.ElementGUID
                         ' The item text is the child's ElementID as a string. The double-click
                         ' handler reads column 0 and converts it with CInt, so the ID must stay in
                         ' the first column.
@@ -83,9 +86,11 @@ Friend Class FG_lvElements
                 lCount = myPanel.Element.Elements.Count
                 For lIC = 0 To lCount - 1
 
+                    theGUID = ""
                     Dim EL As EA.Element = myPanel.Element.Elements.GetAt(lIC)
 
                     If EL IsNot Nothing Then
+                        theGUID = EL.ElementGUID
                         Dim theItems = Items.Add(EL.ElementID.ToString)
                         theItems.SubItems.Add(EL.Type.ToString)
                         theItems.SubItems.Add(EL.Name)
@@ -101,19 +106,21 @@ Friend Class FG_lvElements
             msg &= "Method name " & comex.TargetSite.Name & vbNewLine
             msg &= "Base exception " & comex.GetBaseException.Message & vbNewLine
 
-            Dim mi As System.Reflection.MethodInfo = comex.TargetSite
-            Dim ty As Object = mi.ReflectedType
-            Dim theGUID As String = ty.GUID.ToString
+            msg &= "Position in collection = " & lIC.ToString & vbNewLine
             ' The count lets the user compare it with the project browser and see whether the
             ' collection held an entry that could not be read.
             msg &= "Number of elements reported in collection = " & lCount.ToString & vbNewLine
             msg &= "Check if this matches with that seen in the project browser" & vbNewLine
             msg &= "Object GUID {" & theGUID & "}" & vbNewLine & vbNewLine
-            Dim EL As Object = FG_Panel.FG_PanelRepository.GetElementByGuid(theGUID)
             Dim extra As String = " No element found"
-            If EL IsNot Nothing Then
-                extra = "element name " & EL.name
-            End If
+            Try
+                Dim EL As EA.Element = Nothing
+                If theGUID <> "" Then EL = FG_Panel.FG_PanelRepository.GetElementByGuid(theGUID)
+                If EL IsNot Nothing Then
+                    extra = "element name " & EL.Name
+                End If
+            Catch lookupEx As System.Exception
+            End Try
             msg &= extra
             MsgBox(msg, MsgBoxStyle.Critical, "EA INTERNAL ERROR")
             PririLia.VELVIVANLogForm.reportException(" Update elements List View ", comex.ToString)
