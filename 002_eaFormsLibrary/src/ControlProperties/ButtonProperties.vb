@@ -42,6 +42,9 @@ Public Class ButtonProperties
                 Me.tabOrder = .tabOrder
                 Me.Anchor = .Anchor
                 Me.Autosize = .Autosize
+                Me.DisplayText = .DisplayText
+                Me.TextAlign = .TextAlign
+                Me.Script = .Script
 
 
                 ' currently, these are "default values"
@@ -55,11 +58,8 @@ Public Class ButtonProperties
                 ' the relative next-package actions.
                 Me.TargetChildStereotype = .TargetChildStereotype
                 Me.TargetParentStereotype = .TargetParentStereotype
-                ' NextPackage is copied before NextPackageGUID and NextPackageName on purpose.
-                ' Reading it may open the picker, and writing a name that is not a GUID sets the
-                ' marker pair. The two field copies that follow then overwrite whatever this line
-                ' left behind.
-                Me.NextPackage = .NextPackage
+                ' The package fields are copied directly, not through NextPackage, whose getter
+                ' may open the picker and whose setter would set the marker pair for a name.
                 Me.NextPackageGUID = .NextPackageGUID
                 Me.NextPackageName = .NextPackageName
 
