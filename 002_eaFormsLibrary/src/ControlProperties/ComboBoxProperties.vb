@@ -50,6 +50,7 @@ Public Class ComboBoxProperties
             DefaultValue = pCD.DefaultValue
 
             Mandatory = pCD.Mandatory
+            SaveOnChange = pCD.SaveOnChange
 
         Catch ex As Exception
             PririLia.velvivanLogger.reportException("Control definition copy constructor exception ", ex.ToString)
@@ -117,7 +118,7 @@ Public Class ComboBoxProperties
     ''' <summary>
     ''' The getter replaces an empty value with a default that depends on the form type.
     ''' </summary>
-    Private _Value As String = "element.Priority"
+    Private _Value As String = ""
     <System.ComponentModel.TypeConverter(GetType(eaFormslibrary.ControlProperties.TextBoxSourcesConverter)), _
 PropertyOrder(62), _
 System.ComponentModel.Category("Data"), _
@@ -125,11 +126,10 @@ System.ComponentModel.Category("Data"), _
 Public Property Datasource() As String
         Get
             ' Example: if _Value is empty, an element form stores and returns "element.Complexity"
-            ' and a connector form "connector.Direction". Any other form type returns "". The
-            ' default is written back, so the first read fixes it. And does not short-circuit, so
-            ' EFCP.eaf_FD must be set even when _Value is not empty.
-            _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.element, "element.Complexity", _Value)
-            _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.connector, "connector.Direction", _Value)
+            ' and a connector form "connector.Direction". Any other form type, or no form
+            ' definition, returns "". The default is written back, so the first read fixes it.
+            _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.element, "element.Complexity", _Value)
+            _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.connector, "connector.Direction", _Value)
             Return _Value
         End Get
         Set(ByVal value As String)
@@ -151,10 +151,9 @@ Public Property Datasource() As String
         System.ComponentModel.Description("Default state")> _
        Public Property ComboListValues() As String
         Get
-            ' As with Datasource, the default is stored on first read. EFCP.eaf_FD is read on
-            ' every call.
-            _ComboListSource = If(_ComboListSource = "" And EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.element, _DefaultElementComboListCSV, _ComboListSource)
-            _ComboListSource = If(_ComboListSource = "" And EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.connector, _DefaultConnectorComboListCSV, _ComboListSource)
+            ' As with Datasource, the default is stored on first read.
+            _ComboListSource = If(_ComboListSource = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.element, _DefaultElementComboListCSV, _ComboListSource)
+            _ComboListSource = If(_ComboListSource = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = VelriNex.velvivanObject.velvivanObjectType.connector, _DefaultConnectorComboListCSV, _ComboListSource)
 
             Return _ComboListSource
         End Get
