@@ -301,8 +301,8 @@ Namespace ControlProperties
             Get
                 ' Same written-back default as the text box, but to the Notes field, e.g. an empty
                 ' value on an element form becomes "element.Notes".
-                _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.element, "element.Notes", _Value)
-                _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.connector, "connector.Notes", _Value)
+                _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.element, "element.Notes", _Value)
+                _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.connector, "connector.Notes", _Value)
                 Return _Value
             End Get
             Set(ByVal value As String)
@@ -464,7 +464,7 @@ Namespace ControlProperties
             width = pw
             height = ph
 
-            BorderStyle = pName
+            BorderStyle = "FixedSingle"
             DefaultValue = "Set default value"
             Anchor = "RL"
             ' If the control name is "Linked package status" on an element form, the package
@@ -558,8 +558,8 @@ Namespace ControlProperties
                 ' default is written back, so after the first read it stays even if the form type
                 ' changes. Example: an empty value on a connector form returns and keeps
                 ' "connector.Name".
-                _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.element, "element.Name", _Value)
-                _Value = If(_Value = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.connector, "connector.Name", _Value)
+                _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.element, "element.Name", _Value)
+                _Value = If(_Value = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.connector, "connector.Name", _Value)
                 Return _Value
             End Get
             Set(ByVal value As String)
