@@ -62,9 +62,10 @@ Namespace ControlProperties
                 End If
                 ' Returns Nothing when the user gives up without a valid package.
                 If pickedPackageID = 0 Then Return Nothing
-                If VelriNex.velvivanObject.velvivanElement.isValidElementGUID(EFCP.eaf_Repository, CStr(pickedPackageID)) Then
-                    Dim pickedPackageElement As EA.Element = EFCP.eaf_Repository.GetElementByID(pickedPackageID)
-                    Dim pickedPackageGUID As String = pickedPackageElement.ElementGUID
+                Dim pickedPackageElement As EA.Element = EFCP.eaf_Repository.GetElementByID(pickedPackageID)
+                Dim pickedPackageGUID As String = pickedPackageElement.ElementGUID
+                If VelriNex.velvivanObject.velvivanElement.isValidElementGUID(EFCP.eaf_Repository, pickedPackageGUID) Then
+                    Return pickedPackageGUID
                 End If
             End If
             Return Nothing
