@@ -45,8 +45,8 @@ Public Class EFCP
         End Get
         Set(ByVal value As EA.Repository)
             If value Is Nothing Then PririLia.velvivanLogger.reportException("Repository set to nothing", "")
-            ' The first assignment is stored without logging.
-            If _Repository Is Nothing Then
+            ' The first assignment, or a clear to Nothing, is stored without the change log.
+            If _Repository Is Nothing OrElse value Is Nothing Then
                 _Repository = value
             Else
                 ' A change of project is logged only when the GUID differs; the value is replaced
