@@ -74,8 +74,8 @@ Friend Class frmComboBoxInformation
             End If
             tbComboListValues.Text = ""
             For Each s As String In util.CSVArrayListConversion.convertComplexCSVtoArrayList(EFCP.eaf_FD.MDGStereotype)
-               If VelriNex.MDG.MDGInformation.currentMDGStereoTypedElementInformation.ContainsKey(EFCP.eaf_FD.MDGStereotype) Then
-                  Dim mdginfo As VelriNex.MDG.StereotypedMDGInformation = VelriNex.MDG.MDGInformation.currentMDGStereoTypedElementInformation(EFCP.eaf_FD.MDGStereotype)
+               If VelriNex.MDG.MDGInformation.currentMDGStereoTypedElementInformation.ContainsKey(s) Then
+                  Dim mdginfo As VelriNex.MDG.StereotypedMDGInformation = VelriNex.MDG.MDGInformation.currentMDGStereoTypedElementInformation(s)
 
                    For Each ss As VelriNex.MDG.TagItem In mdginfo.TagItems
                      If ss.tTagname = _DataSource Then
@@ -99,7 +99,10 @@ Friend Class frmComboBoxInformation
          End If
 
          ' now set values in the form
-         tbComboListValues.Text = _csv
+         ' An empty stored list clears only the placeholder, not MDG values just loaded.
+         If Not _csv = "" OrElse tbComboListValues.Text = itbComboList Then
+            tbComboListValues.Text = _csv
+         End If
          ' The default can only be selected if it is one of the items built from the CSV text set
          ' just above.
          cbDefaultValue.SelectedItem = _defaultValue
@@ -119,7 +122,7 @@ Friend Class frmComboBoxInformation
             If velvivanObject.velvivanTaggedValues.isTaggedValue(_DataSource) Then tagged = True
             tbComboListValues.Text = ""
             tbComboListValues.Text = reference.ReferenceComboBox.getEAItemComboboxReferenceListData(EFCP.eaf_FD.EAFormType, EFCP.eaf_Repository, cbComboListSelection.Text, EFCP.eaf_FD.MDG, EFCP.eaf_FD.MDGStereotype, EFCP.eaf_FD.FormEAItemType, tagged)
-            If cbComboListSelection.Items.Count = 0 Then
+            If tbComboListValues.Text = "" Then
                 cbComboListSelection.Text = "No values found - type own CSV list below"
             End If
 
