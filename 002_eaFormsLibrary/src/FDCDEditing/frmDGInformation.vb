@@ -126,17 +126,17 @@ Partial Friend Class frmDGInformation
             ' An empty MDG is treated the same as EA Core Elements, matching the save.
             Select Case WorkingTriplet.MDG
                 Case "EA Core Elements", ""
+                    ' Reloading the element list clears the selection and picks the first entry,
+                    ' so the saved element type has to be selected after it.
+                    setElementList(cbElementTypes, currentMDG)
+
+                    cbElementTypes.SelectedItem = WorkingTriplet.ElementType
                     updateStereotypesInListBox(WorkingTriplet.ElementType, lstbStereotypes, cbMainStereotype)
                     ' Selecting the main stereotype also ticks it in lstbStereotypes through
                     ' cbMainStereotype_SelectedIndexChanged.
                     cbMainStereotype.SelectedItem = WorkingTriplet.MainStereotype
                     tbStereotypes.Text = WorkingTriplet.Stereotype
                     SetSelectedInListBox(lstbStereotypes, VelriNex.util.CSVArrayListConversion.convertCSVtoArrayList(WorkingTriplet.Stereotype))
-                    ' Reloading the element list clears the selection and picks the first entry,
-                    ' so the saved element type has to be selected after it.
-                    setElementList(cbElementTypes, currentMDG)
-
-                    cbElementTypes.SelectedItem = WorkingTriplet.ElementType
 
                 Case "EA Search"
                     lbElementTypes.Text = "Search"
@@ -214,6 +214,7 @@ Partial Friend Class frmDGInformation
                             theComboBoxValues = Nothing
                             theComboBoxDefaultValue = ""
                         Case Else
+                            columnWidths.Remove(lvColIdx)
                             Continue For    ' unknown type so go on to next column
                     End Select
                     ' Despite its name, this flag goes into the last cell, the sort column. The
@@ -566,6 +567,7 @@ Partial Friend Class frmDGInformation
                         popupFrm.ShowDialog()
                         dgElements.CurrentRow.Cells(3).Value = popupFrm.ComboBoxListValues
                         dgElements.CurrentRow.Cells(4).Value = popupFrm.ComboBoxDefaultvalue
+                        popupFrm.Dispose()
 
                     End If
                 End If
@@ -658,6 +660,7 @@ Partial Friend Class frmDGInformation
                             popupFrm.ShowDialog()
                             dgElements.CurrentRow.Cells(3).Value = popupFrm.ComboBoxListValues
                             dgElements.CurrentRow.Cells(4).Value = popupFrm.ComboBoxDefaultvalue
+                            popupFrm.Dispose()
                         End If
                     End If
                 End If
@@ -769,7 +772,7 @@ Partial Friend Class frmDGInformation
                 AndAlso myDG.Rows IsNot Nothing _
                 Then
                     Dim selectedRowIndex As Integer = myDGSelectedRow.Index
-                    If selectedRowIndex < myDG.Rows.Count - 1 Then ' can move down
+                    If selectedRowIndex < myDG.Rows.Count - 1 AndAlso Not myDG.Rows(selectedRowIndex + 1).IsNewRow Then ' can move down
                         ' Here the selected row itself moves: from index 1 it is removed and
                         ' reinserted at 2, and the current cell follows it.
                         myDG.Rows.RemoveAt(selectedRowIndex)
@@ -1330,7 +1333,7 @@ leaveProcess:
             Dim appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
             Dim pathStringEASearch As String = appDataPath + "\Sparx Systems\EA\Search Data"
             Dim fileAddress As String = Path.Combine(pathStringEASearch, "EA_Search.xml")
-            Dim reader = New XmlTextReader(fileAddress)
+            Using reader = New XmlTextReader(fileAddress)
             ' With no resolver, DTDs and external entities named in the file are not fetched.
             reader.XmlResolver = Nothing
 
@@ -1345,6 +1348,7 @@ leaveProcess:
                         End If
                 End Select
             End While
+            End Using
         Catch ex As Exception
 
         End Try
