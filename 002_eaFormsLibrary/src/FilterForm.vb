@@ -113,7 +113,7 @@ Friend Class frmTargetForm
             Else
                 ' _FD stays Nothing, so a copy returns No, and the textboxes keep the previous
                 ' target's values.
-                MsgBox("No FD found", MsgBoxStyle.Question + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Selecting FD error")
+                MsgBox("No FD found", MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Selecting FD error")
             End If
 
         Catch ex As Exception
