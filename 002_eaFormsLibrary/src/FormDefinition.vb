@@ -132,19 +132,22 @@ Friend Class FormDefinition
         ' Copy constructor
         '
         Try
-            ' GUID, DiagramGUID, sessionID, DiagramID, isActive, Modified, Saved,
-            ' AncestorStereoType and ValidationKey are not copied and keep their defaults. The
-            ' copy therefore starts inactive with GUID "X".
+            ' GUID, DiagramGUID, sessionID, DiagramID, isActive, Modified, Saved and
+            ' ValidationKey are not copied and keep their defaults. The copy therefore starts
+            ' inactive with GUID "X".
             MDG = pFD.MDG
             ElementType = pFD.ElementType
             Stereotypes = New ArrayList
             Dim myString As String
             ' Every entry must be a String. Any other type throws, which is logged, and the
             ' copy is left partly filled.
-            For Each myString In pFD.Stereotypes
-                Stereotypes.Add(myString)
-            Next
+            If pFD.Stereotypes IsNot Nothing Then
+                For Each myString In pFD.Stereotypes
+                    Stereotypes.Add(myString)
+                Next
+            End If
             MDGStereotype = pFD.MDGStereotype
+            AncestorStereoType = pFD.AncestorStereoType
             useMetaTypes = pFD.useMetaTypes
 
             ' For example, "Order Form" becomes "COPY OF Order Form". Copying a copy adds the
