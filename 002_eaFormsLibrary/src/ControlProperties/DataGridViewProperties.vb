@@ -144,18 +144,17 @@ Public Class DataGridViewProperties
 
 
     ''' <summary>
-    ''' Not currently used but wil be required to copy / extend data grids accross form definitions
+    ''' Copies a data grid definition, as the form definition copy does
     ''' </summary>
     ''' <param name="pCD"></param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal pCD As LabelProperties)
-        ' Builds a grid definition from a label definition. Because the size passes through the
-        ' clamping getters, a label 120 wide reads back as 400. If pCD is Nothing or a copy fails,
-        ' the exception is logged and the fields not yet copied keep their defaults.
+    Public Sub New(ByVal pCD As DataGridViewProperties)
+        ' If pCD is Nothing or a copy fails, the exception is logged and the fields not yet
+        ' copied keep their defaults. The grid definition is shared with the source.
         MyBase.New()
 
         Try
-            ' FormID and ControlID are copied, so the new definition carries the source label's
+            ' FormID and ControlID are copied, so the new definition carries the source grid's
             ' identity.
             FormID = pCD.FormID
             ControlID = pCD.ControlID
@@ -173,6 +172,9 @@ Public Class DataGridViewProperties
             tabOrder = pCD.tabOrder
             Anchor = pCD.Anchor
             Autosize = pCD.Autosize
+            isReadOnly = pCD.isReadOnly
+            SaveOnChange = pCD.SaveOnChange
+            DGDefinition = pCD.DGDefinition
         Catch ex As Exception
             velvivanLogger.reportException("Control definition copy constructor exception ", ex.ToString)
         End Try

@@ -112,6 +112,7 @@ Public Class FormDefinition
                 Me.Stereotypes.Add(stereo)
             Next
             Me.MDGStereotype = pFD.MDGStereotype
+            Me.AncestorStereoType = pFD.AncestorStereoType
             Me.useMetaTypes = pFD.useMetaTypes
 
             ' The name gets a prefix, so "Main" becomes "COPY OF Main". Copying a copy gives "COPY
@@ -150,7 +151,7 @@ Public Class FormDefinition
                     Case ControlProperties.ControlProperties.ControlTypes.ComboBox
                         Me.Controls.Add(New ComboBoxProperties(DirectCast(control, ComboBoxProperties)))
                     Case ControlProperties.ControlProperties.ControlTypes.DataGridView
-                        Me.Controls.Add(New DataGridViewProperties(DirectCast(control, LabelProperties)))
+                        Me.Controls.Add(New DataGridViewProperties(DirectCast(control, DataGridViewProperties)))
                     Case ControlProperties.ControlProperties.ControlTypes.Label
                         Me.Controls.Add(New LabelProperties(DirectCast(control, LabelProperties)))
                     Case ControlProperties.ControlProperties.ControlTypes.LinkLabel
