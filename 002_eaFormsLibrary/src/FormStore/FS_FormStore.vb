@@ -123,8 +123,11 @@ Public Class FS_FormStore
                     velvivanLogger.write("saveContextsToFile failed to save file", velvivanLogger.VELVIVANLogLevel.information)
                     Return ""
                 End If
-                sw.Write(myXMLstring)
-                sw.Close()
+                Try
+                    sw.Write(myXMLstring)
+                Finally
+                    sw.Close()
+                End Try
                 'save was OK
                 For Each fd As FormDefinitions.FormDefinition In Fds2Save
                     ' Forms are marked Saved only after the write has finished. An exception
@@ -177,8 +180,11 @@ Public Class FS_FormStore
                         velvivanLogger.reportException("LoadFDFile file (" & pFilename & ") exception", ex.ToString)
                         Return ""
                     End Try
-                    myContent = reader.ReadToEnd()
-                    reader.Close()
+                    Try
+                        myContent = reader.ReadToEnd()
+                    Finally
+                        reader.Close()
+                    End Try
                 Else
                     velvivanLogger.write("Definition load - File does not exist, filename = " & pFilename, velvivanLogger.VELVIVANLogLevel.information)
                     Return ""
@@ -193,7 +199,9 @@ Public Class FS_FormStore
 
             ' A successful load of a file with no forms leaves the store empty in replace mode.
             If pLoadForms Then
-                _FS_Forms = ConvertXMLStringtoArrayOfFDs(myContent)
+                Dim loadedFDs As List(Of FormDefinitions.FormDefinition) = ConvertXMLStringtoArrayOfFDs(myContent)
+                If loadedFDs Is Nothing Then Return ""
+                _FS_Forms = loadedFDs
             Else
                 'existing FDs so add new ones  to the existing one
                 For Each fd As FormDefinitions.FormDefinition In ConvertXMLStringtoArrayOfFDs(myContent)
@@ -433,7 +441,7 @@ Public Class FS_FormStore
             For Each myFD As FormDefinitions.FormDefinition In _FS_Forms
                 If myFD.sessionID = pFD.sessionID Then
                     pFD.isActive = True
-                    Exit For
+                    Continue For
                 ElseIf targetMatch(myFD, pFD) Then
                     'these are match so one set to not active
                     myFD.isActive = False
@@ -1305,6 +1313,7 @@ Public Class FS_FormStore
                                                 ' needs its stream for as long as the image lives.
                                                 Dim srm As New System.IO.MemoryStream(ByteData, 0, ByteData.Length)
                                                 srm.Write(ByteData, 0, ByteData.Length)
+                                                srm.Position = 0
                                                 myCell.BackImage = System.Drawing.Image.FromStream(srm, True)
                                             End If
                                         Catch ex As Exception
