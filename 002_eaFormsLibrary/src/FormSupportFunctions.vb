@@ -73,7 +73,7 @@ Module FormSupportFunctions
     Friend Function GetSubItemValue(pSubElementID As String, pSubItemType As String) As Integer
         Try
             ' Sub Element IDs should start with "E:" followed by the Element ID
-            Dim retValue As Integer = Left(pSubElementID, Len("E:"))
+            Dim retValue As Integer = Mid(pSubElementID, Len("E:") + 1)
             Return retValue
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("Form Generator GetSubItemValue exception ", ex.ToString)
