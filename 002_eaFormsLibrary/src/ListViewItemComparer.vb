@@ -23,10 +23,10 @@ Friend Class ListViewItemComparer
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
 
         Dim returnVal As Integer = -1
-        ' Rows whose sub-item counts differ are not compared by text; -1 is returned whatever the
-        ' sort order.
+        ' Rows whose sub-item counts differ are not compared by text; they are ordered by sub-item
+        ' count whatever the sort order.
         If CType(x, ListViewItem).SubItems.Count <> CType(y, ListViewItem).SubItems.Count Then
-            Return returnVal
+            Return CType(x, ListViewItem).SubItems.Count.CompareTo(CType(y, ListViewItem).SubItems.Count)
         End If
 
         ' String.Compare uses culture-aware text order, so numbers sort as text: "10" comes before
