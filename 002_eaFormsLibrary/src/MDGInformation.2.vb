@@ -492,10 +492,10 @@ Module MDGInformation
                                                 ' based on the metatype field - store this as an array
                                                 ' for both element and connectors so that we can determine what we have
 
-                                                If myMetaType = "" And mySterotypeGeneralisations <> "" Then
-                                                    ' When no metatype is given, Metatype carries the
-                                                    ' name of the generalised stereotype, which the
-                                                    ' merge loop after the walk looks up.
+                                                If mySterotypeGeneralisations <> "" Then
+                                                    ' When a generalised stereotype is given, Metatype carries
+                                                    ' its name, which the merge loop after the walk
+                                                    ' looks up.
                                                     myMetaType = mySterotypeGeneralisations
                                                 End If
                                                 ' if we have  a stereotype and a baseclass
@@ -706,7 +706,11 @@ Module MDGInformation
             End If
 
             ' store as with the mdgname as key
-            MDGStore.Add(mykey, ReadMDG(myMDG))
+            Dim myMDGDictionaries As MDGDictionaries = ReadMDG(myMDG)
+            If myMDGDictionaries Is Nothing Then
+                Return False
+            End If
+            MDGStore.Add(mykey, myMDGDictionaries)
             currentMDGStereoTypedElementInformation = MDGStore(mykey).MDGelements()
             currentMDGStereoTypedConnectorInformation = MDGStore(mykey).MDGconnectors()
             Return True
