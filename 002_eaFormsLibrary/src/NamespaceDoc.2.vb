@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Empty Friend class with no members, so it adds no behaviour.
 ''' </summary>
-Friend Class NamespaceDoc
+Partial Friend Class NamespaceDoc
 
 End Class
