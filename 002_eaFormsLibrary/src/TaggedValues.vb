@@ -257,6 +257,9 @@ Module TaggedValues
 		' Reads distinct connector tag names from the whole connector tag table. Always returns a
 		' list, which may be empty after a failure.
 		Dim mySQLStmt As String = "select distinct T_CONNECTORTAG.PROPERTY from T_CONNECTORTAG"
+		If databaseType(pRepository) = dbmsType.dbmsMySql Then
+			mySQLStmt = "select distinct t_connectortag.PROPERTY from t_connectortag"
+		End If
 		Dim mySQLResult As String
 		Try
 			Dim myPropertyString As String
