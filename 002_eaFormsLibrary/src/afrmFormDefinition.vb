@@ -254,6 +254,9 @@ Friend Class afrmFormDefinition
             Me.lstbStereotypes.Visible = True
             lbStereotypes.Text = "Stereotypes"
             lbFormType.Text = "Form - Element Type"
+            ' Load type combo box first; its change handler refills the stereotype list, which is
+            ' rebuilt below.
+            cbElementType.SelectedItem = myFD.ElementType
             Me.lstbStereotypes.Items.Clear()
 
             Dim stereotypeString As String = ""
@@ -293,8 +296,6 @@ Friend Class afrmFormDefinition
             Next
 
 
-            ' Now load type combo box
-            cbElementType.SelectedItem = myFD.ElementType
             If Len(stereotypeString) > 0 Then
                 ' Drops the trailing comma, e.g. "A,B," becomes "A,B".
                 stereotypeString = Mid(stereotypeString, 1, Len(stereotypeString) - 1)
@@ -517,15 +518,17 @@ Friend Class afrmFormDefinition
                 cd_name = Item.SubItems(1).Text
                 For counter = 0 To myFD.Controls.Count - 1
                     Dim cd As ControlDefinition = CType(myFD.Controls(counter), ControlDefinition)
-                    ' Inserting at the front puts one name's matches in descending index order, so
-                    ' removing them in turn does not shift the positions still waiting to be
-                    ' removed. Matching is by name, so every control sharing a selected row's name
-                    ' is deleted.
-                    If cd.Name = cd_name Then cd_ArrayList.Insert(0, counter)
+                    ' Each index is collected once. Matching is by name, so every control sharing a
+                    ' selected row's name is deleted.
+                    If cd.Name = cd_name AndAlso Not cd_ArrayList.Contains(counter) Then cd_ArrayList.Add(counter)
                 Next
             Next
 
             If cd_ArrayList.Count > 0 Then
+                ' Removing in descending index order does not shift the positions still waiting
+                ' to be removed.
+                cd_ArrayList.Sort()
+                cd_ArrayList.Reverse()
                 For Each index As Integer In cd_ArrayList
                     myFD.Controls.RemoveAt(index)
                 Next
@@ -583,8 +586,10 @@ Friend Class afrmFormDefinition
             myFD.useMetaTypes = cbUseMetaTypes.Checked
             If Me.cbListOfMDGs.Text = "" Or Me.cbListOfMDGs.Text = "EA Core Elements" Then
                 updateNonMDG()
+                If cbElementType.Text = "" Then Exit Sub
             Else
                 updateMDG()
+                If Me.tbMDGElement.Text = "" Then Exit Sub
             End If
 
             myFD.isActive = cbIsActive.Checked
@@ -610,6 +615,10 @@ Friend Class afrmFormDefinition
 
     Private Sub updateNonMDG()
         Try
+            If cbElementType.Text = "" Then
+                MsgBox("Please select an Element TYpe", MsgBoxStyle.SystemModal)
+                Exit Sub
+            End If
             myFD.ElementType = cbElementType.Text
             myFD.MDG = currentMDG
             myFD.MDGStereotype = ""
@@ -620,10 +629,6 @@ Friend Class afrmFormDefinition
             If stereotypeString = "<All>" Then stereotypeString = ""
 
             myFD.Stereotypes = TypeConversions.ConvertStereotypesInStringToArrayList(stereotypeString)
-            If cbElementType.Text = "" Then
-                MsgBox("Please select an Element TYpe", MsgBoxStyle.SystemModal)
-                Exit Sub
-            End If
 
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
@@ -632,13 +637,13 @@ Friend Class afrmFormDefinition
 
     Private Sub updateMDG()
         Try
-            myFD.ElementType = tbMDGElement.Text
-            myFD.MDGStereotype = cbElementType.Text
-            myFD.MDG = currentMDG
             If Me.tbMDGElement.Text = "" Then
                 MsgBox("Please select an MDG Element Type", MsgBoxStyle.SystemModal)
                 Exit Sub
             End If
+            myFD.ElementType = tbMDGElement.Text
+            myFD.MDGStereotype = cbElementType.Text
+            myFD.MDG = currentMDG
 
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
@@ -890,8 +895,6 @@ Friend Class afrmFormDefinition
                     Me.tbBackImageFile.Text = fdlg.FileName
                     Me.myFD.BackImage.Tag = CType(fdlg.FileName, System.Object)
                 End If
-            ElseIf myFD.BackImage IsNot Nothing Then
-                myFD.BackImage = Nothing
             End If
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
@@ -920,8 +923,6 @@ Friend Class afrmFormDefinition
                     Me.myFD.BackImage.Tag = CType(fdlg.FileName, System.Object)
 
                 End If
-            ElseIf myFD.BackImage IsNot Nothing Then
-                myFD.BackImage = Nothing
             End If
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
