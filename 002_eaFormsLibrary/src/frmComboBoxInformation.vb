@@ -68,8 +68,8 @@ Class frmComboBoxInformation
 
                     tbComboListValues.Text = ""
                     For Each selection As String In VelriNex.TypeConversions.ConvertStereotypesInStringToArrayList(_FD.MDGStereotype)
-                        If MDGInformation.currentMDGStereoTypedElementInformation.ContainsKey(_FD.MDGStereotype) Then
-                            Dim tei As StereotypedMDGInformation = MDGInformation.currentMDGStereoTypedElementInformation.Item(_FD.MDGStereotype)
+                        If MDGInformation.currentMDGStereoTypedElementInformation.ContainsKey(selection) Then
+                            Dim tei As StereotypedMDGInformation = MDGInformation.currentMDGStereoTypedElementInformation.Item(selection)
                             For Each ti As TagItem In tei.TagItems
                                 If ti.tTagname = myDataSource Then
                                     tbComboListValues.Text = ti.tValues
@@ -90,7 +90,7 @@ Class frmComboBoxInformation
                 End If
 
 
-                tbComboListValues.Text = _csv
+                If Not _csv = "" OrElse tbComboListValues.Text = itbComboList Then tbComboListValues.Text = _csv
                 cbDefaultValue.SelectedItem = _defaultValue
 
             Else
@@ -122,9 +122,9 @@ Class frmComboBoxInformation
             tbComboListValues.Text = Ref_ComboBox.getEAItemComboboxReferenceListData(_FD.EAFormType, _Repository, cbComboListSelection.Text, _FD.MDG, _FD.MDGStereotype, _FD.ElementType, lTaggedValue)
 
 
-            ' when there are no values in the combo, add a non-committal label
-            If cbComboListSelection.Items.Count = 0 Then
-                ' This text is only a prompt for the user. The list itself stays empty.
+            ' when the chosen reference list has no values, add a non-committal label
+            If tbComboListValues.Text = "" Or tbComboListValues.Text = "No items to select" Then
+                ' This text is only a prompt for the user; it is not added to the list.
                 cbComboListSelection.Text = "No values found - type own CSV list below"
             End If
 
