@@ -116,6 +116,11 @@ Friend Class frmDGInformation
                 Me.tbSearchTerm.Visible = False
                 Select Case triplets.MDG
                     Case "EA Core Elements", ""
+                        ' Selecting the element type refills both stereotype lists, so it is done
+                        ' before the saved main stereotype and ticks are set.
+                        Me.setElementList(cbElementTypes, Me.currentMDG)
+                        cbElementTypes.SelectedItem = triplets.ElementType
+
                         updateStereotypesInListBox(CStr(triplets.ElementType), Me.lstbStereotypes, cbMainStereotype)
                         cbMainStereotype.SelectedItem = triplets.MainStereotype
                         tbStereotypes.Text = triplets.Stereotype
@@ -123,9 +128,6 @@ Friend Class frmDGInformation
                         ' rewrites tbStereotypes from the selection, replacing the text set on the
                         ' line above.
                         SetSelectedInListBox(Me.lstbStereotypes, VelriNex.TypeConversions.ExtractListOfStereotypesFromString((triplets.Stereotype)))
-
-                        Me.setElementList(cbElementTypes, Me.currentMDG)
-                        cbElementTypes.SelectedItem = triplets.ElementType
 
                     Case Is = "EA Search"
                         Me.lbElementTypes.Text = "Search"
@@ -187,9 +189,9 @@ Friend Class frmDGInformation
 
                         ' Stored widths of 1 or less become minColWidth, e.g. 0 becomes 10.
                         If dgc.width > 1 Then
-                            columnWidths.Add(countofColumns, dgc.width)
+                            columnWidths(countofColumns) = dgc.width
                         Else
-                            columnWidths.Add(countofColumns, minColWidth)
+                            columnWidths(countofColumns) = minColWidth
                         End If
                         ' The stored codes map to the display names offered in the type column.
                         ' Rows with any other code are not added to the grid.
@@ -431,6 +433,8 @@ skipping:
             processingFlag = False
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString(), "")
+        Finally
+            processingFlag = False
         End Try
 
     End Sub
@@ -533,6 +537,7 @@ skipping:
                             dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
                             dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
                         End If
+                        ComboBoxDefinition.Dispose()
                     End If
                 End If
             End If
@@ -624,6 +629,7 @@ skipping:
                                 dgElements.CurrentRow.Cells(colidxComboBoxValues).Value = ComboBoxDefinition.ComboBoxListValues
                                 dgElements.CurrentRow.Cells(colidxComboBoxDefault).Value = ComboBoxDefinition.ComboBoxDefaultvalue
                             End If
+                            ComboBoxDefinition.Dispose()
                         End If
                     End If
                 End If
@@ -720,7 +726,7 @@ skipping:
                 If myDG Is Nothing = False Then
                     If myDG.Rows Is Nothing = False Then
                         Dim currentRowIndex As Integer = myDGSelectedRow.Index
-                        If currentRowIndex < myDG.Rows.Count - 1 Then
+                        If currentRowIndex < myDG.Rows.Count - 1 AndAlso Not myDG.Rows(currentRowIndex + 1).IsNewRow Then
                             Dim nextRow As DataGridViewRow = myDG.Rows(currentRowIndex + 1)
                             ' For example, with A, B, C and A selected, A is removed to give B, C,
                             ' and then reinserted at 1 to give B, A, C. The current cell follows
@@ -1170,7 +1176,7 @@ skipping:
             ' The search list is read from EA_Search.xml in the user's application-data folder.
             ' The Name of every Search element is collected, and setting XmlResolver to Nothing
             ' stops external resources from being fetched.
-            Dim xmlReader As Xml.XmlTextReader = New Xml.XmlTextReader(eaSearchFile)
+            Using xmlReader As Xml.XmlTextReader = New Xml.XmlTextReader(eaSearchFile)
             xmlReader.XmlResolver = Nothing
             While (xmlReader.Read())
                 Dim nn As String = xmlReader.Name
@@ -1181,6 +1187,7 @@ skipping:
                     End If
                 End If
             End While
+            End Using
         Catch ex As Exception
 
         End Try
@@ -1312,7 +1319,7 @@ skipping:
             'need to have a multi-select facility 
             'we know the old value for the stereotypes and., if the content is <All> then the sole value can be saved.
             'still malking it so the one value for the search 
-            If cbElementTypes.SelectedItem = "EA Search" Then
+            If cbMDGs.SelectedItem = "EA Search" Then
                 myarraylist.Add("<All>")
                 For Each s As String In lstbStereotypes.SelectedItems
                     tbStereotypes.Text = s
