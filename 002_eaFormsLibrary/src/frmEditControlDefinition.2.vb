@@ -204,9 +204,6 @@ Partial Friend Class frmEditControlDefinition
     End Sub
     Private Sub frmEditControlUpdate_Attributes()
         Try
-            ' If the tab order text is empty or not a number, CInt throws, the catch reports it,
-            ' and none of the fields below are written.
-            _Control.TabOrder = CInt(tbAttributesTabOrder.Text)
             _Control.Anchor = tbAttributesAnchor.Text
             _Control.IncludeDefaultScript = ChkDefaultScript.Checked
             _Control.Enabled = chkbAttributesEnabled.Checked
@@ -214,6 +211,9 @@ Partial Friend Class frmEditControlDefinition
             _Control.AllowDrop = chkbAttributesAllowDrop.Checked
             _Control.isReadOnly = chkbAttributesReadOnly.Checked
             _Control.Mandatory = chkbAttributesMandatory.Checked
+            ' If the tab order text is empty or not a number, CInt throws and the catch reports
+            ' it; the fields above are already written.
+            _Control.TabOrder = CInt(tbAttributesTabOrder.Text)
 
         Catch ex As Exception
 
@@ -253,14 +253,15 @@ Partial Friend Class frmEditControlDefinition
 
             If _Control.Value = "Next Package" Or _Control.Value = "Save and Next Package" Then
                 szNextPackage()
-                ' For fixed package actions, NextPlace holds the package GUID.
-                Me.tbDefaultValue.Text = _Control.NextPlace
+                ' For fixed package actions, DefaultValue holds the package GUID.
+                Me.tbDefaultValue.Text = _Control.DefaultValue
             End If
             ' For form actions, NextPlace holds the form name. _FormNames may be Nothing, which
-            ' leaves the list empty.
+            ' leaves only the placeholder in the list.
             If _Control.Value = "Next Form" Or _Control.Value = "Conditional next form" Then
                 szNextForm()
                 cbFormNames.Items.Clear()
+                cbFormNames.Items.Add("Select form name")
                 'IF THERE ARE NO VALUES IN THE DATABASE TABLE THEN formNames wont be set
                 If _FormNames Is Nothing Then
                     Debug.Write("No form names")
@@ -270,7 +271,7 @@ Partial Friend Class frmEditControlDefinition
                     Next
                 End If
 
-                If _Control.DefaultValue = "" Or _Control.DefaultValue = "Select form name" Then
+                If _Control.NextPlace = "" Or _Control.NextPlace = "Select form name" Then
                     cbFormNames.SelectedItem = "Select form name"
                 Else
                     cbFormNames.SelectedItem = _Control.NextPlace
@@ -334,7 +335,7 @@ Partial Friend Class frmEditControlDefinition
         lbDefaultValue.Visible = True
         lbDefaultValue.Text = "Package GUID"
         gbButton.Height = 150
-        tbDefaultValue.Text = _Control.NextPlace
+        tbDefaultValue.Text = _Control.DefaultValue
         tbDefaultValue.Visible = True
         lbDefaultValue.Visible = True
         lbDefaultValue.Location = New Point(19, 106)
@@ -425,7 +426,7 @@ Partial Friend Class frmEditControlDefinition
             End If
 
 
-            If Ref_Buttons.ButtonActionTexts.Contains(cbButtonAction.Text) = True Then
+            If cbButtonAction.Text = "" Then
                 Exit Sub
             End If
 
@@ -477,9 +478,9 @@ Partial Friend Class frmEditControlDefinition
                 End If
             ElseIf cbButtonAction.Text = "Next Package" Or cbButtonAction.Text = "Save and Next Package" Then
                 szNextPackage()
-                ' The button name takes the package name only when NextPlace is a GUID valid in
-                ' this model. Otherwise it is blank.
-                tbButtonName.Text = If(ItemChecks.isValidElementGUIDForThisModel(_Repository, _Control.NextPlace), _Repository.GetPackageByGuid(_Control.NextPlace).Name, "")
+                ' The button name takes the package name only when DefaultValue is a GUID valid
+                ' in this model. Otherwise it is blank.
+                tbButtonName.Text = If(ItemChecks.isValidElementGUIDForThisModel(_Repository, _Control.DefaultValue), _Repository.GetPackageByGuid(_Control.DefaultValue).Name, "")
             ElseIf _Control.Value = "Next Package (relative)" Or _Control.Value = "Save and Next Package (relative)" Then
 
                 ' _Control.Value was set from the combo text above, so this tests the same
