@@ -40,7 +40,7 @@ Partial Friend Class frmEditControlDefinition
                 If _Control.Value = "Next Package" _
                 Or _Control.Value = "Save and Next Package" Then
                     _Control.DefaultValue = tbDefaultValue.Text
-                    tbButtonName.Text = If(ItemChecks.isValidElementGUIDForThisModel(_Repository, _Control.NextPlace), _Repository.GetPackageByGuid(_Control.NextPlace).Name, "")
+                    tbButtonName.Text = If(ItemChecks.isValidElementGUIDForThisModel(_Repository, _Control.DefaultValue), _Repository.GetPackageByGuid(_Control.DefaultValue).Name, "")
                 End If
                 If _Control.Value = "Next Package (relative)" Or _Control.Value = "Save and Next Package (relative)" Then
                     ' Relative package actions keep the parent text in DefaultValue and the child
