@@ -286,7 +286,7 @@ Partial Friend Class frmEditControlDefinition
 
             End If
         Catch ex As Exception
-
+            PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
         End Try
     End Sub
     Private Sub frmEditControlUpdate_ListView()
