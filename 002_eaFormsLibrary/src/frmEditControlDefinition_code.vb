@@ -94,7 +94,7 @@ Partial Class frmEditControlDefinition
             Dim temp As Integer
 
             ' The text boxes are converted to numbers here. A non-numeric entry throws, the
-            ' exception is logged, and the dialog closes.
+            ' exception is logged, and the dialog stays open for correction.
             Left = tbX.Text
             Right = Left + tbWidth.Text
             Top = tbY.Text
@@ -200,9 +200,10 @@ Partial Class frmEditControlDefinition
 
         Catch ex As Exception
             VELVIVANLogForm.reportException("Control Definition Editor - control profile update exception", ex.ToString)
+            Exit Sub
         End Try
-        ' The dialog also closes after an exception has been logged, which may leave the control
-        ' partly updated.
+        ' Reached only without an exception. After one, the Exit Sub above keeps the dialog open
+        ' so the user can correct the entries.
         Me.Close()
     End Sub
 End Class
