@@ -24,7 +24,9 @@ Namespace reference
 
                     Case VelriNex.velvivanObject.velvivanObjectType.CLASSCONNECTORTYPE
                         Dim content As ArrayList = getContentSourcesForConnectors()
-                        content.Add(cSpecifyATaggedValue)
+                        If Not content.Contains(cSpecifyATaggedValue) Then
+                            content.Add(cSpecifyATaggedValue)
+                        End If
                         Return content
 
                     Case Else
@@ -123,7 +125,9 @@ Namespace reference
 			Try
 				lcontents.Add("elementID")
 				lcontents.Add("elementGUID")
-				lcontents.Add("element.Locked")
+				If Not lcontents.Contains("element.Locked") Then
+					lcontents.Add("element.Locked")
+				End If
 
 				' add some stuff for packages
 				If pElementType = "Package" Then
