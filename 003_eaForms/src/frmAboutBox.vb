@@ -68,8 +68,9 @@ Friend NotInheritable Class frmAboutBox
                 End If
 
             End While
-            Dim rep As New frmSystemCheck(RTPWs)
-            rep.ShowDialog()
+            Using rep As New frmSystemCheck(RTPWs)
+                rep.ShowDialog()
+            End Using
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("", ex.ToString)
         End Try
