@@ -215,8 +215,11 @@ Friend Class frmListOfRunTImeFDs
             open.ValidateNames = True
             open.AutoUpgradeEnabled = False
 
-            ' If the dialog is cancelled, FileName keeps the saved name set above.
-            open.ShowDialog()
+            ' A cancelled dialog leaves the setting and the run time store unchanged.
+            If open.ShowDialog() <> DialogResult.OK Then
+                open.Dispose()
+                Exit Sub
+            End If
 
             If FileFunctions.VELVIVAN_CheckFileExists(open.FileName) Then
                 tbUserRTFilename.Text = open.FileName
