@@ -314,6 +314,7 @@ Public Class frmSystemCheck
             ' The bitmap uses the outer Width and Height, so the image includes the border and
             ' title bar as well as the client area.
             Dim g As Graphics = Me.CreateGraphics
+            g.Dispose()
             Dim myBitMap As Bitmap = New Bitmap(Me.Width, Me.Height)
             Me.DrawToBitmap(myBitMap, New Rectangle(0, 0, Me.Width, Me.Height))
             My.Computer.Clipboard.SetImage(myBitMap)
@@ -616,7 +617,7 @@ Public Class frmSystemCheck
                 My.Settings.RTPWs.Clear()
                 My.Settings.EmulateRunTimeMode = False
                 ' Save is called here, in the middle of the list. The assignments after this line
-                ' change the in-memory values only.
+                ' are stored by the second Save at the end of the list.
                 My.Settings.Save()
                 My.Settings.DisableTVSync = True
                 My.Settings.LimitElements = False
@@ -627,6 +628,7 @@ Public Class frmSystemCheck
                 My.Settings.EnableToolTips = False
                 My.Settings.Intercept = True
                 My.Settings.InterceptComposites = False
+                My.Settings.Save()
 
             Catch ex As Exception
                 Dim message As String = "Reset application settings exception = " & ex.ToString
