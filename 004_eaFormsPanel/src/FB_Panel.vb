@@ -300,7 +300,13 @@ Friend Class FB_Panel
 
             ' The children are rebuilt from the definition. Any position or size not yet
             ' written back through updateCDFromControl is replaced by the stored values.
+            Dim oldControls(Controls.Count - 1) As Control
+            Controls.CopyTo(oldControls, 0)
             Controls.Clear()
+            For Each oldControl As Control In oldControls
+                _tooltip.SetToolTip(oldControl, Nothing)
+                oldControl.Dispose()
+            Next
             For Each myControlDefinition In FP_FormDefinition.Controls
                 ' Only buttons, text boxes and check boxes get their own control classes.
                 ' Every other known type is drawn as an eafLabel, with a "Datagrid:" or
