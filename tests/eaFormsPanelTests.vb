@@ -85,6 +85,12 @@ Public Class eaFormsPanelTests
         t.myRS.mControl_MouseDown(t, Mouse(MouseButtons.Left, 148, 10))
         t.myRS.mControl_MouseMove(t, Mouse(MouseButtons.Left, 178, 10))
         Assert.Equal(New Rectangle(40, 45, 178, 20), New Rectangle(t.myCD.x, t.myCD.y, t.myCD.width, t.myCD.height))
+        ' The top edge dragged down past the minimum height leaves the bottom edge in place.
+        t.myRS.mControl_MouseUp(t, Nothing)
+        t.myRS.mControl_MouseMove(t, Mouse(MouseButtons.None, 89, 2))
+        t.myRS.mControl_MouseDown(t, Mouse(MouseButtons.Left, 89, 2))
+        t.myRS.mControl_MouseMove(t, Mouse(MouseButtons.Left, 89, 12))
+        Assert.Equal(New Rectangle(40, 45, 178, 20), New Rectangle(t.myCD.x, t.myCD.y, t.myCD.width, t.myCD.height))
     End Sub
 
     <Fact>

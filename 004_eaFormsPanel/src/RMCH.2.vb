@@ -92,6 +92,9 @@ Partial Public Class RMCH
                     Try
                         ' remove this control from the list
                         Sender.Selected = False
+                        If tempControl.myCd.ControlType = typeComboBox Then
+                            CType(tempControl, eafComboBox).disableDropDown = False
+                        End If
                         ' restore the control to its standard unselected color
                         ourRMCHControl.BackColor = ColourConversions.setControlSDControlFromString(tempControl.myCd.BackColor)
                         ourRMCHControl.Refresh()
@@ -306,7 +309,7 @@ Partial Public Class RMCH
                             If newWidth < deltaX Then newWidth = deltaX
                             If newHeight < deltaY Then newHeight = deltaY
                             X = myControl.Left
-                            Y = myControl.Top + e.Y
+                            Y = myControl.Top + myControl.Height - newHeight
 
                             X = LimitX(X, PanelWinX1, PanelWinX2, newWidth)
                             Y = LimitY(Y, PanelWinY1, PanelWinY2, newHeight)
@@ -324,7 +327,7 @@ Partial Public Class RMCH
                             If newHeight < deltaY Then newHeight = deltaY
 
                             X = myControl.Left + e.X
-                            Y = myControl.Top + e.Y
+                            Y = myControl.Top + myControl.Height - newHeight
 
                             X = LimitX(X, PanelWinX1, PanelWinX2, newWidth)
                             Y = LimitY(Y, PanelWinY1, PanelWinY2, newHeight)
@@ -401,7 +404,7 @@ Partial Public Class RMCH
                             If newHeight < deltaY Then newHeight = deltaY
 
                             X = myControl.Left
-                            Y = myControl.Top + e.Y
+                            Y = myControl.Top + myControl.Height - newHeight
 
                             ' PanelWinX2 - PanelWinX1 is the panel width. This pre-clamp keeps the
                             ' control within it before LimitX and LimitY run.
@@ -533,6 +536,7 @@ Partial Public Class RMCH
 
             Dim g As Graphics
             g = myControl.CreateGraphics()
+            g.Dispose()
             ' The first true case wins, so corners take priority over side zones. Points inside
             ' the control between a corner and a side zone fall through to Moving.
             Select Case True
