@@ -48,7 +48,7 @@ Partial Public Class RMCH
                         c.Cursor = Cursors.Default
                     End If
 
-                    If isInSelectedControls(c, selectedControls) = False Then
+                    If isInSelectedControls(c, selectedControls) = False AndAlso c.myCD IsNot Nothing Then
                         ' Alpha &HFF makes the restored background fully opaque whatever colour
                         ' the definition supplies.
                         c.BackColor = Color.FromArgb(&HFF, setControlColor(sender.myCd.BackColor))
@@ -311,11 +311,12 @@ Partial Public Class RMCH
             If color Is Nothing Then
                 color = Brushes.Red
             End If
-            Dim g As Graphics = c.CreateGraphics
-            g.FillRectangle(color, 0, c.Height \ 2 - 4, 8, 8)
-            g.FillRectangle(color, c.Width \ 2 - 4, c.Height - 8, 8, 8)
-            g.FillRectangle(color, c.Width - 8, c.Height \ 2 - 4, 8, 8)
-            g.FillRectangle(color, c.Width \ 2 - 4, 0, 8, 8)
+            Using g As Graphics = c.CreateGraphics
+                g.FillRectangle(color, 0, c.Height \ 2 - 4, 8, 8)
+                g.FillRectangle(color, c.Width \ 2 - 4, c.Height - 8, 8, 8)
+                g.FillRectangle(color, c.Width - 8, c.Height \ 2 - 4, 8, 8)
+                g.FillRectangle(color, c.Width \ 2 - 4, 0, 8, 8)
+            End Using
         Catch e As Exception
             reportException("RMC sethandles - exception", e.ToString)
         End Try
@@ -323,6 +324,7 @@ Partial Public Class RMCH
     Private Sub resethandles(ByVal c As I_FB_Control, ByVal color As Brush)
         Try
             Dim g As Graphics = c.CreateGraphics
+            g.Dispose()
         Catch e As Exception
             reportException("RMC sethandles - exception", e.ToString)
         End Try
@@ -554,7 +556,9 @@ Partial Public Class RMCH
 
             ' After an edit every control on the panel is deselected and repainted, so no
             ' selection survives the dialog.
-            For Each item As I_FB_Control In myPanel.Controls
+            For Each ctl As Control In myPanel.Controls
+                Dim item As I_FB_Control = TryCast(ctl, I_FB_Control)
+                If item Is Nothing Then Continue For
                 item.Selected = False
                 item.Refresh()
             Next
