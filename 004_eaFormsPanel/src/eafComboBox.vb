@@ -58,8 +58,10 @@ Friend Class eafComboBox
             e.DrawBackground()
             ' CStr throws for items that cannot convert to String. The catch logs it and the item
             ' stays unpainted.
-            e.Graphics.DrawString(CStr(Me.Items(e.Index)), _
-                Me.Font, New SolidBrush(Me.ForeColor), e.Bounds)
+            Using br As New SolidBrush(Me.ForeColor)
+                e.Graphics.DrawString(CStr(Me.Items(e.Index)), _
+                    Me.Font, br, e.Bounds)
+            End Using
             e.DrawFocusRectangle()
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException(ex.ToString, "")
