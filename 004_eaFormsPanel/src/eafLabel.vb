@@ -186,6 +186,7 @@ Friend Class eafLabel
             End If
             RefreshControl()
         Catch ex As System.Exception
+            reportException(ex.ToString, "")
         End Try
     End Sub
 
@@ -231,6 +232,7 @@ Friend Class eafLabel
 
 
         Catch ex As System.Exception
+            reportException(ex.ToString, "")
         End Try
     End Sub
 
