@@ -17,6 +17,13 @@ Friend Class eafLinkLabel
 #Region "Interface I_FB_Control implementation"
 
     Public Overrides Property BackColor As System.Drawing.Color Implements I_FB_Control.BackColor
+        Get
+            Return MyBase.BackColor
+        End Get
+        Set(ByVal value As System.Drawing.Color)
+            MyBase.BackColor = value
+        End Set
+    End Property
 
     Public Shadows ReadOnly Property handle As IntPtr Implements I_FB_Control.handle
         Get
@@ -97,7 +104,7 @@ Friend Class eafLinkLabel
         MyBase.New()
     End Sub
     ''' <summary>
-    ''' If any step throws, the rest is skipped without a log entry, leaving later properties at
+    ''' If any step throws, the exception is logged and the rest is skipped, leaving later properties at
     ''' their defaults and myRS Nothing.
     ''' </summary>
     Public Sub New(ByVal pCD As eaFormsLibrary.ControlDefinition, ByRef pTT As ToolTip)
@@ -136,7 +143,7 @@ Friend Class eafLinkLabel
             myRS = New RMCH(Me)
 
         Catch ex As Exception
-
+            PririLia.VELVIVANLogForm.reportException("link label exception", ex.ToString)
         End Try
 
     End Sub
@@ -168,7 +175,7 @@ Friend Class eafLinkLabel
             myRS = New RMCH(Me)
 
         Catch ex As Exception
-
+            PririLia.VELVIVANLogForm.reportException("link label exception", ex.ToString)
         End Try
     End Sub
     Public Overrides Sub Refresh() Implements I_FB_Control.Refresh
