@@ -110,6 +110,7 @@ Friend Class eafRelatedElement
           Dim tempPkg1 As EA.Package = myRepository.Models.GetAt(0)
           Dim tempPkg2 As EA.Package = tempPkg1.Packages.GetAt(0)
           Dim tempC As EA.Element = tempPkg2.Element
+          myRootPackageElement = tempC
           M = VelriNex.FQN.getFQNFromPackageRelatedElement(myRepository, tempC)
           RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.Add(ControlGUID, tempC.ElementID.ToString)
           My.Settings.Save()
@@ -124,6 +125,7 @@ Friend Class eafRelatedElement
           Dim tempPkg1 As EA.Package = myRepository.Models.GetAt(0)
           Dim tempPkg2 As EA.Package = tempPkg1.Packages.GetAt(0)
           Dim tempC As EA.Element = tempPkg2.Element
+          myRootPackageElement = tempC
           M = VelriNex.FQN.getFQNFromPackageRelatedElement(myRepository, tempC)
           RelatedElement_GUIDElementIDHelper.GUIDElementDictionary.Add(ControlGUID, tempC.ElementID.ToString)
           My.Settings.Save()
@@ -144,6 +146,7 @@ Friend Class eafRelatedElement
           Dim tempPkg1 As EA.Package = myRepository.Models.GetAt(0)
           Dim tempPkg2 As EA.Package = tempPkg1.Packages.GetAt(0)
           Dim tempC As EA.Element = tempPkg2.Element
+          myRootPackageElement = tempC
           M = VelriNex.FQN.getFQNFromPackageRelatedElement(myRepository, tempC)
         End If
       End If
@@ -194,11 +197,14 @@ Friend Class eafRelatedElement
 
           Dim tempint As Integer = 0
 
-          'If multiple elements with same name exist in the package, add an asterisk to name of second entry
+          'If multiple elements with same name exist in the package, add one more asterisk to the name of each later entry
           'This allows the Related Element Selection (REC) UserControl's clb to be used to select several elements to which a connection is required
           If RelatedElementclbDictionary.ContainsKey(tempkvp.Value.Name) Then
             Dim tempString As String
             tempString = "*" + tempkvp.Value.Name
+            While RelatedElementclbDictionary.ContainsKey(tempString)
+              tempString = "*" + tempString
+            End While
             RelatedElementclbDictionary.Add(tempString, tempkvp.Key)
             ' Items.Add returns the new index, which SetItemChecked needs below.
             tempint = clb.Items.Add(tempString)
@@ -380,7 +386,9 @@ Friend Class eafRelatedElement
         Dim n As String = sender.selectedItem
 
         'see if string starts with *
-        If Strings.Left(n, 1) = "*" Then n = Strings.Right(n, Len(n) - 1)
+        Do While Strings.Left(n, 1) = "*"
+          n = Strings.Right(n, Len(n) - 1)
+        Loop
         Dim ss As String = "Information for selected item : " & n & vbCrLf
         Dim et As String
         Dim tkvp As KeyValuePair(Of String, EA.Element)
