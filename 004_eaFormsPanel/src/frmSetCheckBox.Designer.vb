@@ -35,7 +35,7 @@ Partial Class frmSetCheckBox
         '
         'btAdd
         '
-        Me.btAdd.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btAdd.DialogResult = System.Windows.Forms.DialogResult.None
         Me.btAdd.Location = New System.Drawing.Point(249, 61)
         Me.btAdd.Name = "btAdd"
         Me.btAdd.Size = New System.Drawing.Size(75, 23)
