@@ -88,6 +88,7 @@ Friend Class frmSetComboBox
                 cbDefault.Text = _Control.DefaultValue
                 cbDefault.SelectedItem = _Control.DefaultValue
                 cbSorted.Checked = _Control.ComboListSorted
+                chkMandatory.Checked = _Control.Mandatory
             End If
             If _Title <> "" Then
                 Me.Text = _Title
@@ -136,15 +137,11 @@ Friend Class frmSetComboBox
                 _Control.Value = VelriNex.TaggedValueFunctions.FormatTaggedValueToStore(Me.cbTaggedValueName.Text)
                 _Control.ComboListSource = Me.tbComboList.Text
                 _Control.DefaultValue = Me.cbDefault.Text
-                ' An unchecked box leaves Mandatory as it already was on the control.
-                If chkMandatory.Checked Then
-                    _Control.Mandatory = True
-                End If
+                ' Mandatory follows the state of the box.
+                _Control.Mandatory = chkMandatory.Checked
             Else
                 'set up standard items name/value
-                If chkMandatory.Checked Then
-                    _Control.Mandatory = True
-                End If
+                _Control.Mandatory = chkMandatory.Checked
                 _Control.Name = Me.cbDisplayItem.Text
                 _Control.Value = Me.cbDisplayItem.Text
                 _Control.ComboListSource = Me.tbComboList.Text
