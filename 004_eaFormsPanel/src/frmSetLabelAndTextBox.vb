@@ -66,8 +66,9 @@ Class frmSetLabelAndTextBox
 
     Private Sub btAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btAdd.Click
         Try
-            If tbLabelName.Text = "Enter label text" Then
+            If tbLabelName.Text = "Enter label text" Or tbLabelName.Text = "" Then
                 MsgBox("Please enter a label", MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
+                Exit Sub
             Else
                 Me.labelname = tbLabelName.Text
             End If
@@ -85,6 +86,10 @@ Class frmSetLabelAndTextBox
             ' For a tagged value the stored value is the formatted tagged value name, not the
             ' combo entry itself.
             If cbTextBoxContents.Text = "Specify a tagged value" Then
+                If cbTaggedValueName.Text = "" Or cbTaggedValueName.Text = "Select tagged value from drop down or type a new tagged value here" Then
+                    MsgBox("Please select or enter a tagged value name, or Cancel", MsgBoxStyle.OkCancel Or MsgBoxStyle.SystemModal)
+                    Exit Sub
+                End If
                 Me.textboxvalue = VelriNex.TaggedValueFunctions.FormatTaggedValueToStore(cbTaggedValueName.Text)
             Else
                 Me.textboxvalue = cbTextBoxContents.Text
