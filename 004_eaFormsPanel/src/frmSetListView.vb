@@ -30,14 +30,14 @@ Friend Class frmSetListView
         For Each lvContentSource In Ref_ListView.getEAItemListViewContentSources(_FD.EAFormType, _FD.ElementType)
             cbListViewContentSource.Items.Add(lvContentSource)
         Next
-            'show the existing content source or a prompt if none is set
-            cbListViewContentSource.Text = If(_Control.Value = "", _
-                                              "Select contents from drop down", _
-                                               _Control.Value)
             ' The list box is hidden until a source is picked. The change handler shows it only
             ' for lvLinks and lvElements.
             lbConnectorStereotypes.Visible = False
             lbcbCS.Visible = False
+            'show the existing content source or a prompt if none is set
+            cbListViewContentSource.Text = If(_Control.Value = "", _
+                                              "Select contents from drop down", _
+                                               _Control.Value)
         Catch ex As Exception
             ' Errors are reported and not rethrown, so the dialog still opens with whatever was
             ' loaded.
