@@ -63,6 +63,7 @@ Friend Class frmSetRichTextBox
             Else
                 cbRichTextBoxContents.Text = "Select contents from drop down"
             End If
+            chkMandatory.Checked = _Control.Mandatory
             'set the dialog title - if given
             If _Title <> "" Then Me.Text = _Title
         Catch ex As Exception
@@ -89,14 +90,14 @@ Friend Class frmSetRichTextBox
                 ' "Tagged value set" is the text shown when an existing tagged value control is
                 ' reopened, so both strings take the tagged value path.
                 If cbRichTextBoxContents.Text = "Specify a tagged value" Or cbRichTextBoxContents.Text = "Tagged value set" Then
-                    If chkMandatory.Checked = True Then _Control.Mandatory = True
+                    _Control.Mandatory = chkMandatory.Checked
                     ' Name and Value both get the same stored form, which lets the load step read
                     ' Value to detect a tagged value and Name to reselect it.
                     _Control.Name = FormatTaggedValueToStore(cbTaggedValueName.Text)
                     _Control.Value = FormatTaggedValueToStore(cbTaggedValueName.Text)
                 Else
                     'save the value unless it is the name used as the select from dropdown
-                    If chkMandatory.Checked = True Then _Control.Mandatory = True
+                    _Control.Mandatory = chkMandatory.Checked
                     _Control.Name = cbRichTextBoxContents.Text
                     _Control.Value = cbRichTextBoxContents.Text
                 End If
