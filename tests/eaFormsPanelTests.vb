@@ -94,6 +94,17 @@ Public Class eaFormsPanelTests
     End Sub
 
     <Fact>
+    Public Sub TextBoxDialogShowsAndClearsTheMandatoryFlag()
+        Dim cd As New ControlDefinition("eaformstextbox", "element.Name", "", "", "", 0, 0, 150, 20) With {.Mandatory = True}
+        Dim f As New frmSetTextBox(New EA.Repository, New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}, cd)
+        f.Show()
+        Assert.True(f.chkMandatory.Checked)
+        f.chkMandatory.Checked = False
+        f.btAdd.PerformClick()
+        Assert.Equal({"False", DialogResult.OK.ToString}, {CStr(cd.Mandatory), f.DialogResult.ToString})
+    End Sub
+
+    <Fact>
     Public Sub AlignLeftAndSameWidthLineUpTheSelectionAndUndoRestoresIt()
         Dim p As FB_Panel = PanelWithTwo(New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"})
         Dim t As eafTextBox = p.Controls.OfType(Of eafTextBox).Single

@@ -64,6 +64,7 @@ Friend Class frmSetTextBox
          Else
             cbTextBoxContents.Text = "Select contents from drop down"
          End If
+         chkMandatory.Checked = _Control.Mandatory
 
          ' An empty title keeps the designer caption "Add a Text Box".
          If _Title <> "" Then
@@ -100,14 +101,15 @@ Friend Class frmSetTextBox
             _Control.Name = VelriNex.TaggedValueFunctions.FormatTaggedValueToStore(Me.cbTaggedValueName.Text)
             ' Name and Value both get the stored form of the tagged value name.
             _Control.Value = VelriNex.TaggedValueFunctions.FormatTaggedValueToStore(Me.cbTaggedValueName.Text)
-            If chkMandatory.Checked = True Then
-               _Control.Mandatory = True
-            End If
+            _Control.Mandatory = chkMandatory.Checked
 
          ElseIf cbTextBoxContents.Text = "Linked package status" And _FD.EAFormType = EAFFormType.eaFormConnector Then
 
             ' special purpose code for Connector linked package
             Dim theElementID As Integer = _Repository.InvokeConstructPicker("IncludedTypes=Package")
+            If theElementID = 0 Then
+               Exit Sub
+            End If
 
             _Control.Value = "Linked package status"
             ' The picker returns an element ID. The package's name becomes the control name and
@@ -123,9 +125,10 @@ Friend Class frmSetTextBox
             ' we have selected a database field OR
             ' we have selected Other
             If chkMandatory.Checked = True Then
-               ' Mandatory is only ever set to True here, so unticking the box does not clear an
-               ' existing flag.
+               ' Mandatory follows the check box, so unticking the box clears an existing flag.
                _Control.Mandatory = True
+            Else
+               _Control.Mandatory = False
             End If
             ' the name of the Text Box Control = the EA database field
             ' or the name of a TaggedValue (hopefully - can't be sure)
@@ -138,6 +141,7 @@ Friend Class frmSetTextBox
       Catch ex As Exception
          ' Any exception while saving closes the dialog with No, so the caller sees neither OK nor
          ' Cancel.
+         PririLia.VELVIVANLogForm.reportException("Add Text Box save exception ", ex.ToString)
          Me.DialogResult = Windows.Forms.DialogResult.No
       End Try
       Me.Close()
