@@ -172,7 +172,9 @@ Public Class FB_Controller
                         End If
                     End If
                 Else
-                    _FC_FormManager.disableALLFormButtons()
+                    If _FC_FormManager IsNot Nothing Then
+                        _FC_FormManager.disableALLFormButtons()
+                    End If
                 End If
 
                 VersionDependent.ShowAddInWindow(_FC_Repository, "eaForms design library")
