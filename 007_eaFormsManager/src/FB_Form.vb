@@ -25,6 +25,7 @@ Friend Class FB_Form
     ''' </summary>
     Private Const IconFileResource As String = "eaFormsManager.EX.ico"
     Dim myPanel As FB_Panel
+    Dim myToolTip As ToolTip
 
 
     Friend Shared PanelSettings As FB_Settings
@@ -234,7 +235,14 @@ Friend Class FB_Form
     Friend Sub FB_FormRedraw(ByRef pFD As FormDefinition)
         Try
             FBD_FD = pFD
-            ' Removes the old panel and strip before they are rebuilt.
+            ' Removes the old panel and strip before they are rebuilt. The strip is shared, so
+            ' only the panel and tooltip are disposed.
+            If Not myPanel Is Nothing Then
+                myPanel.Dispose()
+            End If
+            If Not myToolTip Is Nothing Then
+                myToolTip.Dispose()
+            End If
             Me.Controls.Clear()
 
             Name = pFD.Name
@@ -259,6 +267,7 @@ Friend Class FB_Form
 
                 tt.SetToolTip(Me, toolt)
             End If
+            myToolTip = tt
 
 
             ' Must run before the panel is built, because the panel is given this strip.
@@ -282,6 +291,10 @@ Friend Class FB_Form
         Try
             If Not myPanel Is Nothing Then
                 Me.Controls.Remove(myPanel)
+                myPanel.Dispose()
+            End If
+            If Not myToolTip Is Nothing Then
+                myToolTip.Dispose()
             End If
 
             Name = FBD_FD.Name
@@ -306,6 +319,7 @@ Friend Class FB_Form
 
                 tt.SetToolTip(Me, toolt)
             End If
+            myToolTip = tt
 
 
             addStatusBar()
