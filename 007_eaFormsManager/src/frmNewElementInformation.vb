@@ -117,7 +117,7 @@ Friend Class frmNewElementInformation
         Try
             Dim elementType As String = "Class"
 
-            If Not (cbElementType.SelectedItem Is "") Then
+            If Not (cbElementType.SelectedItem Is Nothing) Then
 
                 elementType = cbElementType.SelectedItem.ToString
                 Dim selectedMDG As String = cbListofMDGs.SelectedItem.ToString
