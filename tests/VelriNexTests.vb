@@ -61,6 +61,14 @@ Public Class VelriNexTests
     End Sub
 
     <Fact>
+    Public Sub SelfLinkIsAddedOnce()
+        NewConnector()
+        ConnectorFunctions.AddConnectionBetweenElements(r, el, el.ElementID, "Dependency", "")
+        ConnectorFunctions.AddConnectionBetweenElements(r, el, el.ElementID, "Dependency", "")
+        Assert.Equal(2S, el.Connectors.Count)
+    End Sub
+
+    <Fact>
     Public Sub AttributeFieldsAreWrittenAndReadByName()
         Dim a As EA.Attribute = el.Attributes.AddNew("id", "int")
         a.Update()

@@ -97,7 +97,7 @@ Module ConnectorFunctions
                 Catch ex As Exception
                     Dim AppErrorString As String = "Failed to add connector of type: " & pCT & " between " & pElement.Name & " and " & destElement.Name & vbCrLf &
                                                     "Possible illegal connection type required - if in related element check defined connection type"
-                    MsgBox(AppErrorString, vbCritical Or vbSystemModal Or vbQuestion, "Illegal connection type")
+                    MsgBox(AppErrorString, vbCritical Or vbSystemModal, "Illegal connection type")
                     PririLia.VELVIVANLogForm.info("Failed to add connector of type: " & pCT & " possibly illegal connection")
                 End Try
 
@@ -126,13 +126,13 @@ Module ConnectorFunctions
                 ' self reference to source (not element id :-)
                 For Each conn In pSrcElement.Connectors
                     ' For a self-link both comparisons test the same ID.
-                    If conn.SupplierID = pSrcElement.ElementID And conn.SupplierID = pDesElement.ElementID Then
+                    If conn.ClientID = pSrcElement.ElementID And conn.SupplierID = pDesElement.ElementID Then
                         If conn.Type = pCT And conn.Stereotype = pCST Then
                             Return conn
                         End If
                     End If
-                    Return Nothing
                 Next
+                Return Nothing
             Else ' looking for a pair of elements
                 For Each conn In pSrcElement.Connectors
 
