@@ -52,7 +52,7 @@ Public Module FileFunctions
             ' An empty input falls back to a fixed file name in the user's Documents folder.
             If pFileName = "" Then myFileName = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\eaFormsScreenDefinitions.xml"
             ' Create a file dialog and show it
-            Dim filenamedialog As New SaveFileDialog
+            Using filenamedialog As New SaveFileDialog
 
             filenamedialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             If pExt <> "" Then
@@ -77,7 +77,7 @@ Public Module FileFunctions
                 myFileName = ""
             End If
 
-            filenamedialog.Dispose()
+            End Using
             Return myFileName
 
         Catch ex As Exception
@@ -99,7 +99,7 @@ Public Module FileFunctions
         ' On cancel or exception the input filename is returned unchanged.
         Try
             ' Create a file dialog and show it
-            Dim filenamedialog As New OpenFileDialog
+            Using filenamedialog As New OpenFileDialog
             filenamedialog.FileName = myFileName
             filenamedialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             ' Mode "Lite" offers only .eafd files. Any other mode offers all files, .eafd and
@@ -123,8 +123,8 @@ Public Module FileFunctions
             filenamedialog.AutoUpgradeEnabled = False
             If filenamedialog.ShowDialog() = DialogResult.OK Then
                 myFileName = filenamedialog.FileName
-                filenamedialog.Dispose()
             End If
+            End Using
 
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString, "")
