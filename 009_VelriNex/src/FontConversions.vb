@@ -34,7 +34,7 @@ Public Module FontConversions
                 u = "font=" & pSDFont.FontFamily.Name
             End If
 
-            f = "fontsz=" & pSDFont.Size * 10
+            f = "fontsz=" & pSDFont.SizeInPoints * 10
 
             If pSDFont.Bold Then
                 b = "bold=1"
@@ -106,12 +106,12 @@ Public Module FontConversions
 
                     pFontElement = pSplitFont(0)
 
-                    If pFontElement = " Text: [Font: Name" Then
+                    If pFontElement = " Text: [Font: Name" OrElse pFontElement = "Font: Name" Then
                         u = "font=" & pSplitFont(1)
                     ElseIf pFontElement = " Size" Then
                         ' Only the name and size are taken: Size=12 gives fontsz=120. Other fields
                         ' keep the defaults set above.
-                        f = "fontsz=" & CDbl(pSplitFont(1)) * 10.0
+                        f = "fontsz=" & Double.Parse(pSplitFont(1), UKCulture) * 10.0
                     ElseIf pFontElement = " Units" Then
                     ElseIf pFontElement = " GdiCharSet" Then
                     ElseIf pFontElement = " GdiVerticalFont" Then
@@ -171,7 +171,7 @@ Public Module FontConversions
         Dim pSplitFont() As String = Split(sFont, " ")
 
         ' Initialise to good defaults.
-        sFontName = SystemFonts.DefaultFont.FontFamily.ToString
+        sFontName = SystemFonts.DefaultFont.FontFamily.Name
         ' Keys missing from the string keep the system default font's values.
         fSizePoints = SystemFonts.DefaultFont.SizeInPoints
         eFontStyle = SystemFonts.DefaultFont.Style
@@ -198,18 +198,18 @@ Public Module FontConversions
                             ' fontsz is in tenths of a point: fontsz=120 gives 12 points.
                             pFontSize = GetStringFontSizeAsSingle(sValue)
                             ' For some reason font size from string is out by a factor of 10.
-                            fSizePoints = CDbl(sValue) / 10.0
+                            fSizePoints = Double.Parse(sValue.Replace(",", "."), UKCulture) / 10.0
                         Case "bold"
                             pFontSize = GetStringFontSizeAsSingle(sValue)
                             ' Only the value 1 sets the style; any other value leaves it as it
                             ' was.
-                            If (pFontSize = 1) Then eFontStyle = FontStyle.Bold
+                            If (pFontSize = 1) Then eFontStyle = eFontStyle Or FontStyle.Bold
                         Case "italic"
                             pFontSize = GetStringFontSizeAsSingle(sValue)
-                            If (pFontSize = 1) Then eFontStyle = FontStyle.Italic
+                            If (pFontSize = 1) Then eFontStyle = eFontStyle Or FontStyle.Italic
                         Case "ul"
                             pFontSize = GetStringFontSizeAsSingle(sValue)
-                            If (pFontSize = 1) Then eFontStyle = FontStyle.Underline
+                            If (pFontSize = 1) Then eFontStyle = eFontStyle Or FontStyle.Underline
                         Case "charset"
                             pFontSize = GetStringFontSizeAsSingle(sValue)
                             ' The number is narrowed to Byte. A value outside 0 to 255 overflows,
@@ -259,7 +259,7 @@ Public Module FontConversions
                     PririLia.VELVIVANLogForm.reportException("VelriNex Font Conversion 2 exception", ex.ToString)
                 End Try
 
-                pFont = New Font(sFontName, fSizePoints, eFontStyle, eUnits, cGdiCharset)
+                pFont = New Font(sFontName, fSizePoints, eFontStyle, eUnits, cGdiCharset, bGdiVerticalFont)
             End If
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("VelriNex Font Conversion ConvertFontInString2SDFont exception", ex.ToString)
@@ -364,7 +364,7 @@ Public Module FontConversions
             sStyle = pFont.Style.ToString()
 
             sFontString = "[Font: Name=" + sFontName + ", Size=" + sSize + ", Units=3, GdiCharSet=" + sGdiCharSet + _
-                                     ", GidVerticalFont=" + sGdiVerticalFont + _
+                                     ", GdiVerticalFont=" + sGdiVerticalFont + _
                                      ", Style=" + sStyle + "]"
         Catch ex As Exception
             PririLia.VELVIVANLogForm.reportException("Failed to save font as string : " & ex.ToString, "")
