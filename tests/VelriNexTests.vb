@@ -110,6 +110,7 @@ Public Class VelriNexTests
         Assert.True(ItemChecks.isvalidElementID(r, el.ElementID))
         Assert.False(ItemChecks.isvalidElementID(r, el.ElementID + 100))
         Assert.True(ItemChecks.validElementAndTypeinModel(r, el.ElementID, "Class"))
+        Assert.True(ItemChecks.isValidConnectorGUIDForThisModel(r, NewConnector().ConnectorGUID))
         Assert.Contains("<All>", ElementContent.CreateElementStereotypeList(r, "Class").ToArray)
     End Sub
 

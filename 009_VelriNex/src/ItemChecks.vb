@@ -84,27 +84,27 @@ Public Module ItemChecks
         '================================================
         Try
             ' Lookups run in the order diagram, element, package. The first call that completes
-            ' without an exception decides the answer.
+            ' without an exception and returns an item decides the answer.
             Dim myDiag As EA.Diagram = pRepository.GetDiagramByGuid(pGUID)
-            Return "Diagram"
+            If myDiag IsNot Nothing Then Return "Diagram"
         Catch ex As Exception
 
         End Try
         Try
             Dim myElement = pRepository.GetElementByGuid(pGUID)
-            Return "Element"
+            If myElement IsNot Nothing Then Return "Element"
         Catch ex As Exception
 
         End Try
 
         Try
             Dim myPackage = pRepository.GetPackageByGuid(pGUID)
-            Return "Package"
+            If myPackage IsNot Nothing Then Return "Package"
         Catch ex As Exception
 
         End Try
 
-        ' Only reached when all three lookups threw.
+        ' Only reached when none of the three lookups found the item.
         Return "Not found"
     End Function
     '================================================================
@@ -248,11 +248,11 @@ Public Module ItemChecks
                                                 , ByVal pGUID As String) As Boolean
         '=================================================================================================================================================================================
         Try
-            ' A connector GUID passes only if it is also found in t_object and GetConnectorByGuid
-            ' then completes without an exception.
-            If isValidObjectGUIDForThisModel(pRepository, pGUID) Then
+            ' A connector GUID passes only if it is well formed and GetConnectorByGuid
+            ' then completes without an exception and returns a connector.
+            If isValidGUID(pGUID) Then
                 Dim myConnector As EA.Connector = pRepository.GetConnectorByGuid(pGUID)
-                Return True
+                Return myConnector IsNot Nothing
             End If
         Catch ex As Exception
             VELVIVANLogForm.reportException("VELVIVAN Item Checks - isValidConnectorGUIDForThisModel exception", ex.ToString)
