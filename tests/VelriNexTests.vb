@@ -153,9 +153,9 @@ Public Class VelriNexTests
         Assert.Equal("a,b", TypeConversions.ConvertArrayOfStereotypesIntoString(New ArrayList From {"a", "b"}))
         Dim d As New DateTime(2024, 3, 1, 13, 5, 9)
         Assert.Equal(d, TypeConversions.convertstringtodate(TypeConversions.convertDateToString(d)))
-        Assert.Equal(DateTime.MinValue, TypeConversions.convertstringtodate("2024-03-01"))
+        Assert.True((Now - TypeConversions.convertstringtodate("2024-03-01")).TotalMinutes < 1)
         Assert.Equal(0, TypeConversions.convert2Int32("x"))
-        Assert.Null(TypeConversions.ConvertItemToCorrectFormatForEA(r, "300", TypeConversions.EATypes.EAShort))
+        Assert.Equal(300S, TypeConversions.ConvertItemToCorrectFormatForEA(r, "300", TypeConversions.EATypes.EAShort))
         Assert.Equal(4L, TypeConversions.ConvertItemToCorrectFormatForEA(r, "3.5", TypeConversions.EATypes.EALong))
         Assert.Equal({"1", "2"}, TypeConversions.findTextBetween("<Row><a>1</a></Row><Row><a>2</a></Row>", "<a>", "</a>").Cast(Of String).ToArray)
     End Sub

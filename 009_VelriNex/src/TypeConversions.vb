@@ -287,9 +287,8 @@ Public Module TypeConversions
     Public Function convertDateToString(ByVal pDate As DateTime) As String
         Try
             Dim datetostring As String
-            ' ToString uses the current culture, so "/" and ":" become that culture's separators.
-            ' The parse side uses the invariant culture.
-            datetostring = pDate.ToString(dateFormatString)
+            ' Both this and the parse side use the invariant culture, so "/" and ":" stay as written.
+            datetostring = pDate.ToString(dateFormatString, CultureInfo.InvariantCulture)
             Return datetostring
         Catch ex As Exception
             VELVIVANLogForm.reportException("VelriNex Type Conversion - convertDateToString exception", ex.ToString)
@@ -298,12 +297,11 @@ Public Module TypeConversions
         Return "00:00:00"
     End Function
     Public Function convertstringtodate(ByVal pdate As String) As DateTime
-        ' TryParseExact writes straight into the return value and its Boolean result is ignored,
-        ' so text that does not match dateFormatString returns DateTime.MinValue rather than the
-        ' Now set just above.
+        ' TryParseExact writes straight into the return value. Text that does not match
+        ' dateFormatString returns Now.
         convertstringtodate = Now
         Try
-            DateTime.TryParseExact(pdate, dateFormatString, CultureInfo.InvariantCulture, DateTimeStyles.None, convertstringtodate)
+            If Not DateTime.TryParseExact(pdate, dateFormatString, CultureInfo.InvariantCulture, DateTimeStyles.None, convertstringtodate) Then convertstringtodate = Now
             Exit Function
         Catch ex As Exception
             convertstringtodate = Now
@@ -372,14 +370,14 @@ Public Module TypeConversions
                             Try
                                 convertedNotesString = pRepository.GetFieldFromFormat("RTF", sourceString)
                             Catch ex As Exception
-                                VELVIVANLogForm.info("String conversion exception ", ex.ToString, "")
+                                VELVIVANLogForm.info("String conversion exception ", VELVIVANLogForm.VELVIVANLogLevel.Info, ex.ToString)
                             End Try
                             ConvertItemToCorrectFormatForEA = convertedNotesString
                         Else
                             ConvertItemToCorrectFormatForEA = ConvertItemToCorrectFormatForEA
                         End If
                     Catch ex As Exception
-                        VELVIVANLogForm.info("String conversion failed import - string :  " & ConvertItemToCorrectFormatForEA, ex.ToString(), "")
+                        VELVIVANLogForm.info("String conversion failed import - string :  " & ConvertItemToCorrectFormatForEA, VELVIVANLogForm.VELVIVANLogLevel.Info, ex.ToString())
                         ConvertItemToCorrectFormatForEA = Nothing
                     End Try
                 Case EATypes.EALong
@@ -412,9 +410,9 @@ Public Module TypeConversions
                 Case EATypes.EAShort
                     Try
 
-                        ' EAShort values go through CByte, so only 0 to 255 succeed. "300" returns
-                        ' Nothing.
-                        ConvertItemToCorrectFormatForEA = CByte(pObject)
+                        ' EAShort values go through CShort, so only -32768 to 32767 succeed. "40000"
+                        ' returns Nothing.
+                        ConvertItemToCorrectFormatForEA = CShort(pObject)
                         ConversionIsSuccessful = True
                     Catch ex As Exception
                         ConvertItemToCorrectFormatForEA = Nothing
