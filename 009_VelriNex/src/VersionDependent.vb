@@ -17,7 +17,7 @@ Friend Module VersionDependent
                 pRepository.HideAddinWindow()
             End If
         Catch ex As Exception
-            VELVIVANLogForm.info("HideAddInwindow exception", CType(ex.ToString(), VELVIVANLogForm.VELVIVANLogLevel), "")
+            VELVIVANLogForm.info("HideAddInwindow exception", VELVIVANLogForm.VELVIVANLogLevel.Info, ex.ToString())
         End Try
     End Sub
 
@@ -28,7 +28,7 @@ Friend Module VersionDependent
                 pRepository.ShowAddinWindow(pWindowTitle)
             End If
         Catch ex As Exception
-            VELVIVANLogForm.info("ShowAddInwindow exception", CType(ex.ToString(), VELVIVANLogForm.VELVIVANLogLevel), "")
+            VELVIVANLogForm.info("ShowAddInwindow exception", VELVIVANLogForm.VELVIVANLogLevel.Info, ex.ToString())
         End Try
     End Sub
 
