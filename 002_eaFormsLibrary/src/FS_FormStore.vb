@@ -79,8 +79,11 @@ Friend Class FS_FormStore
                 VELVIVANLogForm.info("saveContextsToFile failed to save file")
                 Return ""
             End If
-            file.Write(encryptContent)
-            file.Close()
+            Try
+                file.Write(encryptContent)
+            Finally
+                file.Close()
+            End Try
             For Each form As FormDefinition In listOfForms
                 form.Saved = True
             Next
@@ -139,8 +142,11 @@ Friend Class FS_FormStore
                     VELVIVANLogForm.info("saveContextsToFile failed to save file")
                     Return ""
                 End If
-                file.Write(contentFD)
-                file.Close()
+                Try
+                    file.Write(contentFD)
+                Finally
+                    file.Close()
+                End Try
                 For Each form As FormDefinition In listOfForms
                     form.Saved = True
                 Next
@@ -232,7 +238,9 @@ Friend Class FS_FormStore
             End Try
 
             If pLoadForms Then
-                _FS_Forms = ConvertXMLStringtoArrayOfFDs(content)
+                Dim loadedFDs As ArrayList = ConvertXMLStringtoArrayOfFDs(content)
+                If loadedFDs Is Nothing Then Return ""
+                _FS_Forms = loadedFDs
             Else
                 For Each fd As FormDefinition In ConvertXMLStringtoArrayOfFDs(content)
                     _FS_Forms.Add(fd)
@@ -1054,6 +1062,7 @@ Friend Class FS_FormStore
                                                 Else
                                                     Dim stream As New MemoryStream(bytesFromBase64, 0, bytesFromBase64.Length)
                                                     stream.Write(bytesFromBase64, 0, bytesFromBase64.Length)
+                                                    stream.Position = 0
                                                     myFD.BackImage = System.Drawing.Image.FromStream(stream, True)
                                                 End If
                                             End If
@@ -1152,6 +1161,7 @@ Friend Class FS_FormStore
                                                             Else
                                                                 Dim stream As New MemoryStream(bytesFromBase64, 0, bytesFromBase64.Length)
                                                                 stream.Write(bytesFromBase64, 0, bytesFromBase64.Length)
+                                                                stream.Position = 0
                                                                 cd.BackImage = System.Drawing.Image.FromStream(stream, True)
                                                             End If
                                                         End If
