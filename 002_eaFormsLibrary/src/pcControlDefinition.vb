@@ -59,8 +59,8 @@ Friend Class ControlDefinition
     End Sub
 
     ''' <summary>
-    ''' Copies another definition. GUID, ControlID, FormGUID, FormID, DiagramGUID and
-    ''' SaveOnChange are not copied and keep their defaults.
+    ''' Copies another definition. GUID, ControlID, FormGUID, FormID and DiagramGUID are not
+    ''' copied and keep their defaults.
     ''' </summary>
     Public Sub New(ByVal pCD As ControlDefinition)
         ' Any exception is logged and swallowed, so the object is still created. Fields after
@@ -75,6 +75,7 @@ Friend Class ControlDefinition
             DefaultValue = pCD.DefaultValue
             NextPlace = pCD.NextPlace
             Mandatory = pCD.Mandatory
+            SaveOnChange = pCD.SaveOnChange
             ToolTip = pCD.ToolTip
             x = pCD.x
             y = pCD.y
