@@ -147,14 +147,19 @@ Public Class eaFormsGeneratorTests
 
     <Fact>
     Public Sub SqlListViewListsTheElementsItsQueryReturns()
-        NewElement("Logout") : NewElement("Other")
+        Dim logout = NewElement("Logout") : NewElement("Other")
         AddForm(Cd("listview", "lvSQL", 10, "select ea_guid from t_object where Name like 'Log%' order by Name"))
-        Dim listed As String = ""
+        Dim listed As String = "", emptied As String = "?"
         Present(el, Sub(f)
                         listed = Rows(f, "lvSQL")
+                        ' When the query returns nothing any more, a refresh empties the list.
+                        el.Name = "In" : el.Update() : logout.Name = "Out" : logout.Update()
+                        DirectCast(C(f, "lvSQL"), FG_lvSQL).refreshControl()
+                        emptied = Rows(f, "lvSQL")
                         Click(f, "Cancel")
                     End Sub)
         Assert.Equal("Login,Logout", listed)
+        Assert.Equal("", emptied)
     End Sub
 
     <Fact>
@@ -174,6 +179,60 @@ Public Class eaFormsGeneratorTests
         Assert.Equal("Id,Code", listed)
         Dim code = r.GetElementByID(el.ElementID).Attributes.GetByName("Code")
         Assert.Equal("string", code.Type)
+    End Sub
+
+    <Fact>
+    Public Sub LockCheckBoxLocksTheElement()
+        AddForm(Cd("textbox", "element.Name"), Cd("checkbox", "element.Locked", 40, "False"))
+        Dim lockedNow As Boolean
+        Present(el, Sub(f)
+                        ' Set as a click does: under Mono setting Checked raises no CheckStateChanged.
+                        DirectCast(C(f, "element.Locked"), CheckBox).CheckState = CheckState.Checked
+                        lockedNow = r.GetElementByID(el.ElementID).Locked
+                        Click(f, "Cancel")
+                    End Sub)
+        Assert.True(lockedNow)
+    End Sub
+
+    <Fact>
+    Public Sub NextPackageWithAnInvalidTargetLeavesTheFormOpen()
+        AddForm(Cd("button", "Next Package", 40, Guid.NewGuid.ToString("B")))
+        Dim stillOpen As Boolean
+        ' The second window is the message about the target.
+        Present(el, Sub(f) Click(f, "Next Package"),
+                Sub(f) f.Close(),
+                Sub(f)
+                    stillOpen = TypeOf f Is FG_Form
+                    Click(f, "Cancel")
+                End Sub)
+        Assert.True(stillOpen)
+    End Sub
+
+    <Fact>
+    Public Sub NextFormWithNoMatchingDefinitionOpensTheGenericForm()
+        AddForm(Cd("button", "Next Form", 40))
+        Dim title As String = ""
+        ' Yes to the question whether to use the generic form.
+        Present(el, Sub(f) Click(f, "Next Form"),
+                Sub(f) f.DialogResult = DialogResult.Yes,
+                Sub(f)
+                    If TypeOf f Is FG_Form Then title = DirectCast(f, FG_Form).FG_FormPanel._FD.Name
+                    f.Close()
+                End Sub)
+        Assert.Equal("Generic", title)
+    End Sub
+
+    <Fact>
+    Public Sub AddOwnedElementButtonSavesTheChosenStereotype()
+        AddForm(Cd("button", "Add owned element", 40))
+        Present(el, Sub(f) Click(f, "Add owned element"),
+                Sub(f)
+                    Dim a = DirectCast(f, frmAddElement)
+                    a.tbName.Text = "Part" : a.cbElementType.Text = "Class" : a.cbElementStereotype.Text = "entity"
+                    a.btAdd.PerformClick()
+                End Sub,
+                Sub(f) Click(f, "Cancel"))
+        Assert.Equal("entity", r.GetElementByID(el.ElementID).Elements.GetByName("Part").Stereotype)
     End Sub
 End Class
 
