@@ -79,6 +79,12 @@ Public Class eaFormsLibraryTests
         Assert.NotEqual("", Dismissing(Sub() loaded = back.LoadFDs(xml)))
         Assert.NotEqual(xml, loaded)
         Assert.Equal(2, back.FDs.Count)
+        ' so does a file that is no form file
+        Dim junk = Path.GetTempFileName()
+        File.WriteAllText(junk, "no forms")
+        Dismissing(Sub() loaded = back.LoadFDs(junk))
+        Assert.Equal("", loaded)
+        Assert.Equal(2, back.FDs.Count)
     End Sub
 
     <Fact>
@@ -116,13 +122,16 @@ Public Class eaFormsLibraryTests
     Public Sub FormsAreActivatedCopiedRenamedAndDeleted()
         Dim fs = NewStore()
         Dim a = AddForm(fs, "A", "S1", True), b = AddForm(fs, "B", "S1", False), c = AddForm(fs, "C", "S2", True)
+        b.Controls(0).SaveOnChange = True
         fs.setFDActive(b)
         Assert.Equal({False, True, True}, {a.isActive, b.isActive, c.isActive})
+        b.AncestorStereoType = "Root"
         Dim copy As New FormDefinition(b)
         fs.AddNewFD(copy)
-        Assert.Equal("COPY OF B", copy.Name)
+        Assert.Equal({"COPY OF B", "Root"}, {copy.Name, copy.AncestorStereoType})
         Assert.False(copy.isActive)
         Assert.NotSame(b.Controls(0), copy.Controls(0))
+        Assert.True(copy.Controls(0).SaveOnChange)
         copy.Name = "D"
         Assert.Same(copy, fs.getFDUsingName("D", "Class", "S1"))
         fs.DeleteFD(a)
@@ -165,13 +174,56 @@ Public Class eaFormsLibraryTests
         Dim tagged As New ControlDefinition("eaformscombobox", "TV.Owner", "", "", "", 10, 40, 140, 20)
         Dim related As New ControlDefinition("eaformsrelatedelement", "Related", "", "", "", 10, 70, 140, 80) With {
             .RelatedElementType = "Class", .RelatedConnectorType = "Association"}
-        For Each c As ControlDefinition In {cd, tagged, related}
+        Dim target As EA.Package = model.Packages.AddNew("Target", "") : target.Update()
+        Dim nextForm As New ControlDefinition("eaformsbutton", "Go", "", "", "", 10, 160, 50, 20) With {.Value = "Next Form", .NextPlace = "Second form", .DefaultValue = ""}
+        Dim nextPackage As New ControlDefinition("eaformsbutton", "Go", "", "", "", 70, 160, 50, 20) With {.Value = "Next Package", .DefaultValue = target.PackageGUID}
+        Dim picked As New ControlDefinition("eaformsbutton", "Go", "", "", "", 130, 160, 50, 20) With {.Value = "Refresh"}
+        Dim shownForm As String = ""
+        For Each c As ControlDefinition In {cd, tagged, related, nextForm, nextPackage, picked}
             fd.Controls.Add(c)
-            Dim f As New frmEditControlDefinition(r, c, fd, New List(Of String))
+            Dim f As New frmEditControlDefinition(r, c, fd, New List(Of String) From {"Second form"})
             f.Show()
-            f.btUpdate.PerformClick()
+            If c Is nextForm Then shownForm = f.cbFormNames.Text
+            If c Is picked Then f.cbButtonAction.SelectedItem = "Save"
+            Dismissing(AddressOf f.btUpdate.PerformClick)
         Next
         Assert.Equal({"element.Status", "New Combo Box", "TV.Owner", "TV.Owner", "Class", "Association"},
                      {cd.Name, cd.Text, tagged.Name, tagged.Value, related.RelatedElementType, related.RelatedConnectorType})
+        Assert.Equal({"Second form", "Second form", target.PackageGUID, "Save"}, {shownForm, nextForm.NextPlace, nextPackage.DefaultValue, picked.Value})
+    End Sub
+
+    <Fact>
+    Public Sub DataGridEditorSavedUntouchedKeepsStereotypesAndColumns()
+        Dim modelFile As String = Path.GetTempFileName()
+        File.WriteAllText(modelFile, "<Model><t_stereotypes Stereotype=""A"" AppliesTo=""class"" /><t_stereotypes Stereotype=""B"" AppliesTo=""class"" />" &
+                          "<t_stereotypes Stereotype=""C"" AppliesTo=""class"" /></Model>")
+        r.OpenFile(modelFile)
+        Dim fd As New FormDefinition With {.EAFormType = EAFFormType.Element, .ElementType = "Class"}
+        ' The second column has a type code the editor does not know; it is left out.
+        Dim cols As New ArrayList
+        For Each code As String In {"DGTB", "DGXX", "DGXB", "DGTB"}
+            cols.Add(New FDCD.DGColumn With {.ColumnName = "c" & cols.Count, .DataField = "element.Name", .columnType = code, .width = 50})
+        Next
+        Dim triplet As New FDCD.DGtriplets With {.MDG = "EA Core Elements", .ElementType = "Class", .MainStereotype = "B", .Stereotype = "B,C"}
+        Dim cd As New ControlDefinition("eaformsdatagrid", "grid", "", "", "", 10, 10, 300, 100) With {
+            .DGDefinition = New FDCD.DGDefinition("grid", "", New ArrayList From {triplet}, cols)}
+        Dim f As New frmDGInformation(r, fd, cd)
+        f.Show()
+        f.btSaveDefinition.PerformClick()
+        Dim saved As FDCD.DGtriplets = CType(cd.DGDefinition.triplets(0), FDCD.DGtriplets)
+        Assert.Equal({"Class", "B", "B,C"}, {saved.ElementType, saved.MainStereotype, saved.Stereotype})
+        Assert.Equal({"c0", "c2", "c3"}, cd.DGDefinition.columns.Cast(Of FDCD.DGColumn).Select(Function(c) c.ColumnName))
+    End Sub
+
+    <Fact>
+    Public Sub ProfileStereotypeWithAMetatypeAndAParentGetsTheParentsType()
+        Dim doc As New Xml.XmlDocument
+        doc.LoadXml("<MDG.Technology><UMLProfiles><UMLProfile><Content><Stereotypes>" &
+                    "<Stereotype name=""A""><AppliesTo><Apply type=""Class""/></AppliesTo></Stereotype>" &
+                    "<Stereotype name=""B"" metatype=""BType"" generalizes=""A""/>" &
+                    "</Stereotypes></Content></UMLProfile></UMLProfiles></MDG.Technology>")
+        Dim read = GetType(FormDefinition).Assembly.GetType("eaFormsLibrary.MDGInformation").GetMethod("ReadMDG", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim d As MDGDictionaries = CType(read.Invoke(Nothing, {doc}), MDGDictionaries)
+        Assert.Equal("Class", d.MDGElements("B").MDGType)
     End Sub
 End Class
