@@ -160,8 +160,8 @@ Public Class ListViewProperties
             ' An empty type defaults to lvTaggedValues for element forms and lvConnTags for
             ' connector forms. Other form types keep it empty. The default is stored back into the
             ' field.
-            _ListViewType = If(_ListViewType = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.eaElement, "lvTaggedValues", _ListViewType)
-            _ListViewType = If(_ListViewType = "" And EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.eaConnector, "lvConnTags", _ListViewType)
+            _ListViewType = If(_ListViewType = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.eaElement, "lvTaggedValues", _ListViewType)
+            _ListViewType = If(_ListViewType = "" AndAlso EFCP.eaf_FD IsNot Nothing AndAlso EFCP.eaf_FD.EAFormType = velvivanObject.velvivanObjectType.eaConnector, "lvConnTags", _ListViewType)
 
             Return _ListViewType
         End Get
