@@ -312,10 +312,10 @@ Partial Public Class RMCH
                 color = Brushes.Red
             End If
             Using g As Graphics = c.CreateGraphics
-                g.FillRectangle(color, 0, c.Height \ 2 - 4, 8, 8)
-                g.FillRectangle(color, c.Width \ 2 - 4, c.Height - 8, 8, 8)
-                g.FillRectangle(color, c.Width - 8, c.Height \ 2 - 4, 8, 8)
-                g.FillRectangle(color, c.Width \ 2 - 4, 0, 8, 8)
+                g.FillRectangle(color, 0, c.Height \ 2 - handleSize \ 2, handleSize, handleSize)
+                g.FillRectangle(color, c.Width \ 2 - handleSize \ 2, c.Height - handleSize, handleSize, handleSize)
+                g.FillRectangle(color, c.Width - handleSize, c.Height \ 2 - handleSize \ 2, handleSize, handleSize)
+                g.FillRectangle(color, c.Width \ 2 - handleSize \ 2, 0, handleSize, handleSize)
             End Using
         Catch e As Exception
             reportException("RMC sethandles - exception", e.ToString)
