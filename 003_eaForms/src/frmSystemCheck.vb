@@ -313,8 +313,6 @@ Public Class frmSystemCheck
         Try
             ' The bitmap uses the outer Width and Height, so the image includes the border and
             ' title bar as well as the client area.
-            Dim g As Graphics = Me.CreateGraphics
-            g.Dispose()
             Dim myBitMap As Bitmap = New Bitmap(Me.Width, Me.Height)
             Me.DrawToBitmap(myBitMap, New Rectangle(0, 0, Me.Width, Me.Height))
             My.Computer.Clipboard.SetImage(myBitMap)

@@ -534,9 +534,6 @@ Partial Public Class RMCH
             midZoneX = CType(((myControl.Width - (2 * (zoneMargin + deadZone))) / 2), Int32)
             midZoneY = CType(((myControl.Height - (2 * (zoneMargin + deadZone))) / 2), Int32)
 
-            Dim g As Graphics
-            g = myControl.CreateGraphics()
-            g.Dispose()
             ' The first true case wins, so corners take priority over side zones. Points inside
             ' the control between a corner and a side zone fall through to Moving.
             Select Case True
