@@ -1049,7 +1049,7 @@ Friend Class FG_DataGridView
         Dim Tolerance As Single = 1
         Using g As Graphics = grid.CreateGraphics(), measureFont As New Font(myFont, mySize)
             Dim textWidth As Single = g.MeasureString(text, measureFont).Width
-            If g.MeasureString(text, measureFont).Width <= columnWidth + Tolerance Then
+            If textWidth <= columnWidth + Tolerance Then
                 Return text
             End If
             Do While g.MeasureString(text + testString, measureFont).Width > columnWidth + Tolerance
