@@ -110,6 +110,25 @@ Public Class eaFormsTests
     End Sub
 
     <Fact>
+    Public Sub ConfigurationFileDownloadThatFailsKeepsTheLocalFiles()
+        Dim appData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+        Dim local() As String = {Path.Combine(appData, "DorviBex", "eaForms", "Kept.eafd"),
+                                 Path.Combine(appData, "Sparx Systems", "EA", "MDGTechnologies", "Kept.xml")}
+        For Each f As String In local
+            Directory.CreateDirectory(Path.GetDirectoryName(f))
+            IO.File.WriteAllText(f, "local")
+        Next
+        Dim file As String = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {"DATE{2099010100}", "FD{http://127.0.0.1:9/Kept.eafd}", "MDG{http://127.0.0.1:9/Kept.xml}"})
+        Settings.ConfigurationFile = file
+        Settings.LastConfigurationFileDate = 0
+        addIn.EA_Connect(r)
+        addIn.EA_FileOpen(r)
+        Settings.ConfigurationFile = ""
+        Assert.Equal({"local", "local"}, local.Select(Function(f) IO.File.ReadAllText(f)))
+    End Sub
+
+    <Fact>
     Public Sub SettingsScreenSavesWhatTheNextStartReads()
         Dim screen As New frmSettings
         CType(screen.settingControl("Autoload"), CheckBox).Checked = False

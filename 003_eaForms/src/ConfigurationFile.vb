@@ -236,8 +236,9 @@ Friend Class ConfigurationFile
                     mySharedImportLocation = myEABase & mFilename
                     If Strings.Left(mdg, Len(cHttp)) = cHttp Then
                         Dim mdgWebClient = New System.Net.WebClient
+                        Dim backupFilename As String = ""
                         If File.Exists(mySharedImportLocation) Then
-                            Dim backupFilename As String = myEABase & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & mFilename
+                            backupFilename = myEABase & "Backup_" & String.Format("{0:yyyyMMdd_HHmmss}", DateTime.Now) & "_" & mFilename
                             backupFilename = Path.ChangeExtension(backupFilename, ".bak")
                             File.Move(mySharedImportLocation, backupFilename)
                         End If
@@ -246,6 +247,7 @@ Friend Class ConfigurationFile
                             myWebClient.DownloadFile(mdg, mySharedImportLocation)
                         Catch ex As Exception
                             PririLia.VELVIVANLogForm.reportAppError("Failed to copy MDG file " & mdg & " please check configuration file")
+                            If backupFilename <> "" Then File.Copy(backupFilename, mySharedImportLocation, True)
                             Continue For
                         End Try
                     Else
@@ -438,6 +440,7 @@ Friend Class ConfigurationFile
                         myWebClient.DownloadFile(FDFileName, myImportLoc)
                     Catch ex As Exception
                         reportAppError("Failed to copy Form Definition file " & FDFileName & " please check configuration file")
+                        If backupFilename <> "" Then File.Copy(backupFilename, myImportLoc, True)
                         Exit Sub
                     End Try
                     If (Not File.Exists(myImportLoc)) Then
