@@ -69,19 +69,22 @@ Public Class eaFormsGeneratorTests
         Dim status = Cd("combobox", "element.Status", 100)
         status.ComboListSource = "Proposed,Approved"
         el.Notes = "Hi" : el.Update()
+        Dim readOnlyBoxes() As ControlDefinition = {Cd("textbox", "element.Alias", 170), Cd("richtextbox", "element.Stereotype", 200)}
+        For Each box As ControlDefinition In readOnlyBoxes : box.isReadOnly = True : Next
         AddForm(Cd("textbox", "element.Name"), Cd("textbox", "TV.Owner", 40), Cd("checkbox", "TV.Done", 70, "False"), status, Cd("listview", "lvAttributes", 130),
-                Cd("richtextbox", "element.Notes", 230))
+                Cd("richtextbox", "element.Notes", 230), readOnlyBoxes(0), readOnlyBoxes(1))
         Dim shown As String = ""
         Assert.True(Present(el, Sub(f)
                                     Dim notes = DirectCast(C(f, "element.Notes"), FG_RichTextBox).rtb
                                     shown = String.Join("|", C(f, "element.Name").Text, C(f, "TV.Owner").Text, DirectCast(C(f, "TV.Done"), CheckBox).Checked,
-                                                        DirectCast(C(f, "element.Status"), ComboBox).SelectedItem, Rows(f, "lvAttributes"), notes.Text.Trim)
+                                                        DirectCast(C(f, "element.Status"), ComboBox).SelectedItem, Rows(f, "lvAttributes"), notes.Text.Trim,
+                                                        DirectCast(C(f, "element.Alias"), TextBox).ReadOnly, DirectCast(C(f, "element.Stereotype"), FG_RichTextBox).rtb.ReadOnly)
                                     C(f, "element.Name").Text = "Logon" : C(f, "TV.Owner").Text = "Bob" : notes.Text = "Bye"
                                     DirectCast(C(f, "TV.Done"), CheckBox).Checked = True
                                     DirectCast(C(f, "element.Status"), ComboBox).SelectedItem = "Approved"
                                     Click(f, "Save")
                                 End Sub))
-        Assert.Equal("Login|Ann|False|Proposed|Id|Hi", shown)
+        Assert.Equal("Login|Ann|False|Proposed|Id|Hi|True|True", shown)
         Dim saved = r.GetElementByID(el.ElementID)
         Assert.Equal({"Logon", "Approved", "Bob", "True"}, {saved.Name, saved.Status, Tag("Owner"), Tag("Done")})
         Assert.Contains("Bye", saved.Notes)

@@ -57,8 +57,8 @@ Public Class FG_RichTextBox
     Friend Sub refreshControl() Implements I_FG_Control.RefreshControl
         Try
             rtb.Rtf = TypeConversions.ConvertEA2RTF(FG_Panel.FG_PanelRepository, EAItemContent.getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value))
-            ' As for the text box, the box is read-only exactly when the item is locked.
-            rtb.ReadOnly = myPanel.LockedItem
+            ' As for the text box, the box is read-only when the definition says so or the item is locked.
+            rtb.ReadOnly = myCD.isReadOnly Or myPanel.LockedItem
         Catch ex As Exception
             VELVIVANLogForm.reportException(ex.ToString, "")
         End Try

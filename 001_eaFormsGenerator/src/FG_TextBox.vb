@@ -92,9 +92,8 @@ Class FG_TextBox
                 Case 2
                     Me.Text = EAItemContent.getEAItemValue(FG_Panel.FG_PanelRepository, myPanel.EAItem, myCD.Value)
             End Select
-            ' This replaces the definition's read-only setting: from here on the box is read-only
-            ' exactly when the item is locked.
-            Me.ReadOnly = myPanel.LockedItem ' if locked then readonly
+            ' A locked item makes the box read-only on top of the definition's read-only setting.
+            Me.ReadOnly = pCD.isReadOnly Or myPanel.LockedItem ' if locked then readonly
             If pToolTip IsNot Nothing Then
                 pToolTip.SetToolTip(Me, myCD.ToolTip)
             End If
