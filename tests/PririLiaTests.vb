@@ -47,6 +47,13 @@ Public Class PririLiaTests
         ' nor does one after the next start.
         form.BTCancelTracing.PerformClick()
         VELVIVANLogForm.info("after cancel")
+        ' Its status then reads hidden, and tracing turned on again opens a new window, at the log's
+        ' first setTraceOn and at a later one.
+        Assert.False(VELVIVANLogForm.getTraceWindowStatus())
+        For i As Integer = 1 To 2
+            VELVIVANLogForm.setTraceOn(True)
+            Application.OpenForms.OfType(Of VELVIVANLogForm)().Single().BTCancelTracing.PerformClick()
+        Next
         GetType(VELVIVANLogForm).TypeInitializer.Invoke(Nothing, Nothing)
         VELVIVANLogForm.info("after the next start")
         Assert.Empty(Application.OpenForms.OfType(Of VELVIVANLogForm)())

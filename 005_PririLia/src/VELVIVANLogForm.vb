@@ -131,7 +131,7 @@ Partial Public Class VELVIVANLogForm
     ''' </summary>
     Public Shared Function getTraceWindowStatus() As Boolean
         ' returns the status of the Trace window, which is used to display info information only when needed
-        If VELVIVANLogForm.theTraceWindow.Visible = True Then
+        If VELVIVANLogForm.theTraceWindow IsNot Nothing AndAlso VELVIVANLogForm.theTraceWindow.Visible = True Then
             Return True
         Else
             Return False
@@ -247,7 +247,7 @@ Partial Public Class VELVIVANLogForm
             ' later calls log them again only when turning on.
             If InitialInformationDone Then
                 If myTracingOn Then ' trace on
-                    If theTraceWindow.IsDisposed Then
+                    If theTraceWindow Is Nothing OrElse theTraceWindow.IsDisposed Then
                         theTraceWindow = New VELVIVANLogForm
                     End If
                     theTraceWindow.Show()
@@ -257,10 +257,11 @@ Partial Public Class VELVIVANLogForm
                     Call setTraceWindowStatus(False)
                 End If
             Else
+                ' Set first: after Cancel Tracing, setTraceWindowStatus(True) calls back here.
+                InitialInformationDone = True
                 Call setTraceWindowStatus(pTraceOn)
                 myTracingOn = pTraceOn ' set this as setTraceOn is called by the set
                 Call outputInfo()
-                InitialInformationDone = True
             End If
             My.Settings.TracingOn = myTracingOn
             My.Settings.Save()
