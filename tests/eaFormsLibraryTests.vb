@@ -184,12 +184,19 @@ Public Class eaFormsLibraryTests
             Dim f As New frmEditControlDefinition(r, c, fd, New List(Of String) From {"Second form"})
             f.Show()
             If c Is nextForm Then shownForm = f.cbFormNames.Text
-            If c Is picked Then f.cbButtonAction.SelectedItem = "Save"
+            If c Is picked Then
+                f.cbButtonAction.SelectedItem = "Save"
+                ' A background image is kept when its file dialog is cancelled.
+                c.BackImage = New Bitmap(4, 4)
+                Dismissing(AddressOf f.btSetControlBackImage.PerformClick)
+                Assert.InRange(f.gbButton.Right, 0, f.ClientSize.Width)
+            End If
             Dismissing(AddressOf f.btUpdate.PerformClick)
         Next
         Assert.Equal({"element.Status", "New Combo Box", "TV.Owner", "TV.Owner", "Class", "Association"},
                      {cd.Name, cd.Text, tagged.Name, tagged.Value, related.RelatedElementType, related.RelatedConnectorType})
         Assert.Equal({"Second form", "Second form", target.PackageGUID, "Save"}, {shownForm, nextForm.NextPlace, nextPackage.DefaultValue, picked.Value})
+        Assert.NotNull(picked.BackImage)
     End Sub
 
     <Fact>

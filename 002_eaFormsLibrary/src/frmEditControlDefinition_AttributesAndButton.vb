@@ -362,7 +362,7 @@ Partial Friend Class frmEditControlDefinition
     ''' rows at y=15, 43 and 73.
     ''' </summary>
     Private Sub szDefault()
-        Me.Size = New Size(450, 1100)
+        Me.Size = New Size(850, 1100)
         btSetControlBackImage.Visible = True
         btClearControlBackImage.Visible = True
         cbBorderStyle.Visible = False

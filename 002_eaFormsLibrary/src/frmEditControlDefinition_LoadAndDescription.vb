@@ -143,15 +143,6 @@ Partial Friend Class frmEditControlDefinition
 
 
                 End If
-            Else
-                ' Cancelling this dialog removes an existing background image. Cancelling the
-                ' double-click dialog below only clears the stored path.
-                If Not _Control.BackImage Is Nothing Then
-
-                    _Control.BackImage = Nothing
-
-                End If
-
             End If
 
 
