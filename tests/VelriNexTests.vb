@@ -139,6 +139,8 @@ Public Class VelriNexTests
         Assert.True(f.Italic)
         f = FontConversions.ConvertFontInString2SDFontUK(FontConversions.ConvertSDFont2EAFont(New Font("Arial", 12, FontStyle.Bold Or FontStyle.Italic)))
         Assert.True(f.Bold And f.Italic)
+        f = FontConversions.ConvertFontInString2SDFontUK(FontConversions.convertFontToUKString(New Font("Arial", 12, FontStyle.Bold Or FontStyle.Italic)))
+        Assert.True(f.Bold And f.Italic)
         f = FontConversions.ConvertFontInString2SDFontUK(FontConversions.convertFontToUKString(New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point, 0, True)))
         Assert.True(f.GdiVerticalFont)
         Assert.Equal(8.25F, FontConversions.ConvertFontInString2SDFontUK("").SizeInPoints)

@@ -252,6 +252,10 @@ Public Module FontConversions
                                     bGdiVerticalFont = TypeConversions.convert2Boolean(pSplitFontV1(1))
                                 Case " Style"
                                     eFontStyle = GetFontStyle(pSplitFontV1(1))
+                                Case " Italic", " Underline", " Strikeout"
+                                    ' A combined style is written as "Style=Bold, Italic", so the names
+                                    ' after the first arrive as pieces of their own.
+                                    eFontStyle = eFontStyle Or CType([Enum].Parse(GetType(FontStyle), pSplitFontV1(0).Trim), FontStyle)
                             End Select
                         Next
                     End If
