@@ -1,4 +1,6 @@
 Imports System.Collections.Specialized
+Imports System.IO
+Imports System.Reflection
 Imports eaFormsGenerator
 Imports eaFormsLibrary
 Imports RalnoRo
@@ -11,6 +13,7 @@ Public Class eaFormsGeneratorTests
     Private model As EA.Package
     Private store As FS_FormStore
     Private el As EA.Element
+    Private programs As New Dictionary(Of String, String)
 
     Public Sub New()
         Dim licence As New LicenceFunctions
@@ -44,7 +47,7 @@ Public Class eaFormsGeneratorTests
     ' Opens the element's form through the controller, its windows answered by the steps in turn.
     Private Function Present(e As EA.Element, ParamArray steps() As Action(Of Form)) As Boolean
         Dim shown As Boolean
-        eaFormsManagerTests.Answering(Sub() shown = New FG_Controller(r, store, New Dictionary(Of String, String), New FG_FormSettings(True, True, "")).HandleRequest(r, New EAFElement(e)), steps)
+        eaFormsManagerTests.Answering(Sub() shown = New FG_Controller(r, store, programs, New FG_FormSettings(True, True, "")).HandleRequest(r, New EAFElement(e)), steps)
         Return shown
     End Function
 
@@ -88,6 +91,32 @@ Public Class eaFormsGeneratorTests
         Dim saved = r.GetElementByID(el.ElementID)
         Assert.Equal({"Logon", "Approved", "Bob", "True"}, {saved.Name, saved.Status, Tag("Owner"), Tag("Done")})
         Assert.Contains("Bye", saved.Notes)
+    End Sub
+
+    <Fact>
+    Public Sub GenFileOpensInItsConfiguredProgramByDoubleClickAndByTheMenu()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "gen file " & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim genFile As String = Path.Combine(dir, "my notes.txt"), output As String = Path.Combine(dir, "opened")
+        File.WriteAllText(genFile, "")
+        programs("txt") = Path.Combine(dir, "record.sh")
+        File.WriteAllText(programs("txt"), "#!/bin/sh" & vbLf & "echo ""$#:$1"" >> """ & output & """" & vbLf)
+        Process.Start("chmod", "+x """ & programs("txt") & """").WaitForExit()
+        el.Genfile = genFile : el.Update()
+        AddForm(Cd("textbox", "element.Genfile"))
+        Present(el, Sub(f)
+                        Dim box As Control = C(f, "element.Genfile")
+                        Dim raise = Sub(name As String, args As EventArgs) GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {args})
+                        raise("OnDoubleClick", EventArgs.Empty)
+                        raise("OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+                        box.ContextMenu.MenuItems(1).PerformClick()
+                        Click(f, "Cancel")
+                    End Sub)
+        Dim deadline As Date = Now.AddSeconds(10)
+        While (Not File.Exists(output) OrElse File.ReadAllLines(output).Length < 2) AndAlso Now < deadline
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.Equal({"1:" & genFile, "1:" & genFile}, File.ReadAllLines(output))
     End Sub
 
     <Fact>

@@ -185,7 +185,7 @@ Class FG_TextBox
                         If myConfiguredPrograms.ContainsKey(the_txt_Ext) Then
                             defaultProgram = myConfiguredPrograms(the_txt_Ext)
                             ' use default program
-                            Process.Start(defaultProgram, theFileName)
+                            Process.Start(defaultProgram, """" & theFileName & """")
                         Else
                             openGenFileFile(theFileName)
                         End If
@@ -228,7 +228,7 @@ Class FG_TextBox
                             defaultProgram = myConfiguredPrograms("*")
                         End If
                         If defaultProgram <> "" Then
-                            Process.Start(defaultProgram, OFD.FileName)
+                            Process.Start(defaultProgram, """" & OFD.FileName & """")
                         End If
                     End If
                 End If
@@ -325,10 +325,10 @@ Class FG_TextBox
             mnuContextMenu.MenuItems.Clear()
             mnuContextMenu.MenuItems.Add(menuItemWindowsLaunch)
             If defaultProgram <> "" Then
-                ' This overwrites the field itself, for example "C:\Tools\editor.exe" becomes
-                ' "editor", and RunProgram then starts that shortened name.
-                defaultProgram = System.IO.Path.GetFileNameWithoutExtension(defaultProgram)
-                Dim menuItemNPPLaunch As New MenuItem("&Open with " & defaultProgram)
+                ' The menu shows the short name, for example "editor" for "C:\Tools\editor.exe";
+                ' RunProgram starts the program by its full path.
+                Dim programName As String = System.IO.Path.GetFileNameWithoutExtension(defaultProgram)
+                Dim menuItemNPPLaunch As New MenuItem("&Open with " & programName)
                 menuItemNPPLaunch.Enabled = True
                 mnuContextMenu.MenuItems.Add(menuItemNPPLaunch)
                 AddHandler menuItemNPPLaunch.Click, AddressOf RunProgram
@@ -357,7 +357,7 @@ Class FG_TextBox
 
     Private Sub RunProgram()
         Try
-            Process.Start(defaultProgram, filename)
+            Process.Start(defaultProgram, """" & filename & """")
         Catch ex As Exception
             VELVIVANLogForm.reportException("Open configured program - context menu edit form exception ", ex.ToString)
         End Try
