@@ -127,11 +127,13 @@ Public Class ButtonProperties
         Get
             ' The getter can open a package picker. This happens only when the setter has stored
             ' the invalid-GUID marker text, and only on package forms. It then overwrites
-            ' NextPackageGUID with the GUID that getpackage returns. That GUID is Nothing when the
-            ' user gives up or when the form is not a package form.
+            ' NextPackageGUID with the GUID that getpackage returns. When the user gives up or the
+            ' form is not a package form, both become "Not set", so the next read does not open the
+            ' picker again.
             If NextPackageName = "no valid package selected" Then
                 ' find valid EA package GUID from tree for named package
                 NextPackageGUID = getpackage()
+                If NextPackageGUID Is Nothing Then NextPackageGUID = "Not set" : NextPackageName = "Not set"
             End If
             Return NextPackageName
         End Get
