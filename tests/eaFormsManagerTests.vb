@@ -196,11 +196,16 @@ Public Class eaFormsManagerTests
         Dim fm As FM1 = shownManager(New EA.Repository)
         newForm(fm, "Original")
         fm.btCopy.PerformClick()
+        Dim errors As Integer = -1
         ' The text box row is opened as a double-click opens it, and its x and width set as the grid sets them.
         Answering(AddressOf fm.btEditControls.PerformClick, Sub(f)
                                                                Dim cp As frmControlProperties = CType(f, frmControlProperties)
                                                                cp.lvForms.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "eaformstextbox").Selected = True
                                                                GetType(frmControlProperties).GetMethod("lvforms_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cp, {cp.lvForms, EventArgs.Empty})
+                                                               ' A double-click inside the grid reports no error.
+                                                               errors = PririLia.VELVIVANLogForm.getExeceptionCount()
+                                                               GetType(frmControlProperties).GetMethod("pgControl_MouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cp, {cp.pgControl.Controls(0), New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+                                                               errors -= PririLia.VELVIVANLogForm.getExeceptionCount()
                                                                For Each p As String In {"x", "width"}
                                                                    ComponentModel.TypeDescriptor.GetProperties(cp.pgControl.SelectedObject)(p).SetValue(cp.pgControl.SelectedObject, 77)
                                                                Next
@@ -210,5 +215,6 @@ Public Class eaFormsManagerTests
         fm.saveLibrary(file, False)
         Dim textBoxes = newManager(file).FormStore.FDs().Cast(Of FormDefinition).Select(Function(fd) fd.Controls.Cast(Of ControlDefinition).Single(Function(c) c.ControlType = "eaformstextbox"))
         Assert.Equal({False, True}, textBoxes.Select(Function(c) c.x = 77 AndAlso c.width = 77))
+        Assert.Equal(0, errors)
     End Sub
 End Class

@@ -133,9 +133,9 @@ Friend Class frmControlProperties
                 lastCo = o
             Next
 
-            'Get a reference to the grid selected entry object
-            Dim gridSE As Windows.Forms.Form.ControlCollection = pgControl.Controls
-            Dim SE As I_CSD = an.selectedgridendtry.instance
+            'Get a reference to the object the grid shows
+            Dim gridSE As Control.ControlCollection = pgControl.Controls
+            Dim SE As I_CSD = TryCast(pgControl.SelectedObject, I_CSD)
 
             GSs = SE
 
